@@ -1,0 +1,8 @@
+Public Module LoggerExtensions
+    ''' <summary>
+    ''' Renders the builder once with ToString and logs it at the given level.
+    ''' </summary>
+    Public Sub Trace(logger As ILogger, level As LogLevel, builder As MessageBuilder)
+        logger.Trace(level, builder.ToString)
+    End Sub
+End Module

@@ -208,7 +208,7 @@ namespace GBasicCS
 			}
 
 			// Create bitmap into which the barcode image will be drawn
-			Bitmap image = new Bitmap(((3 * narrowPixels + 2 * widePixels) * data.Length) + 2 * narrowPixels + 2 * widePixels + widePixels + 2 * narrowPixels, height, System.Drawing.Imaging.PixelFormat.Format16bppRgb555);
+			Bitmap image = new Bitmap(((3 * narrowPixels + 2 * widePixels) * data.Length) + 2 * narrowPixels + 2 * widePixels + widePixels + 2 * narrowPixels, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
 
 			// Create the graphics on which to draw the bars
 			Graphics graphics = Graphics.FromImage(image);

@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds the solution and runs every test assembly under tests/ with xunit.console under Mono.
+# Prints one closing line "N passed, N failed"; exits non-zero when the build or a test fails.
+set -u
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+[ -f db/env.sh ] && . db/env.sh
+dotnet build Suite.sln -nologo -v q || exit 1
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+passed=0; failed=0; rc=0
+for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
+  xml=$(mktemp)
+  mono "$runner" "$dll" -noshadow -xml "$xml" || rc=1
+  p=$(grep -o '<assembly [^>]*' "$xml" | grep -o ' passed="[0-9]*"' | grep -o '[0-9]*')
+  f=$(grep -o '<assembly [^>]*' "$xml" | grep -o ' failed="[0-9]*"' | grep -o '[0-9]*')
+  passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0})); rm -f "$xml"
+done
+echo "$passed passed, $failed failed"
+[ "$failed" = 0 ] && exit $rc || exit 1

@@ -600,7 +600,7 @@ namespace Torvozo.CRMApplication
                 }
             }
 
-            _actualStatus = String.IsNullOrEmpty(_currentCard.BlockingReasonId) ? Status.Blocked : Status.Valid;
+            _actualStatus = String.IsNullOrEmpty(_currentCard.BlockingReasonId) ? Status.Valid : Status.Blocked;
 
             oneToOneStatus.FillValuesList(allStatusData.ToArray());
 

@@ -392,5 +392,23 @@ namespace Torvozo.CRMApplication
             return OrderServiceManager.MyInstance.ProduceLettersAndLabels(login, OrderLetterAndLabelEnum.PrintList, orderIds, false);
         }
         #endregion
+
+        #region Message boxes
+        // The part's classes call these through this class; they are the framework's.
+        internal static void ShowValidationViewMessage(IWindowManager owner, ValidationView validation)
+        {
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(owner, validation);
+        }
+
+        internal static StandardMessageBoxButtons ShowQuestionMessageBox(IWindowManager owner, string text, string caption)
+        {
+            return Torvozo.Application.HelperClass.ShowQuestionMessageBox(owner, text, caption);
+        }
+
+        internal static StandardMessageBoxEventArgs GetStandardMessageBoxEventArgs(string text, string caption)
+        {
+            return Torvozo.Application.HelperClass.GetStandardMessageBoxEventArgs(text, caption);
+        }
+        #endregion
     }
 }

@@ -11,21 +11,6 @@ using Torvozo.Internationalization;
 namespace Torvozo.CRMApplication
 {
 	/// <summary>
-	/// Contract for the letter configuration window, so a higher-level application can take part in
-	/// validating the settings.
-	/// </summary>
-	public interface ILetterConfigWindowManager : SD.Windows.Forms.ISecondaryWindowManager
-		/// <summary>
-		/// This manager is the one used for the letter configuration window.
-		/// </summary>
-	{
-		/// <summary>
-		/// Returns true if, on the basis of the current data, the letter configuration is considered valid.
-		/// This methods for example enables a call-back to a higher level application to do the validation.
-		/// </summary>
-		LetterConfigurationValidityEnum IsLetterConfigurationValid();
-	}
-	/// <summary>
 	/// This manager is the one used for the letter configuration window.
 	/// </summary>
 	internal class LetterConfigWindowManager : SD.Windows.Forms.SecondaryWindowManager, ILetterConfigWindowManager

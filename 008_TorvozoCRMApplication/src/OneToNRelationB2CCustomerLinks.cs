@@ -738,8 +738,8 @@ namespace Torvozo.CRMApplication
                     message = this.listViewSelection.SelectedItems.Count == 1 ? FindMessage(LocalizationEnum.ConfirmDeleteOneChild) : FindMessage(LocalizationEnum.ConfirmDeleteSeveralChildren);
                 }
 
-                TorvoZo.Windows.Forms.MessageBoxResult result = HelperClass.ShowQuestionMessageBox(this.GetWindowManagerToUse(), message, String.Empty);
-                if (result != TorvoZo.Windows.Forms.MessageBoxResult.Yes)
+                TorvoZo.Windows.Forms.StandardMessageBoxButtons result = HelperClass.ShowQuestionMessageBox(this.GetWindowManagerToUse(), message, String.Empty);
+                if (result != TorvoZo.Windows.Forms.StandardMessageBoxButtons.Yes)
                 {
                     e.Cancel = true;
                 }

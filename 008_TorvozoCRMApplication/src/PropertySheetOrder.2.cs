@@ -365,80 +365,80 @@ namespace Torvozo.CRMApplication
 		private void LoadMessages()
 		{
 			// Set tab name.
-			tabPageFeatures.Text = this.FindMessage(LocalizationEnum.Features);
-			tabPageOperations.Text = this.FindMessage(LocalizationEnum.Operations);
+			tabPageFeatures.Text = FindMessage(LocalizationEnum.Features);
+			tabPageOperations.Text = FindMessage(LocalizationEnum.Operations);
 
 			// Set group box identification.
-			groupBoxIdentification.Text = this.FindMessage(LocalizationEnum.Identification);
-			groupBoxOrderStatus.Text = this.FindMessage(LocalizationEnum.OrderStatus);
-			groupBoxOrderDelivery.Text = this.FindMessage(LocalizationEnum.OrderDelivery);
+			groupBoxIdentification.Text = FindMessage(LocalizationEnum.Identification);
+			groupBoxOrderStatus.Text = FindMessage(LocalizationEnum.OrderStatus);
+			groupBoxOrderDelivery.Text = FindMessage(LocalizationEnum.OrderDelivery);
 			// Set label for B2CCustomer
-			massEditionLabelB2CCustomer.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.B2CCustomer), String.Empty);
+			massEditionLabelB2CCustomer.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.B2CCustomer), String.Empty);
 			// Set label for B2BCustomer
-			massEditionLabelB2BCustomer.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.B2BCustomer), String.Empty);
+			massEditionLabelB2BCustomer.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.B2BCustomer), String.Empty);
 			// Set label for Voucher
-			massEditionLabelVoucher.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Voucher), String.Empty);
+			massEditionLabelVoucher.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Voucher), String.Empty);
 			// Set label for OrderId
-			massEditionLabelOrderId.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.OrderId), String.Empty);
+			massEditionLabelOrderId.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.OrderId), String.Empty);
 
 			// Set external ref
-			massEditionLabelExternalRef.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.ExternalRef), String.Empty);
+			massEditionLabelExternalRef.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.ExternalRef), String.Empty);
 
 			// Set label Source
-			massEditionLabelSource.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.OrderSource), String.Empty);
+			massEditionLabelSource.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.OrderSource), String.Empty);
 			// Set label Order Date
-			massEditionLabelOrderDate.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.OrderDate), String.Empty);
+			massEditionLabelOrderDate.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.OrderDate), String.Empty);
 			// Set label Registration Date
-			massEditionLabelRegistrationDate.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.RegistrationDate), String.Empty);
+			massEditionLabelRegistrationDate.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.RegistrationDate), String.Empty);
 			// Set label Status
-			massEditionLabelStatus.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Status), String.Empty);
+			massEditionLabelStatus.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Status), String.Empty);
 			// Set Comment Label
-			massEditionLabelComment.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Comment), String.Empty);
+			massEditionLabelComment.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Comment), String.Empty);
 			// Set Rejection Reason.
-			massEditionLabelRejectionReason.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.ReasonRejection), String.Empty);
+			massEditionLabelRejectionReason.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.ReasonRejection), String.Empty);
 			// Set Issuing Date.
-			massEditionLabelIssuingDate.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.IssuingDate), String.Empty);
+			massEditionLabelIssuingDate.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.IssuingDate), String.Empty);
 			// Delivery mode.
-			massEditionLabelDeliveryMode.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.DeliveryMode), String.Empty);
+			massEditionLabelDeliveryMode.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.DeliveryMode), String.Empty);
 			// Delivery date.
-			massEditionLabelDeliveryDate.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.DeliveryDate), String.Empty);
+			massEditionLabelDeliveryDate.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.DeliveryDate), String.Empty);
 			// The checkbox text carries no colon because it sits beside the box, not before a
 			// field.
-			checkBoxDeliveryDateUnknown.Text = this.FindMessage(LocalizationEnum.DeliveryDateUnknown);
+			checkBoxDeliveryDateUnknown.Text = FindMessage(LocalizationEnum.DeliveryDateUnknown);
 			// Location
-			LabelLocation.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Location), String.Empty);
+			LabelLocation.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Location), String.Empty);
 			// Contact
-			massEditionLabelDeliveryContact.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Contact), String.Empty);
+			massEditionLabelDeliveryContact.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Contact), String.Empty);
 
 			// Set Address Label
-			massEditionLabelAddress.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.HomeAddress), String.Empty);
+			massEditionLabelAddress.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.HomeAddress), String.Empty);
 			// Set label ZipCode
-			massEditionLabelZipCode.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.ZipCode), String.Empty);
+			massEditionLabelZipCode.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.ZipCode), String.Empty);
 			// Set label Town
-			massEditionLabelTown.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Town), String.Empty);
+			massEditionLabelTown.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Town), String.Empty);
 			// Set label Country
-			massEditionLabelCountry.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.Country), String.Empty);
+			massEditionLabelCountry.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Country), String.Empty);
 
-			massEditionExpiryDate.Text = String.Format(LocalizedText.StringConcatenationColon, (this.FindMessage(LocalizationEnum.ExpiryDate)), String.Empty);
+			massEditionExpiryDate.Text = String.Format(LocalizedText.StringConcatenationColon, (FindMessage(LocalizationEnum.ExpiryDate)), String.Empty);
 
 			// Set tool tips.
-			buttonEditOperations.ToolTipText = this.FindMessage(LocalizationEnum.ButtonEditOperationsToolTipText);
-			buttonEditB2CCustomer.ToolTipText = this.FindMessage(LocalizationEnum.ButtonEditB2CCustomerToolTipText);
-			buttonSetConformity.ToolTipText = this.FindMessage(LocalizationEnum.ButtonSetConformityToolTipText);
-			buttonSetConformityUnChecked.ToolTipText = this.FindMessage(LocalizationEnum.ButtonSetConformityUnCheckedToolTipText);
-			buttonSetConformityChecked.ToolTipText = this.FindMessage(LocalizationEnum.ButtonSetConformityCheckedToolTipText);
-			buttonSetConformityBlocked.ToolTipText = this.FindMessage(LocalizationEnum.ButtonSetConformityBlockedToolTipText);
+			buttonEditOperations.ToolTipText = FindMessage(LocalizationEnum.ButtonEditOperationsToolTipText);
+			buttonEditB2CCustomer.ToolTipText = FindMessage(LocalizationEnum.ButtonEditB2CCustomerToolTipText);
+			buttonSetConformity.ToolTipText = FindMessage(LocalizationEnum.ButtonSetConformityToolTipText);
+			buttonSetConformityUnChecked.ToolTipText = FindMessage(LocalizationEnum.ButtonSetConformityUnCheckedToolTipText);
+			buttonSetConformityChecked.ToolTipText = FindMessage(LocalizationEnum.ButtonSetConformityCheckedToolTipText);
+			buttonSetConformityBlocked.ToolTipText = FindMessage(LocalizationEnum.ButtonSetConformityBlockedToolTipText);
 
 			// Load messages.
-			labelAmountTaxFree.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.AmountTaxFree), string.Empty);
-			labelAmountWithTax.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.AmountWithTax), string.Empty);
-			labelTaxAmount.Text = String.Format(LocalizedText.StringConcatenationColon, this.FindMessage(LocalizationEnum.TaxAmount), string.Empty);
+			labelAmountTaxFree.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.AmountTaxFree), string.Empty);
+			labelAmountWithTax.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.AmountWithTax), string.Empty);
+			labelTaxAmount.Text = String.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.TaxAmount), string.Empty);
 
 			// The status texts are cached here for the Status case in Order_PropertyChanged. Until
 			// this runs they are not set.
-			_statusPendingMessage = this.FindMessage(LocalizationEnum.StatusPending);
-			_statusClosedMessage = this.FindMessage(LocalizationEnum.StatusClosed);
-			_statusArchivedMessage = this.FindMessage(LocalizationEnum.StatusArchived);
+			_statusPendingMessage = FindMessage(LocalizationEnum.StatusPending);
+			_statusClosedMessage = FindMessage(LocalizationEnum.StatusClosed);
+			_statusArchivedMessage = FindMessage(LocalizationEnum.StatusArchived);
 		}
 		#endregion
 

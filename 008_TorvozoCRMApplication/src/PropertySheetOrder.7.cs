@@ -79,6 +79,8 @@ namespace Torvozo.CRMApplication
             Package = 4,
             Merchandise = 5,
             TicketProduct = 6,
+            Ticket = 7,
+            Removed = 8,
         }
     }
 }

@@ -1,0 +1,170 @@
+// TorvoZo.Windows.Forms: the window that shows a window manager: its definition (image and text) at
+// the top, its control in the middle and the validation buttons.
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace TorvoZo.Windows.Forms
+{
+    public class SecondaryWindowForm : Form
+    {
+        public enum ValidationLayoutEnum { Default, BottomBar, None, OKCancelCaptureDelete, VerticalCenterOnUserControl }
+
+        private readonly Button _okButton = new Button();
+        private readonly Button _cancelButton = new Button();
+
+        public SecondaryWindowForm(ISecondaryWindowManager manager)
+            : this(manager, null)
+        {
+        }
+
+        public SecondaryWindowForm(ISecondaryWindowManager manager, Control content)
+        {
+            Manager = manager;
+            Text = manager.TitleText;
+            if (manager.TitleIcon != null)
+            {
+                Icon = manager.TitleIcon;
+            }
+            Size = manager.Size;
+            StartPosition = FormStartPosition.CenterParent;
+
+            Panel header = new Panel { Dock = DockStyle.Top, Height = 44 };
+            if (manager.DefinitionImage != null)
+            {
+                header.Controls.Add(new PictureBox { Image = manager.DefinitionImage, Location = new Point(6, 6), Size = new Size(32, 32), SizeMode = PictureBoxSizeMode.Zoom });
+            }
+            header.Controls.Add(new Label { Text = manager.DefinitionText, Location = new Point(44, 4), Size = new Size(Width - 60, 38), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top });
+
+            FlowLayoutPanel buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 36, FlowDirection = FlowDirection.RightToLeft };
+            _cancelButton.Text = "Cancel";
+            _cancelButton.Click += delegate { Manager.DialogResult = DialogResult.Cancel; DialogResult = DialogResult.Cancel; };
+            _okButton.Text = "OK";
+            _okButton.Click += delegate { Accept(); };
+            buttons.Controls.Add(_cancelButton);
+            buttons.Controls.Add(_okButton);
+            if (manager.ValidationLayout == ValidationLayoutEnum.None)
+            {
+                buttons.Visible = false;
+            }
+
+            Controls.Add(header);
+            Controls.Add(buttons);
+            UserControl = content;
+            CancelButton = _cancelButton;
+        }
+
+        public ISecondaryWindowManager Manager { get; private set; }
+
+        public Control Content { get; private set; }
+
+        /// <summary>The control shown in the window (set after construction).</summary>
+        public Control UserControl
+        {
+            get { return Content; }
+            set
+            {
+                if (Content != null)
+                {
+                    Controls.Remove(Content);
+                }
+                Content = value;
+                if (value != null)
+                {
+                    value.Dock = DockStyle.Fill;
+                    Controls.Add(value);
+                    value.BringToFront();
+                }
+            }
+        }
+
+        /// <summary>The text of the accept button.</summary>
+        public string AcceptButtonText
+        {
+            get { return _okButton.Text; }
+            set { _okButton.Text = value; }
+        }
+
+        /// <summary>Accepts the window: the manager's FinishProcess decides whether it closes.</summary>
+        public void Accept()
+        {
+            Manager.DialogResult = DialogResult.OK;
+            if (Manager.FinishProcess())
+            {
+                DialogResult = DialogResult.OK;
+                Close();
+            }
+            else if (Manager.DialogResult == DialogResult.OK)
+            {
+                Manager.DialogResult = DialogResult.None;
+            }
+        }
+
+        protected override void OnFormClosed(FormClosedEventArgs e)
+        {
+            if (Manager.DialogResult == DialogResult.None)
+            {
+                Manager.DialogResult = DialogResult == DialogResult.OK ? DialogResult.OK : DialogResult.Cancel;
+            }
+            base.OnFormClosed(e);
+        }
+
+        /// <summary>Shows the window that a request describes, modal, as the host does it.</summary>
+        public static DialogResult Show(IWin32Window owner, SecondaryWindowEventArgs e)
+        {
+            SecondaryWindowManager manager = e.WindowManager as SecondaryWindowManager;
+            Control content = e.Control ?? e.WindowManager.GetContentControl();
+            using (SecondaryWindowForm form = e.WindowManager is IPropertySheetWindowManager ? new PropertySheetForm(e.WindowManager, content) : new SecondaryWindowForm(e.WindowManager, content))
+            {
+                e.WindowManager.DialogResult = DialogResult.None;
+                if (manager != null)
+                {
+                    manager.Form = form;
+                }
+                form.ShowDialog(owner);
+                if (manager != null)
+                {
+                    manager.Form = null;
+                }
+                form.Controls.Remove(content);
+                return e.WindowManager.DialogResult;
+            }
+        }
+    }
+
+    /// <summary>Marks the window managers whose window is a property sheet.</summary>
+    public interface IPropertySheetWindowManager
+    {
+    }
+
+    /// <summary>The window of a property sheet: the same frame, named apart.</summary>
+    public class PropertySheetForm : SecondaryWindowForm
+    {
+        public PropertySheetForm(ISecondaryWindowManager manager, Control content)
+            : base(manager, content)
+        {
+        }
+
+        /// <summary>Saves the objects of the sheet shown; SetSaved marks them saved.</summary>
+        public void SaveStorableObjects(SaveOption option)
+        {
+            Torvozo.Application.PropertySheetControl sheet = UserControl as Torvozo.Application.PropertySheetControl;
+            if (sheet == null || sheet.IsReadOnly)
+            {
+                return;
+            }
+            sheet.SaveBoundObjects();
+            if (option == SaveOption.SetSaved)
+            {
+                foreach (IStorableObject storable in sheet.BoundObjects)
+                {
+                    StorableObject saved = storable as StorableObject;
+                    if (saved != null)
+                    {
+                        saved.SetSaved();
+                    }
+                }
+            }
+        }
+    }
+}

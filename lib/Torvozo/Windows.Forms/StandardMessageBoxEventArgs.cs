@@ -1,0 +1,31 @@
+// TorvoZo.Windows.Forms: the framework's message boxes, asked of the host like windows.
+using System;
+
+namespace TorvoZo.Windows.Forms
+{
+    public enum StandardMessageBoxIcon { None, Information, Question, Warning, Error }
+
+    public enum StandardMessageBoxButtons { None, Ok, Cancel, Yes, No, YesNo, OkCancel }
+
+
+    public class StandardMessageBoxParameters
+    {
+        public string Text { get; set; }
+        public string Caption { get; set; }
+        public StandardMessageBoxIcon StandardMessageBoxIcon { get; set; }
+        public StandardMessageBoxButtons StandardMessageBoxButtons { get; set; }
+    }
+
+    public class StandardMessageBoxEventArgs : EventArgs
+    {
+        public StandardMessageBoxEventArgs(string text, string caption)
+        {
+            Parameters = new StandardMessageBoxParameters { Text = text, Caption = caption, StandardMessageBoxButtons = StandardMessageBoxButtons.Ok };
+        }
+
+        public StandardMessageBoxParameters Parameters { get; private set; }
+
+        /// <summary>The button that the user chose (Ok when the box was only shown).</summary>
+        public StandardMessageBoxButtons Result { get; set; } = StandardMessageBoxButtons.Ok;
+    }
+}

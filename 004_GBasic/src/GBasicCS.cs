@@ -235,3 +235,35 @@ namespace GBasicCS
 		}
 	}
 }
+
+namespace GBasicCS
+{
+	public enum TraceLevel { Info, Warning, Error, Verbose, Diagnose, KFError }
+
+	/// <summary>The programs and components whose traces are told apart.</summary>
+	public enum TraceSourceEnum { GTSKPhoto, GWSDTA, Device }
+
+	/// <summary>
+	/// Writes timestamped trace lines of one source through System.Diagnostics.Trace (under Mono, the
+	/// environment variable MONO_TRACE_LISTENER=Console.Error shows them).
+	/// </summary>
+	public class GTrace
+	{
+		private readonly TraceSourceEnum source;
+
+		public GTrace(TraceSourceEnum source)
+		{
+			this.source = source;
+		}
+
+		public void Print(TraceLevel level, string format, params object[] args)
+		{
+			Print(level, args == null || args.Length == 0 ? format : string.Format(format, args));
+		}
+
+		public void Print(TraceLevel level, string message)
+		{
+			System.Diagnostics.Trace.WriteLine(DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + " " + source + " " + level + ": " + message);
+		}
+	}
+}

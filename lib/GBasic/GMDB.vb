@@ -1,0 +1,104 @@
+Imports System.Data.Odbc
+
+''' <summary>
+''' A connection to the database behind an ODBC DSN. Each call returns False on failure and leaves the
+''' reason in GBGlobal.GB.Error.
+''' </summary>
+Public Class GMDB
+   Implements IDisposable
+
+   Private Connection As OdbcConnection
+   Private Transaction As OdbcTransaction
+   Private _BaseType As EBaseType = EBaseType.SQLServer
+
+   Public ReadOnly Property BaseType As EBaseType
+      Get
+         Return _BaseType
+      End Get
+   End Property
+
+   Public Function Init(ByVal DSN As String, ByVal Job As EDBJob, ByVal Login As String, ByVal Password As String, ByRef bReadOnly As Boolean) As Boolean
+      Dim cs As String = "DSN=" & DSN
+      If Not String.IsNullOrEmpty(Login) Then cs &= ";UID=" & Login & ";PWD=" & Password
+      Try
+         Connection = New OdbcConnection(cs)
+         Connection.Open()
+         If Connection.Driver.ToLowerInvariant().Contains("psql") Then _BaseType = EBaseType.PostgreSQL
+      Catch ex As Exception
+         Connection = Nothing
+         Return Fail(ex)
+      End Try
+      Return True
+   End Function
+
+   Private Function Fail(ByVal ex As Exception) As Boolean
+      GBGlobal.GB.Error.SetError(ErrEnumeration.gDEDatabase, ex.Message)
+      Return False
+   End Function
+
+   Private Function NewCommand(ByVal strQuery As String) As OdbcCommand
+      Return New OdbcCommand(strQuery, Connection, Transaction)
+   End Function
+
+   Public Function ExecuteQuery(ByVal strQuery As String) As Boolean
+      Try
+         NewCommand(strQuery).ExecuteNonQuery()
+      Catch ex As Exception
+         Return Fail(ex)
+      End Try
+      Return True
+   End Function
+
+   Public Function ExecuteQueryWithResultNoNbr(ByVal strQuery As String, ByRef rs As GMDBResultSet) As Boolean
+      Dim table As New DataTable
+      Try
+         Using adapter As New OdbcDataAdapter(NewCommand(strQuery))
+            adapter.Fill(table)
+         End Using
+      Catch ex As Exception
+         rs = Nothing
+         Return Fail(ex)
+      End Try
+      rs = New GMDBResultSet(table)
+      Return True
+   End Function
+
+   Public Function ExecuteQueryWithResult(ByVal strQuery As String, ByRef rs As GMDBResultSet, ByRef lCount As Integer) As Boolean
+      If ExecuteQueryWithResultNoNbr(strQuery, rs) = False Then
+         lCount = 0
+         Return False
+      End If
+      lCount = rs.RowCount
+      Return True
+   End Function
+
+   Public Sub BeginTransaction()
+      Transaction = Connection.BeginTransaction()
+   End Sub
+
+   Public Sub EndTransaction(ByVal bCommit As Boolean)
+      If Transaction Is Nothing Then Return
+      If bCommit Then Transaction.Commit() Else Transaction.Rollback()
+      Transaction = Nothing
+   End Sub
+
+   ''' <summary>Writes the bytes into the column of the rows that whereClause selects.</summary>
+   Public Function UpdateBlob(ByVal Table As String, ByVal Column As String, ByVal whereClause As String, ByVal Data() As Byte) As Boolean
+      Try
+         Dim cmd As OdbcCommand = NewCommand("UPDATE " & Table & " SET " & Column & "=? " & whereClause)
+         cmd.Parameters.Add("data", OdbcType.VarBinary, Data.Length).Value = Data
+         cmd.ExecuteNonQuery()
+      Catch ex As Exception
+         Return Fail(ex)
+      End Try
+      Return True
+   End Function
+
+   Public Sub Dispose() Implements IDisposable.Dispose
+      If Connection IsNot Nothing Then
+         EndTransaction(False)
+         Connection.Dispose()
+         Connection = Nothing
+      End If
+   End Sub
+End Class

@@ -134,4 +134,25 @@ Public Class GConfig
       End Try
       Return True
    End Function
+
+   Public Sub New()
+   End Sub
+
+   ''' <summary>Opens the ini file; with bCreate a missing file starts empty and the first Write creates it.</summary>
+   Public Sub New(ByVal strFileName As String, ByVal bCreate As Boolean)
+      If bCreate AndAlso Not File.Exists(strFileName) Then
+         FileName = strFileName
+      Else
+         Init(strFileName)
+      End If
+   End Sub
+
+   ''' <summary>Writes the version of the program that writes the file, [Version] Version=.</summary>
+   Public Function WriteCurrentVersion() As Boolean
+      Return WriteString("Version", "Version", GetType(GConfig).Assembly.GetName().Version.ToString())
+   End Function
+
+   Public Function WriteBoolean(ByVal Section As String, ByVal Key As String, ByRef Value As Boolean) As Boolean
+      Return WriteString(Section, Key, If(Value, "1", "0"))
+   End Function
 End Class

@@ -27,4 +27,11 @@ Public Class GGBasic
       FilePath = If(i >= 0, Path.Substring(0, i), "")
       FileName = Path.Substring(i + 1)
    End Sub
+
+   ''' <summary>The program's current folder.</summary>
+   Public ReadOnly Property GCurrentPath() As String
+      Get
+         Return Directory.GetCurrentDirectory()
+      End Get
+   End Property
 End Class

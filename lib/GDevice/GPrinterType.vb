@@ -11,6 +11,6 @@ Public Class GPrinterType
     ''' Folder holding the firmware files of this printer type.
     ''' </summary>
     Public Function GetFirmwareUpdateDirectory() As String
-        Return IO.Path.Combine(IO.Path.Combine(GDevGlobal.GPath, "firmware"), Code.ToString())
+        Return IO.Path.Combine(IO.Path.Combine(GBasic.GBGlobal.GB.GPath, "firmware"), Code.ToString())
     End Function
 End Class

@@ -5,7 +5,7 @@ set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 [ -f db/env.sh ] && . db/env.sh
-dotnet build Suite.sln -nologo -v q || exit 1
+dotnet build Suite.sln -nologo -v q -clp:ErrorsOnly || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 passed=0; failed=0; rc=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do

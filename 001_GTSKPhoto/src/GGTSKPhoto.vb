@@ -320,9 +320,9 @@ Friend Class GGTSKPhoto
          Return False
       End If
 
-      _GSharedPath = Dma.GSharedPath
-      _UseOcc = Ma.UseOcc
-      _OccRegionId = Ma.CommonConfig.RegionId
+      GSharedPath = Dma.GSharedPath
+      UseOcc = Ma.UseOcc
+      OccRegionId = Ma.CommonConfig.RegionId
 
       Dim SkCompany As New GSDControl.GACSkiCompany
 

@@ -36,23 +36,28 @@ Public Class GMDB
       Return False
    End Function
 
-   Private Function NewCommand(ByVal strQuery As String) As OdbcCommand
-      Return New OdbcCommand(strQuery, Connection, Transaction)
+   ''' <summary>A command of the connection; each ? in the query takes the next of Params.</summary>
+   Private Function NewCommand(ByVal strQuery As String, ByVal ParamArray Params() As Object) As OdbcCommand
+      Dim cmd As New OdbcCommand(strQuery, Connection, Transaction)
+      For Each p As Object In Params
+         cmd.Parameters.AddWithValue("p" & cmd.Parameters.Count, If(p, DBNull.Value))
+      Next
+      Return cmd
    End Function
 
-   Public Function ExecuteQuery(ByVal strQuery As String) As Boolean
+   Public Function ExecuteQuery(ByVal strQuery As String, ByVal ParamArray Params() As Object) As Boolean
       Try
-         NewCommand(strQuery).ExecuteNonQuery()
+         NewCommand(strQuery, Params).ExecuteNonQuery()
       Catch ex As Exception
          Return Fail(ex)
       End Try
       Return True
    End Function
 
-   Public Function ExecuteQueryWithResultNoNbr(ByVal strQuery As String, ByRef rs As GMDBResultSet) As Boolean
+   Public Function ExecuteQueryWithResultNoNbr(ByVal strQuery As String, ByRef rs As GMDBResultSet, ByVal ParamArray Params() As Object) As Boolean
       Dim table As New DataTable
       Try
-         Using adapter As New OdbcDataAdapter(NewCommand(strQuery))
+         Using adapter As New OdbcDataAdapter(NewCommand(strQuery, Params))
             adapter.Fill(table)
          End Using
       Catch ex As Exception
@@ -63,8 +68,8 @@ Public Class GMDB
       Return True
    End Function
 
-   Public Function ExecuteQueryWithResult(ByVal strQuery As String, ByRef rs As GMDBResultSet, ByRef lCount As Integer) As Boolean
-      If ExecuteQueryWithResultNoNbr(strQuery, rs) = False Then
+   Public Function ExecuteQueryWithResult(ByVal strQuery As String, ByRef rs As GMDBResultSet, ByRef lCount As Integer, ByVal ParamArray Params() As Object) As Boolean
+      If ExecuteQueryWithResultNoNbr(strQuery, rs, Params) = False Then
          lCount = 0
          Return False
       End If

@@ -3,6 +3,7 @@ using System.IO;
 using GBasic;
 using GBasicCS;
 using GDevice;
+using GDeclaration = GDevice.GDeclaration;
 using TorvoZo.Oss.Devices;
 using TransportPosition = TorvoZo.Oss.Devices.Co460.TransportPosition;
 using CodingOptions = TorvoZo.Oss.Devices.Co460.CodingOptions;

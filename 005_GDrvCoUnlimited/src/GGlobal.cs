@@ -32,7 +32,7 @@ namespace GDrvCoUnlimited
         /// Static fields initialize in textual order, so each instance field must stay above the
         /// public field that reads from it, or that read sees null.
         /// </summary>
-        public static GBasic.GGBasic GB = _GBasic_inst.GB;
+        public static GBasic.GGBasic GB = GBasic.GBGlobal.GB;
 
         /// <summary>
         /// global device class reference
@@ -44,7 +44,7 @@ namespace GDrvCoUnlimited
         /// global GUI class reference  
         /// </summary>
         private static GUI.GUIGlobal _GUI_inst = new GUI.GUIGlobal();
-        public static GUI.GGUI GU = _GUI_inst.GU;
+        public static GUI.GGUI GU = GUI.GUIGlobal.GU;
 
         /// <summary>
         /// global SIPASS communication class reference
@@ -53,8 +53,8 @@ namespace GDrvCoUnlimited
         /// <summary>
         /// GGSDC and GGSDHS2 both come from the same GSDGlobal instance.
         /// </summary>
-        public static GSDControl.GGSDControl GGSDC = _GSDControl_inst.GGSDC;
-        public static GSDControl.GGSDHS2 GGSDHS2 = _GSDControl_inst.GGSDHS2;
+        public static GSDControl.GGSDControl GGSDC = GSDControl.GSDGlobal.GGSDC;
+        public static GSDControl.GGSDHS2 GGSDHS2 = GSDControl.GSDGlobal.GGSDHS2;
 
         /// <summary>
         /// global SIPASSDeskDevice reference

@@ -1,5 +1,6 @@
 using GBasic;
 using GDevice;
+using GDeclaration = GDevice.GDeclaration;
 
 namespace GDrvCoUnlimited
 {

@@ -11,4 +11,6 @@ Public Class GGUI
       Next
       Return Nothing
    End Function
+
+   Public Translator As New GTranslator
 End Class

@@ -241,7 +241,7 @@ namespace GBasicCS
 	public enum TraceLevel { Info, Warning, Error, Verbose, Diagnose, KFError }
 
 	/// <summary>The programs and components whose traces are told apart.</summary>
-	public enum TraceSourceEnum { GTSKPhoto, GWSDTA, Device }
+	public enum TraceSourceEnum { GTSKPhoto, GWSDTA, Device, AccessControl }
 
 	/// <summary>
 	/// Writes timestamped trace lines of one source through System.Diagnostics.Trace (under Mono, the

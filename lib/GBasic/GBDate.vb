@@ -21,4 +21,24 @@ Public Class GBDate
    Public Function DateTimeVBtoSQL(ByVal BaseType As EBaseType) As String
       Return Literal(BaseType, "yyyyMMdd HH:mm:ss", "yyyy-MM-dd HH:mm:ss")
    End Function
+
+   ''' <summary>The last second of the value's day.</summary>
+   Public ReadOnly Property EndOfDay As Date
+      Get
+         Return Value.Date.AddDays(1).AddSeconds(-1)
+      End Get
+   End Property
+
+   Public Function ConvertToISO8601Date() As String
+      Return Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
+   End Function
+
+   Public Shared Function StartOfDay(ByVal Value As Date) As Date
+      Return Value.Date
+   End Function
+
+   ''' <summary>The day of DateValue at the time of day of TimeValue.</summary>
+   Public Shared Function AddTime(ByVal DateValue As Date, ByVal TimeValue As Date) As Date
+      Return DateValue.Date.Add(TimeValue.TimeOfDay)
+   End Function
 End Class

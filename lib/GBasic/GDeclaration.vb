@@ -10,6 +10,11 @@ Public Module GDeclaration
       PostgreSQL
    End Enum
 
+   Public Enum EErrorLevel
+      NoError = 0
+      EELError
+   End Enum
+
 End Module
 
 Public Enum ErrEnumeration

@@ -11,4 +11,16 @@ Public Class GError
    Public Sub Clear()
       SetError(ErrEnumeration.gDENoError, "")
    End Sub
+
+   Public Level As EErrorLevel
+   Public Source As String = ""
+   Public Info As String = ""
+
+   ''' <summary>Records an error of a class's method with its level, number and the key it concerns.</summary>
+   Public Sub InitWithString(ByVal Text As String, ByVal Level As EErrorLevel, ByVal ClassName As String, ByVal MethodName As String, ByVal Info As String, ByVal Detail As String, ByVal Number As Integer, ByVal HelpText As String)
+      SetError(Number, Text)
+      Me.Level = Level
+      Source = ClassName & "." & MethodName
+      Me.Info = Info
+   End Sub
 End Class

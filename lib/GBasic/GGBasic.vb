@@ -27,4 +27,7 @@ Public Class GGBasic
       FilePath = If(i >= 0, Path.Substring(0, i), "")
       FileName = Path.Substring(i + 1)
    End Sub
+
+   ''' <summary>The season the cash desk sells in, set at login.</summary>
+   Public ActiveSeasonCode As String = ""
 End Class

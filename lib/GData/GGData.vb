@@ -21,7 +21,7 @@ Public Class GGData
    Public Function ConnectDB() As Boolean
       If MDB IsNot Nothing Then Return True
       MDB = New GMDB
-      If MDB.Init(DSN, GDeclaration.EDBJob.MANUAL, "", "", False) = False Then
+      If MDB.Init(DSN, GBasic.GDeclaration.EDBJob.MANUAL, "", "", False) = False Then
          MDB = Nothing
          Return False
       End If
@@ -34,4 +34,75 @@ Public Class GGData
          MDB = Nothing
       End If
    End Sub
+
+   Private _GDConfig As GData.GDConfig
+
+   ''' <summary>The season settings, read from table GDConfig at first use.</summary>
+   Public ReadOnly Property GDConfig As GData.GDConfig
+      Get
+         If _GDConfig Is Nothing Then
+            Dim rs As GMDBResultSet = Nothing
+            If MDB.ExecuteQueryWithResultNoNbr("SELECT StartDate, EndDate FROM GDConfig", rs) = False OrElse rs.EOF Then Return New GData.GDConfig
+            _GDConfig = New GData.GDConfig
+            _GDConfig.StartDate.Value = CDate(rs.rdoColumns("StartDate").Value)
+            _GDConfig.EndDate.Value = CDate(rs.rdoColumns("EndDate").Value)
+            rs.Close()
+         End If
+         Return _GDConfig
+      End Get
+   End Property
+
+   Public Function FindCompany(ByVal Code As GBString, ByRef Company As GCompany) As Boolean
+      Dim rs As GMDBResultSet = Nothing
+      If MDB.ExecuteQueryWithParameters("SELECT Code, Name FROM Company WHERE Code = ?", rs, Code.Value) = False OrElse rs.EOF Then Return False
+      Company.Code.Value = CStr(rs.rdoColumns("Code").Value)
+      Company.Name.Value = CStr(rs.rdoColumns("Name").Value)
+      rs.Close()
+      Return True
+   End Function
+
+   Public Function FindMoreInfo(ByVal CompanyCode As GBString, ByVal Code As GBString, ByRef MoreInfo As GMoreInfo) As Boolean
+      Dim rs As GMDBResultSet = Nothing
+      If MDB.ExecuteQueryWithParameters("SELECT CompanyCode, Code, MIType FROM MoreInfo WHERE CompanyCode = ? AND Code = ?", rs, CompanyCode.Value, Code.Value) = False OrElse rs.EOF Then Return False
+      MoreInfo.CompanyCode.Value = CStr(rs.rdoColumns("CompanyCode").Value)
+      MoreInfo.Code.Value = CStr(rs.rdoColumns("Code").Value)
+      MoreInfo.MIType = CType(CInt(rs.rdoColumns("MIType").Value), GData.GDeclaration.EMoreInfoType)
+      rs.Close()
+      Return True
+   End Function
+
+   Public Function FindUnit(ByVal CompanyCode As GBString, ByVal Code As GBString, ByRef Unit As GUnit) As Boolean
+      Dim rs As GMDBResultSet = Nothing
+      If MDB.ExecuteQueryWithParameters("SELECT CompanyCode, Code, NumberOfRefUnit, RefUnit FROM Unit WHERE CompanyCode = ? AND Code = ?", rs, CompanyCode.Value, Code.Value) = False OrElse rs.EOF Then Return False
+      Unit.CompanyCode.Value = CStr(rs.rdoColumns("CompanyCode").Value)
+      Unit.Code.Value = CStr(rs.rdoColumns("Code").Value)
+      Unit.NumberOfRefUnit.Value = CInt(rs.rdoColumns("NumberOfRefUnit").Value)
+      Unit.RefUnit = CType(CInt(rs.rdoColumns("RefUnit").Value), GData.GDeclaration.ERefUnit)
+      rs.Close()
+      Return True
+   End Function
+
+   ''' <summary>The DateAdd interval ("n", "h", "d", "ww", "m", "yyyy") of a reference unit.</summary>
+   Public Function UnitRefInterval(ByVal RefUnit As GData.GDeclaration.ERefUnit, ByRef Interval As String) As Boolean
+      Select Case RefUnit
+         Case GData.GDeclaration.ERefUnit.EMinute : Interval = "n"
+         Case GData.GDeclaration.ERefUnit.EHour : Interval = "h"
+         Case GData.GDeclaration.ERefUnit.EDay : Interval = "d"
+         Case GData.GDeclaration.ERefUnit.EWeek : Interval = "ww"
+         Case GData.GDeclaration.ERefUnit.EMonth : Interval = "m"
+         Case GData.GDeclaration.ERefUnit.EYear : Interval = "yyyy"
+         Case Else : Return False
+      End Select
+      Return True
+   End Function
+
+   ''' <summary>The company's ticket when some price group sells it with the usage.</summary>
+   Public Function FindTicketWithoutKey(ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
+      Return Ticket.Load("t.CompanyCode = ? AND t.Code = ? AND EXISTS (SELECT 1 FROM PriceGroupTicket p WHERE p.TicketCompanyCode = t.CompanyCode AND p.TicketCode = t.Code AND p.Usage = ?)", CompanyCode.Value, Code.Value, CInt(Usage))
+   End Function
+
+   ''' <summary>The company's ticket when the price group sells it with the usage.</summary>
+   Public Function FindTicketWithoutKeyInPG(ByVal PriceGroupCompanyCode As GBString, ByVal PriceGroupCode As GBString, ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
+      Return Ticket.Load("t.CompanyCode = ? AND t.Code = ? AND EXISTS (SELECT 1 FROM PriceGroupTicket p WHERE p.TicketCompanyCode = t.CompanyCode AND p.TicketCode = t.Code AND p.PriceGroupCompanyCode = ? AND p.PriceGroupCode = ? AND p.Usage = ?)", CompanyCode.Value, Code.Value, PriceGroupCompanyCode.Value, PriceGroupCode.Value, CInt(Usage))
+   End Function
 End Class

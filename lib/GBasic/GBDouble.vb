@@ -1,0 +1,4 @@
+''' <summary>A decimal number value.</summary>
+Public Class GBDouble
+   Public Value As Double
+End Class

@@ -1,0 +1,7 @@
+namespace GKDLibCS
+{
+    /// <summary>A keycard reader/coder unit.</summary>
+    public abstract class BLLDevice
+    {
+    }
+}

@@ -28,6 +28,9 @@ Public Class GGBasic
       FileName = Path.Substring(i + 1)
    End Sub
 
+   ''' <summary>The season the cash desk sells in, set at login.</summary>
+   Public ActiveSeasonCode As String = ""
+
    ''' <summary>The program's current folder.</summary>
    Public ReadOnly Property GCurrentPath() As String
       Get

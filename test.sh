@@ -5,6 +5,7 @@ set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 [ -f db/env.sh ] && . db/env.sh
+[ -x db/start.sh ] && { db/start.sh reset || exit 1; }
 dotnet build Suite.sln -nologo -v q -clp:ErrorsOnly || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 passed=0; failed=0; rc=0

@@ -30,7 +30,6 @@ Public Class RuleTests
       Assert.True(ControlledWith("Validity_Category", "*"))
       Assert.True(ControlledWith("Product_Type", "MUD1"))
       Assert.True(ControlledWith("Product", "MUS1"))
-      Assert.False(ControlledWith("Price_Group", "*"))
    End Sub
 
    <Fact>

@@ -30,4 +30,11 @@ Public Class GGBasic
 
    ''' <summary>The season the cash desk sells in, set at login.</summary>
    Public ActiveSeasonCode As String = ""
+
+   ''' <summary>The program's current folder.</summary>
+   Public ReadOnly Property GCurrentPath() As String
+      Get
+         Return Directory.GetCurrentDirectory()
+      End Get
+   End Property
 End Class

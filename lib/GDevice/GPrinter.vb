@@ -17,4 +17,10 @@ Public Class GPrinter
     If Code IsNot Nothing Then Printers.TryGetValue(Code, Printer)
     Return Printer
   End Function
+
+  Public ReadOnly Property PrinterTypeCode() As GDeclaration.EPrinterType
+    Get
+      Return PrinterType.Code
+    End Get
+  End Property
 End Class

@@ -7,4 +7,9 @@ Public Class GPrinterType
     Me.Code = Code
     Me.Label = Label
   End Sub
+
+  ''' <summary>Folder holding the firmware files of this printer type.</summary>
+  Public Function GetFirmwareUpdateDirectory() As String
+    Return IO.Path.Combine(IO.Path.Combine(GBasic.GBGlobal.GB.GPath, "firmware"), Code.ToString())
+  End Function
 End Class

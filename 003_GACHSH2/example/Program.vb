@@ -1,0 +1,128 @@
+''' <summary>
+''' Start of the HS2 access-control plug-in (003). The cash desk that loads it is not here, so this
+''' program does the host's part: it logs in (GB, GD, GGSDC on the G7 database), creates
+''' GAccessControlHSH2 and sells the tickets given on the command line twice: on the keycard held on
+''' the external antenna of a Co460 (stand-in) through GKDLibCS, and as a paper ticket with a QR code.
+''' Then it reads the permissions, lets each pass gate G1 of the HS2 stand-in, blocks and unblocks
+''' them, and asks for rides, rides for invoicing and counters.
+''' Usage: GACHSH2Example.exe [ticket code with usage...]   (default: SKD3 PTC1)
+''' </summary>
+Module Program
+  Private Const Company As String = "01"
+
+  Function Main(ByVal Args() As String) As Integer
+    Dim Tickets() As String = If(Args.Length > 0, Args, {"SKD3", "PTC1"})
+    If Not (GBasic.GBGlobal.GB.Init(True) AndAlso GData.GDGlobal.GD.Init() AndAlso GSDControl.GSDGlobal.GGSDC.Init()) Then
+      Console.WriteLine("Login failed: " & GBasic.GBGlobal.GB.Error.System)
+      Return 1
+    End If
+    GBasic.GBGlobal.GB.ActiveSeasonCode = GData.GDGlobal.GD.GDConfig.StartDate.Value.Year.ToString
+    Dim Printer As New GDevice.GPrinter("P1", New GDevice.GPrinterType(GDevice.GDeclaration.EPrinterType.OPERA_PLUS, "Opera plus"))
+    Dim AC As New GACHSH2.GAccessControlHSH2
+
+    Console.WriteLine("== Products")
+    For Each Code As String In Tickets
+      Dim Product As New GSDControl.GProductFilter With {.TicketUsage = CShort(Val(Mid(Code, 4))), .PriceGroup = New GData.GPriceGroup, .Ticket = New GData.GTicket}
+      Product.PriceGroup.Code.Value = "PUB"
+      If Not GData.GDGlobal.GD.FindTicketWithoutKey(New GBasic.GBString(Company), New GBasic.GBString(Left(Code, 3)), Product.TicketUsage, Product.Ticket) Then
+        Console.WriteLine(Code & ": not sold")
+        Continue For
+      End If
+      Dim Properties As GSDControl.GCollectionDTAProperty = Nothing
+      AC.GetDTAProductProperties(Product, Properties)
+      Console.WriteLine(Code & ": controlled " & AC.IsProductControlled(Product) & ", deposit " & AC.IsProductDeposit(Product) & ", " & Properties.Count & " DTA properties")
+    Next
+
+    Console.WriteLine("== Keycard on the Co460")
+    Dim Coder As New TorvoZo.Oss.Devices.Co460
+    Coder.Open()
+    Dim Reader As New GKDLibCS.BLLCo460(Coder)
+    Dim Card As GKDLibCS.RFDataCarrier = Reader.ReadDataCarrier(GKDLibCS.BLLDevice.ReadingUnit.External, GSDControl.GAccessControl.GetBllReadFlags)
+    Dim CardId As New GSDControl.DataCarrierIdView(Card.Descriptor)
+    Dim Sale As GDevice.GRequest = NewRequest(CardId.ToString, Tickets)
+    Console.WriteLine("EncodeKeycard " & CardId.ToString & ": " & AC.EncodeKeycard(Reader, Card, Sale, False, False, False).Success & " " & Sale.StatusText)
+    For Each Layer As GKDLibCS.RFLayer In Reader.ReadDataCarrier(GKDLibCS.BLLDevice.ReadingUnit.External, GSDControl.GAccessControl.GetBllReadFlags).Layers
+      Console.WriteLine("  layer: application " & Layer.ApplicationNumber & ", company " & Layer.CompanyNumber & ", data " & GKDLibCS.Coding.Handshake.bm_HS2.FromBytes(Layer.Data).ToBarcodeString)
+    Next
+    Dim KC As GSDControl.PermissionResponseView = AC.ReadPermissionKC(Company, Card)
+    Show(KC)
+
+    Console.WriteLine("== Paper ticket")
+    Dim Paper As GDevice.GRequest = NewRequest("", Tickets)
+    Paper.IsPaper = True
+    Paper.LocalPrinterCode = Printer.Code
+    Dim Barcode As GSDControl.CreateBarcodePermissionsView = AC.CreateBarcodePermissions(Paper)
+    Console.WriteLine("CreateBarcodePermissions: " & Barcode.Status.ToString & If(Barcode.Field Is Nothing, "", " " & Barcode.Field.Format.ToString & " " & Barcode.Field.Info) & ", serial " & Paper.SerialNumber.Value & " " & Paper.StatusText)
+    If Barcode.Field Is Nothing Then Return 1
+    Dim PaperId As GSDControl.DataCarrierIdView = Nothing
+    Show(AC.ReadPermissionBarCode(Company, Barcode.Field.Info, PaperId))
+
+    Console.WriteLine("== Gate G1")
+    Console.WriteLine("keycard entry " & Gate(CardId, True) & ", exit " & Gate(CardId, False) & ", paper entry " & Gate(PaperId, True) & "  (0 = accepted)")
+    Console.WriteLine("BlockDataCarrier " & AC.BlockDataCarrier(Company, CardId, Now, Today.AddDays(1), "lost").Value & ": keycard entry " & Gate(CardId, True))
+    Console.WriteLine("UnBlockDataCarrier " & AC.UnBlockDataCarrier(Company, CardId).Value & ": keycard entry " & Gate(CardId, True))
+    Dim PaperPermissions As GSDControl.GPermissionCollection = AC.GetPermissions(Company, PaperId.ToString).Permissions
+    Console.WriteLine("BlockPermissions " & AC.BlockPermissions(Company, PaperPermissions, Now, Today.AddDays(1), "").Value & ": paper entry " & Gate(PaperId, True))
+    For Each Permission As GSDControl.PermissionView In PaperPermissions
+      Console.WriteLine("UnBlockPermission " & Permission.Id & " " & AC.UnBlockPermission(Company, PaperId, Permission.Id).Value)
+    Next
+    Console.WriteLine("paper entry " & Gate(PaperId, True))
+    Show(AC.ReadPermissionKC(Company, Card))
+
+    Console.WriteLine("== Rides of the keycard")
+    Dim Rides As GSDControl.GCollectionGRideView = AC.GetRideHistory(Company, Today, Today.AddDays(1), New GSDControl.GRideFilter With {.CardSerialNumber = CardId.ToString}, True)
+    For Each Ride As GSDControl.GRideView In Rides
+      Console.WriteLine(Ride.RideDate.ToString("HH:mm:ss") & " " & Ride.TicketCode & Ride.Usage & " " & Ride.Location & " " & Ride.Operation & " used " & Ride.DebitCredit & " left " & Ride.Remaining & " " & Ride.ErrorStatus)
+    Next
+    Dim Filters As New GSDControl.GCollectionGRideFilter
+    For Each Permission As GSDControl.PermissionView In KC.Permissions
+      Filters.Add(New GSDControl.GRideFilter With {.CardSerialNumber = CardId.ToString, .PermissionId = Permission.Id})
+    Next
+    Console.WriteLine("GetRideForInvoicing (first entry of the day): " & AC.GetRideForInvoicing(Company, Today, Today.AddDays(1), GSDControl.IRide.RideForInvoicingModeEnum.EUseFirstDayEntry, Filters).Count & " ride(s)")
+
+    Console.WriteLine("== Counters")
+    For Each Counter As GSDControl.CounterView In AC.GetCounters(Company, CType(63, GSDControl.CounterTypeEnum))
+      Console.WriteLine(Counter.Type.ToString & " " & Counter.Name & " " & Counter.LocationName & ": entries " & Counter.Entries & ", exits " & Counter.Exits & If(Counter.IsCurrentlyLocked, ", locked", ""))
+    Next
+    Return 0
+  End Function
+
+  ''' <summary>A sale at cash desk 3 in price group PUB, valid from now to the end of the sixth day.</summary>
+  Private Function NewRequest(ByVal SerialNumber As String, ByVal Tickets() As String) As GDevice.GRequest
+    Dim Request As New GDevice.GRequest
+    Request.CompanyCode.Value = Company
+    Request.CashDeskCode.Value = "3"
+    Request.ControlNumber = CInt(Now.TimeOfDay.TotalSeconds * 10) Mod 10000000
+    Request.PriceGroupCode.Value = "PUB"
+    Request.TicketCode.Value = Tickets(0)
+    Request.SerialNumber.Value = SerialNumber
+    For Each Code As String In Tickets
+      Request.RTicketsCodes.Add(New GDevice.GRTicketCode With {.TicketCode = Code, .StartValidity = Now, .EndValidity = Today.AddDays(6)})
+    Next
+    Threading.Thread.Sleep(100)
+    Return Request
+  End Function
+
+  Private Sub Show(ByVal Response As GSDControl.PermissionResponseView)
+    If Not Response.RequestStatus.Value Then
+      Console.WriteLine("  read failed")
+      Return
+    End If
+    If Response.Permissions Is Nothing Then Return
+    For Each Permission As GSDControl.PermissionView In Response.Permissions
+      Dim Line As String = "  " & Permission.Id & " " & Permission.Label & " " & Permission.StartValididityDate.ToString("yyyy-MM-dd HH:mm") & " to " & Permission.EndValidityDate.ToString("yyyy-MM-dd HH:mm") & If(Permission.IsAlreadyUsed, " used", "")
+      For Each Display As GSDControl.PermissionView.DisplayProperty In Permission.GetDisplayProperties
+        Line &= ", " & Display.Label & " " & Display.Value
+      Next
+      Console.WriteLine(Line & ", refundable " & Permission.IsRefundable & ", cancelable " & Permission.IsCancelable)
+    Next
+  End Sub
+
+  ''' <summary>A passage reported by gate G1 to the HS2 stand-in (its GET /gate); the status it gives.</summary>
+  Private Function Gate(ByVal Id As GSDControl.DataCarrierIdView, ByVal Entry As Boolean) As String
+    Dim Config As GSDControl.GACHS2G7Config = GSDControl.GGSDHS2.GetHandshakeConfig(Company)
+    Using Client As New Net.WebClient
+      Return Client.DownloadString("http://" & Config.ServerAddress & ":" & Config.ServerPort & "/gate?coding=" & CInt(GHandShake.GGlobal.MakeCoding(Id.ChipType)) & "&utid=" & Id.ToHandshakeUTID & "&gate=G1" & If(Entry, "", "&exit=1"))
+    End Using
+  End Function
+End Module

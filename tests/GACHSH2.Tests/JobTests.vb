@@ -175,3 +175,32 @@ Public Class JobTests
       Assert.Equal("G1", Gates(0).LocationName)
    End Sub
 End Class
+
+<Collection("HS2")>
+Public Class PhotoTests
+
+   <Fact>
+   Public Sub EncodeKeycard_sends_the_scanned_photo_under_the_permission()
+      Dim Local As String = GBasic.GBGlobal.GB.GLocalPath
+      Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath, "gachsh2-" & Guid.NewGuid.ToString("N"))
+      IO.Directory.CreateDirectory(IO.Path.Combine(Root, "PRINT", "PHOTO"))
+      IO.File.WriteAllBytes(IO.Path.Combine(Root, "PRINT", "PHOTO", "ANNA.JPG"), {&HFF, &HD8, 1, 2})
+      GBasic.GBGlobal.GB.GLocalPath = Root
+      Try
+         Dim Card As GKDLibCS.RFDataCarrier = NewKeycard()
+         Dim Request As GDevice.GRequest = NewRequest(CarrierId(Card), "SKD1")
+         Request.RMoreInfos.Add(New GDevice.GRMoreInfo("PH", "ANNA"))
+         AC.EncodeKeycard(New Coder, Card, Request, False, False, False)
+         Dim Inquiry As New GHandShake.GHSHData
+         Inquiry.Inquiries.Add(New GHandShake.GInquiry With {.Coding = GHandShake.GGlobal.EACHS2Coding.eacKeycard, .UTID = Card.Descriptor.SerialNumber.ToString})
+         Dim Photo As GHandShake.GTSProperty = Server.Handle(Inquiry).Inquiries(0).Tickets(0).Permissions(0).TSPropertyList.Single(Function(p) p.TType = "PHOTO")
+         Assert.Equal(Request.RTicketsCodes(0).PermissionUPID, Photo.Id)
+         Assert.Equal(New Byte() {&HFF, &HD8, 1, 2}, Photo.Photo)
+         Dim MoreInfo As GSDControl.PermissionView.MoreInfoProperty = AC.ReadPermissionKC(Company, Card).Permissions(0).GetMoreInfoProperties.Single
+         Assert.Equal({"PH", "ANNA"}, {MoreInfo.Code, MoreInfo.Value})
+      Finally
+         GBasic.GBGlobal.GB.GLocalPath = Local
+         IO.Directory.Delete(Root, True)
+      End Try
+   End Sub
+End Class

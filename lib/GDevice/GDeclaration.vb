@@ -62,8 +62,6 @@ Public NotInheritable Class GDeclaration
   ''' <summary>Chip types of data carriers; paper tickets read by barcode count as SWISSPASS.</summary>
   Public Enum EChipType
     MIFARE = 1
-    MIFARE_DESFIRE = 2
-    ICODE = 3
     SWISSPASS = 12
   End Enum
 

@@ -22,8 +22,6 @@ Public NotInheritable Class GGlobal
 
   Public Enum EACHS2BlockingReason
     eirNone = 0
-    eirLost = 1
-    eirStolen = 2
   End Enum
 
   <Flags()>

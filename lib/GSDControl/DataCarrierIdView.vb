@@ -17,9 +17,7 @@ Public Class DataCarrierIdView
    End Sub
 
    Public Sub New(ByVal DataCarrierId As String)
-      Dim Pos As Integer = InStr(DataCarrierId, "-")
-      ChipType = CType(CInt(Left(DataCarrierId, Pos - 1)), GDevice.GDeclaration.EChipType)
-      SerialNumber = Mid(DataCarrierId, Pos + 1)
+      GHandShake.GGlobal.SplitDataCarrierId(DataCarrierId, ChipType, SerialNumber)
    End Sub
 
    Public Function ToHandshakeUTID() As String

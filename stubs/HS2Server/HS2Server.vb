@@ -1,3 +1,4 @@
+' Stand-in: a plain replacement of the HS2 access-control server (see the class comment below).
 Imports System.Net
 
 ''' <summary>

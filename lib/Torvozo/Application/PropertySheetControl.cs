@@ -137,6 +137,29 @@ namespace Torvozo.Application
             return _controlProperties.TryGetValue(control, out property) ? property : null;
         }
 
+        /// <summary>No tool strip of a sheet being disposed lays itself out again (its images may
+        /// already be released).</summary>
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                SuspendToolStripLayouts(this);
+            }
+            base.Dispose(disposing);
+        }
+
+        private static void SuspendToolStripLayouts(Control parent)
+        {
+            foreach (Control child in parent.Controls)
+            {
+                if (child is ToolStrip)
+                {
+                    child.SuspendLayout();
+                }
+                SuspendToolStripLayouts(child);
+            }
+        }
+
         protected void SetMandatoryDataFilled(bool filled)
         {
             if (filled != _isMandatoryDataFilled)

@@ -26,8 +26,9 @@ namespace TorvoZo.Windows.Forms
             {
                 Icon = manager.TitleIcon;
             }
-            Size = manager.Size;
-            StartPosition = FormStartPosition.CenterParent;
+            Rectangle screen = Screen.PrimaryScreen.WorkingArea;
+            Size = new Size(Math.Min(manager.Size.Width, screen.Width), Math.Min(manager.Size.Height, screen.Height));
+            StartPosition = FormStartPosition.CenterScreen;
 
             Panel header = new Panel { Dock = DockStyle.Top, Height = 44 };
             if (manager.DefinitionImage != null)

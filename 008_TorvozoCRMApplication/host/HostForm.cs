@@ -1,0 +1,94 @@
+// The host's main window: a menu opening the window managers of part 008; it shows every window and
+// message box that they ask of their host.
+using System;
+using System.Windows.Forms;
+using Torvozo.CRMApplication;
+using Torvozo.CRMServices;
+using Torvozo.Services;
+using TorvoZo.Windows.Forms;
+
+namespace Torvozo.CashDeskHost
+{
+    internal class HostForm : Form
+    {
+        private readonly LoginView _login;
+
+        public HostForm(LoginView login)
+        {
+            _login = login;
+            Text = "Cash desk - " + login.UserName;
+            Size = new System.Drawing.Size(800, 500);
+            SecondaryWindowManager.HostSecondaryWindowRequired += (sender, e) => ShowWindow(e);
+            SecondaryWindowManager.HostStandardMessageBoxRequired += (sender, e) => ShowMessageBox(e);
+
+            MenuStrip menu = new MenuStrip();
+            ToolStripMenuItem customers = new ToolStripMenuItem("Customers");
+            customers.DropDownItems.Add("Customer pad", null, delegate { Open(new B2CCustomerObjectPadWindowManager(_login, false)); });
+            customers.DropDownItems.Add("Group pad", null, delegate { Open(new B2CParentsObjectPadWindowManager(_login, null)); });
+            customers.DropDownItems.Add("Customer list", null, delegate { Open(new B2CCustomerListWindowManager(_login)); });
+            customers.DropDownItems.Add("Fast group wizard", null, delegate { Open(new FastB2CCustomersAdditionalDataWindowManager(_login, null)); });
+            ToolStripMenuItem orders = new ToolStripMenuItem("Orders");
+            orders.DropDownItems.Add("All orders", null, delegate { OpenOrderPad(new OrderObjectPadWindowManager(_login)); });
+            orders.DropDownItems.Add("Orders of a customer", null, delegate { OpenCustomerOrders(); });
+            orders.DropDownItems.Add("Pending orders", null, delegate { OpenOrderPad(new PendingOrderObjectPadWindowManager(_login)); });
+            orders.DropDownItems.Add("Pending orders due within 7 days", null, delegate { OpenOrderPad(new PendingOrderObjectPadWindowManager(_login, TimeSpan.FromDays(7))); });
+            orders.DropDownItems.Add("Produced orders", null, delegate { Open(new ProducedOrderObjectPadWindowManager(_login)); });
+            orders.DropDownItems.Add("Letters and labels", null, delegate { Open(new LabelsOrderObjectPadWindowManager(_login)); });
+            menu.Items.Add(customers);
+            menu.Items.Add(orders);
+            Controls.Add(new Label { Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter, Text = "Logged in as " + login.UserName + ". Open the CRM windows from the menu." });
+            Controls.Add(menu);
+            MainMenuStrip = menu;
+        }
+
+        private void Open(ISecondaryWindowManager windowManager)
+        {
+            using (windowManager)
+            {
+                ShowWindow(new SecondaryWindowEventArgs(windowManager, null));
+            }
+        }
+
+        /// <summary>Opens an order pad; an order handed over for capture is captured when it closes.</summary>
+        private void OpenOrderPad(OrderObjectPadWindowManager pad)
+        {
+            using (pad)
+            {
+                ShowWindow(new SecondaryWindowEventArgs(pad, null));
+                if (pad.CapturingOrderId != null)
+                {
+                    using (CaptureForm capture = new CaptureForm(_login))
+                    {
+                        capture.ShowDialog(this);
+                    }
+                }
+            }
+        }
+
+        private void OpenCustomerOrders()
+        {
+            using (B2CCustomerObjectPadWindowManager customerPad = new B2CCustomerObjectPadWindowManager(_login, false))
+            {
+                ShowWindow(new SecondaryWindowEventArgs(customerPad, null));
+                if (customerPad.DialogResult == DialogResult.OK && customerPad.SelectedIds.Length == 1)
+                {
+                    OpenOrderPad(new OrderObjectPadWindowManager(_login, (string)customerPad.SelectedIds[0], false));
+                }
+            }
+        }
+
+        private void ShowWindow(SecondaryWindowEventArgs e)
+        {
+            SecondaryWindowForm.Show(ActiveForm ?? this, e);
+        }
+
+        private static void ShowMessageBox(StandardMessageBoxEventArgs e)
+        {
+            MessageBoxButtons buttons = e.Parameters.StandardMessageBoxButtons == StandardMessageBoxButtons.YesNo ? MessageBoxButtons.YesNo : MessageBoxButtons.OK;
+            MessageBoxIcon icon = e.Parameters.StandardMessageBoxIcon == StandardMessageBoxIcon.Warning ? MessageBoxIcon.Warning
+                : e.Parameters.StandardMessageBoxIcon == StandardMessageBoxIcon.Question ? MessageBoxIcon.Question : MessageBoxIcon.Information;
+            DialogResult result = MessageBox.Show(e.Parameters.Text, e.Parameters.Caption, buttons, icon);
+            e.Result = result == DialogResult.Yes ? StandardMessageBoxButtons.Yes : result == DialogResult.No ? StandardMessageBoxButtons.No : StandardMessageBoxButtons.Ok;
+        }
+    }
+}

@@ -270,6 +270,8 @@ namespace Torvozo.CRMApplication
                 values[shortView.Id] = value;
             }
             relation.WithNullObject = true;
+            relation.ButtonBrowseVisible = false;
+            relation.ButtonEditVisible = false;
             relation.FillValuesList(list.ToArray());
         }
 

@@ -100,13 +100,13 @@ namespace TorvoZo.Windows.Forms
         public Image ButtonBrowseImage
         {
             get { return _buttonBrowse.Image; }
-            set { _buttonBrowse.Image = value; _buttonBrowse.Text = value == null ? "..." : string.Empty; }
+            set { _buttonBrowse.Image = value; }
         }
 
         public Image ButtonEditImage
         {
             get { return _buttonEdit.Image; }
-            set { _buttonEdit.Image = value; _buttonEdit.Text = value == null ? ">" : string.Empty; }
+            set { _buttonEdit.Image = value; }
         }
 
         public bool ButtonBrowseVisible

@@ -86,12 +86,15 @@ namespace TorvoZo.Windows.Forms
             set { _okButton.Text = value; }
         }
 
+        private bool _finished;
+
         /// <summary>Accepts the window: the manager's FinishProcess decides whether it closes.</summary>
         public void Accept()
         {
             Manager.DialogResult = DialogResult.OK;
             if (Manager.FinishProcess())
             {
+                _finished = true;
                 DialogResult = DialogResult.OK;
                 Close();
             }
@@ -99,6 +102,18 @@ namespace TorvoZo.Windows.Forms
             {
                 Manager.DialogResult = DialogResult.None;
             }
+        }
+
+        /// <summary>A window that its content closes with OK finishes its manager's process too.</summary>
+        protected override void OnFormClosing(FormClosingEventArgs e)
+        {
+            if (DialogResult == DialogResult.OK && !_finished)
+            {
+                _finished = true;
+                Manager.DialogResult = DialogResult.OK;
+                Manager.FinishProcess();
+            }
+            base.OnFormClosing(e);
         }
 
         protected override void OnFormClosed(FormClosedEventArgs e)
@@ -122,7 +137,16 @@ namespace TorvoZo.Windows.Forms
                 {
                     manager.Form = form;
                 }
-                form.ShowDialog(owner);
+                // The window belongs to the window of the manager that asked for it.
+                SecondaryWindowManager asking = manager == null ? null : manager.Owner as SecondaryWindowManager;
+                Form ownerForm = (asking != null && asking.Form != null) ? asking.Form : owner as Form;
+                form.ShowDialog(ownerForm != null && ownerForm != form ? ownerForm : owner);
+                // An owner that the window closed meanwhile (its result set) closes now that the
+                // window's own modal loop has ended.
+                if (ownerForm != null && ownerForm.Modal && ownerForm.DialogResult != DialogResult.None && ownerForm.Visible)
+                {
+                    ownerForm.BeginInvoke((MethodInvoker)ownerForm.Close);
+                }
                 if (manager != null)
                 {
                     manager.Form = null;

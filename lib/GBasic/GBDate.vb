@@ -21,4 +21,15 @@ Public Class GBDate
    Public Function DateTimeVBtoSQL(ByVal BaseType As EBaseType) As String
       Return Literal(BaseType, "yyyyMMdd HH:mm:ss", "yyyy-MM-dd HH:mm:ss")
    End Function
+
+   ''' <summary>The date and time as yyyyMMddHHmmssfff; an unset date stands for the present moment.</summary>
+   Public ReadOnly Property DateTimeFormatStringDB As String
+      Get
+         Return If(Value = Date.MinValue, Now, Value).ToString("yyyyMMddHHmmssfff", Globalization.CultureInfo.InvariantCulture)
+      End Get
+   End Property
+
+   Public Function IsEgalTo(ByVal Other As GBDate) As Boolean
+      Return Other IsNot Nothing AndAlso Value = Other.Value
+   End Function
 End Class

@@ -23,4 +23,8 @@ Public Class GBString
       If String.IsNullOrEmpty(Value) Then Return " IS NULL"
       Return "=" & VBtoSQL(Value)
    End Function
+
+   Public Overrides Function ToString() As String
+      Return Value
+   End Function
 End Class

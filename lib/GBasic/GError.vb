@@ -11,4 +11,7 @@ Public Class GError
    Public Sub Clear()
       SetError(ErrEnumeration.gDENoError, "")
    End Sub
+
+   ''' <summary>The message text of the last error, when a message file gave one.</summary>
+   Public message As New GMessage
 End Class

@@ -27,4 +27,19 @@ Public Class GGBasic
       FilePath = If(i >= 0, Path.Substring(0, i), "")
       FileName = Path.Substring(i + 1)
    End Sub
+
+   ''' <summary>Init of a web service: the same paths.</summary>
+   Public Function InitFromWebService() As Boolean
+      Return Init(True)
+   End Function
+
+   Private InternalRefCount As Integer
+
+   ''' <summary>A new reference unique in this process: the time to the second and a counter.</summary>
+   Public Function InternalRef() As String
+      SyncLock Me
+         InternalRefCount = (InternalRefCount + 1) Mod 1000000
+         Return Now.ToString("yyMMddHHmmss", Globalization.CultureInfo.InvariantCulture) & InternalRefCount.ToString("000000")
+      End SyncLock
+   End Function
 End Class

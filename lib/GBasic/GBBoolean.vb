@@ -1,0 +1,4 @@
+''' <summary>A boolean value.</summary>
+Public Class GBBoolean
+   Public Value As Boolean
+End Class

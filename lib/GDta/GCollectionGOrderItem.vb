@@ -1,0 +1,4 @@
+''' <summary>A list of order items.</summary>
+Public Class GCollectionGOrderItem
+    Inherits List(Of AbstractOrderItem)
+End Class

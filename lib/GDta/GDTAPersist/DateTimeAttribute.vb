@@ -1,0 +1,9 @@
+Namespace GDTAPersist
+    Public Class DateTimeAttribute
+        Inherits AbstractAttribute
+
+        Public Sub New(key As String, value As Date)
+            MyBase.New(key, value)
+        End Sub
+    End Class
+End Namespace

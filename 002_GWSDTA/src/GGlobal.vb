@@ -109,9 +109,9 @@ Public Module GGlobal
     Dim result = New List(Of GDta.GDeclaration.EContractorService)
     Dim contractorService As GDta.GDeclaration.EContractorService
     For Each key In value.Split(","c)
-      ' Each trimmed key is prefixed with "E" before matching, so "A, B" is tried as EA and EB;
+      ' Each trimmed key is matched with the service names, so "A, B" is tried as A and B;
       ' unmatched keys are skipped and the list may end up empty.
-      If Not [Enum].TryParse(String.Format("E{0}", key.Trim), contractorService) Then Continue For
+      If Not [Enum].TryParse(key.Trim, contractorService) Then Continue For
       result.Add(contractorService)
     Next
     Return result
@@ -146,7 +146,7 @@ Friend Class WebServiceTraceExtension
       ' Locate the hidden field of ConfigurationElementCollection that
       ' tracks the read only state of the collection.
       ' The bReadOnly field is found on ConfigurationElementCollection
-      Dim isReadOnlyField = GetType(Configuration.ConfigurationElementCollection).GetField("bReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+      Dim isReadOnlyField = GetType(System.Configuration.ConfigurationElementCollection).GetField("bReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
       'Force the collection to be read/write temporarily
       isReadOnlyField.SetValue(extensionTypeElementCollection, False)
       'Add the new extension
@@ -158,11 +158,11 @@ Friend Class WebServiceTraceExtension
 
       ' First Use reflection to get the hidden ResetModified method on
       ' ConfigurationElement
-      Dim resetModifiedMethod = GetType(Configuration.ConfigurationElement).GetMethod("ResetModified", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+      Dim resetModifiedMethod = GetType(System.Configuration.ConfigurationElement).GetMethod("ResetModified", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
       ' Using reflection again, call this method
       resetModifiedMethod.Invoke(extensionTypeElementCollection, Nothing)
       ' Also while we're at it, lets force the collection to read only again
-      Dim setReadOnlyMethod = GetType(Configuration.ConfigurationElement).GetMethod("SetReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+      Dim setReadOnlyMethod = GetType(System.Configuration.ConfigurationElement).GetMethod("SetReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
       setReadOnlyMethod.Invoke(extensionTypeElementCollection, Nothing)
     End If
   End Sub

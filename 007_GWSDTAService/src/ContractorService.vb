@@ -8,7 +8,7 @@ Imports GDta.GDTAPersist
 Public MustInherit Class ContractorService
 	Implements IContractorService
 
-	Private ReadOnly _proxy As ApplicationProxy
+	Protected ReadOnly _proxy As ApplicationProxy
 	Private _Session As Session
 
 
@@ -1784,8 +1784,9 @@ Public MustInherit Class ContractorService
 
 #End Region
 
-	Public Sub New(session As Session)
+	Public Sub New(session As Session, proxy As ApplicationProxy)
 		_Session = session
+		_proxy = proxy
 	End Sub
 
 	Protected ReadOnly Property Session As Session

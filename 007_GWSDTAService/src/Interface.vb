@@ -20,4 +20,6 @@ Public Enum LogLevel
   Info = 2
   Warning = 3
   [Error] = 4
+  Inform = Info
+  ErrorLevel = [Error]
 End Enum

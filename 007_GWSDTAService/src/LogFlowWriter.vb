@@ -59,9 +59,8 @@ Public Class LogFlowWriter
         If Me.Active AndAlso _archives > 0 AndAlso Directory.Exists(_flowFolderPath) Then
             Dim map As New Dictionary(Of String, String)()
             For Each e As String In [Enum].GetNames(GetType(GDta.GDeclaration.EContractorService))
-                ' Service folder names are enum names without their first character. Only folders
-                ' with such names are cleaned.
-                map.Add(e.Substring(1), e)
+                ' Service folder names are enum names. Only folders with such names are cleaned.
+                map.Add(e, e)
             Next
 
             Dim strArray As String() = Directory.GetDirectories(_flowFolderPath)

@@ -51,8 +51,8 @@ Public Module LogHelper
 
     Public Function GetServiceName(service As GDeclaration.EContractorService) As String
 
-        ' The service name is the enum member name minus its first character.
-        Return System.Enum.GetName(GetType(GDeclaration.EContractorService), service).Substring(1)
+        ' The service name is the enum member name.
+        Return System.Enum.GetName(GetType(GDeclaration.EContractorService), service)
 
     End Function
 

@@ -1,4 +1,8 @@
-Public Module GDeclaration
+''' <summary>
+''' A namespace, as the callers need: GBasic.GDeclaration.EDBJob qualified, and GDeclaration of another library
+''' unqualified beside Imports GBasic.
+''' </summary>
+Namespace GDeclaration
 
    Public Enum EDBJob
       MANUAL
@@ -10,7 +14,7 @@ Public Module GDeclaration
       PostgreSQL
    End Enum
 
-End Module
+End Namespace
 
 Public Enum ErrEnumeration
    gDENoError = 0

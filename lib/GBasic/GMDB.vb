@@ -106,36 +106,4 @@ Public Class GMDB
          Connection = Nothing
       End If
    End Sub
-
-   ''' <summary>ExecuteQuery with the values of the ? marks of strQuery sent as parameters, in order.</summary>
-   Public Function ExecuteQuery(ByVal strQuery As String, ByVal ParamArray Values() As Object) As Boolean
-      Try
-         WithValues(NewCommand(strQuery), Values).ExecuteNonQuery()
-      Catch ex As Exception
-         Return Fail(ex)
-      End Try
-      Return True
-   End Function
-
-   ''' <summary>ExecuteQueryWithResultNoNbr with the values of the ? marks of strQuery sent as parameters.</summary>
-   Public Function ExecuteQueryWithResultNoNbr(ByVal strQuery As String, ByRef rs As GMDBResultSet, ByVal ParamArray Values() As Object) As Boolean
-      Dim table As New DataTable
-      Try
-         Using adapter As New OdbcDataAdapter(WithValues(NewCommand(strQuery), Values))
-            adapter.Fill(table)
-         End Using
-      Catch ex As Exception
-         rs = Nothing
-         Return Fail(ex)
-      End Try
-      rs = New GMDBResultSet(table)
-      Return True
-   End Function
-
-   Private Shared Function WithValues(ByVal cmd As OdbcCommand, ByVal Values() As Object) As OdbcCommand
-      For i As Integer = 0 To Values.Length - 1
-         cmd.Parameters.AddWithValue("p" & i, If(Values(i), DBNull.Value))
-      Next
-      Return cmd
-   End Function
 End Class

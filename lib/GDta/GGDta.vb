@@ -19,7 +19,7 @@ Public Module GGDta
     End Sub
 
     Public Function ConnectDB(mdb As GMDB) As Boolean
-        Return mdb.Init(_dsn, EDBJob.MANUAL, "", "", False)
+        Return mdb.Init(_dsn, GBasic.GDeclaration.EDBJob.MANUAL, "", "", False)
     End Function
 
     Public Function GetAllConfigs(mdb As GMDB) As List(Of GConfig)

@@ -1,0 +1,7 @@
+''' <summary>
+''' A failure of the DTA database.
+''' </summary>
+Public Class DatabaseException
+    Inherits Exception
+
+End Class

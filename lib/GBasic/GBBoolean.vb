@@ -1,4 +1,4 @@
-''' <summary>A boolean value.</summary>
+''' <summary>A yes/no value.</summary>
 Public Class GBBoolean
    Public Value As Boolean
 End Class

@@ -32,4 +32,24 @@ Public Class GBDate
    Public Function IsEgalTo(ByVal Other As GBDate) As Boolean
       Return Other IsNot Nothing AndAlso Value = Other.Value
    End Function
+
+   ''' <summary>The last second of the value's day.</summary>
+   Public ReadOnly Property EndOfDay As Date
+      Get
+         Return Value.Date.AddDays(1).AddSeconds(-1)
+      End Get
+   End Property
+
+   Public Function ConvertToISO8601Date() As String
+      Return Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
+   End Function
+
+   Public Shared Function StartOfDay(ByVal Value As Date) As Date
+      Return Value.Date
+   End Function
+
+   ''' <summary>The day of DateValue at the time of day of TimeValue.</summary>
+   Public Shared Function AddTime(ByVal DateValue As Date, ByVal TimeValue As Date) As Date
+      Return DateValue.Date.Add(TimeValue.TimeOfDay)
+   End Function
 End Class

@@ -14,6 +14,11 @@ Namespace GDeclaration
       PostgreSQL
    End Enum
 
+   Public Enum EErrorLevel
+      NoError = 0
+      EELError
+   End Enum
+
 End Namespace
 
 Public Enum ErrEnumeration

@@ -42,4 +42,14 @@ Public Class GGBasic
          Return Now.ToString("yyMMddHHmmss", Globalization.CultureInfo.InvariantCulture) & InternalRefCount.ToString("000000")
       End SyncLock
    End Function
+
+   ''' <summary>The season the cash desk sells in, set at login.</summary>
+   Public ActiveSeasonCode As String = ""
+
+   ''' <summary>The program's current folder.</summary>
+   Public ReadOnly Property GCurrentPath() As String
+      Get
+         Return Directory.GetCurrentDirectory()
+      End Get
+   End Property
 End Class

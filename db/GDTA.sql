@@ -47,11 +47,11 @@ CREATE TABLE ItemAttribute (PartnerCompanyCode text, PartnerCode text, Order_Id 
 -- Seed: three companies, one a access-control system each (ACType 1 NAC, 2 T370, 3 HS2), a partner of each with
 -- its credentials (ClientId / UserName / Password), catalog and contractor XML, and the tickets of the catalogs.
 INSERT INTO DtaVersion VALUES ('9.0.1');
-INSERT INTO Config VALUES ('C1', 1), ('C2', 3), ('C3', 2);
-INSERT INTO Partner (CompanyCode, Code, CashDeskCode) VALUES ('C1', 'P1', 'D1'), ('C2', 'P1', 'D2'), ('C3', 'P1', 'D3');
+INSERT INTO Config VALUES ('C1', 1), ('01', 3), ('C3', 2);
+INSERT INTO Partner (CompanyCode, Code, CashDeskCode) VALUES ('C1', 'P1', 'D1'), ('01', 'P1', 'D2'), ('C3', 'P1', 'D3');
 INSERT INTO CatalogDefinition VALUES
   ('client-nac', 'reseller', 'secret', 'C1', 'P1', 'C1', 'K1', '2026-01-01'),
-  ('client-hs2', 'reseller', 'secret', 'C2', 'P1', 'C2', 'K1', '2026-01-01'),
+  ('client-hs2', 'reseller', 'secret', '01', 'P1', '01', 'K1', '2026-01-01'),
   ('client-370', 'reseller', 'secret', 'C3', 'P1', 'C3', 'K1', '2026-01-01');
 INSERT INTO CatalogData SELECT PartnerCompanyCode, PartnerCode, ContractCompanyCode, ContractCode,
   '<Catalog xmlns="http://www.torvozo.com/contractor/dtaservice/v9/contractor"><Product ProductId="DAY" Name="Day pass">'
@@ -63,4 +63,4 @@ INSERT INTO ContractorData SELECT PartnerCompanyCode, PartnerCode, ContractCompa
   || '"><Name>Mountain lifts ' || ContractCompanyCode || '</Name><City>Zermatt</City></Contractor>'
   FROM CatalogDefinition;
 INSERT INTO PublishedTicket SELECT c, 'K1', 'DAY', cat, 'STD', 'T-DAY-' || cat
-  FROM (VALUES ('C1'), ('C2'), ('C3')) AS co(c), (VALUES ('ADULT'), ('CHILD')) AS ca(cat);
+  FROM (VALUES ('C1'), ('01'), ('C3')) AS co(c), (VALUES ('ADULT'), ('CHILD')) AS ca(cat);

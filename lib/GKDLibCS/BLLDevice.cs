@@ -2,9 +2,7 @@ using TorvoZo.Oss.Devices;
 
 namespace GKDLibCS
 {
-    /// <summary>
-    /// An RF reader/writer of data carriers.
-    /// </summary>
+    /// <summary>A keycard reader/coder unit.</summary>
     public abstract class BLLDevice
     {
         /// <summary>

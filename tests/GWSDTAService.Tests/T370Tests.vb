@@ -1,0 +1,27 @@
+''' <summary>
+''' The partner of company C3, whose access control is a T370 server (its stand-in): tickets become T370
+''' permissions that follow the blocks and cancellations sent as SOAP.
+''' </summary>
+<Collection("service")>
+Public Class T370Tests
+
+    Private ReadOnly Client As DtaClient
+
+    Public Sub New(service As ServiceFixture)
+        Client = service.Client("client-370", "C3")
+    End Sub
+
+    <Fact>
+    Public Sub A_booked_ticket_is_a_T370_permission_that_blocks_and_cancellations_change()
+        Dim id = ServiceFixture.NewId()
+        Dim barcode = New BarcodeIdentification With {.Identificator = "TB" & id, .Symbology = BarcodeSymbologyEnum.BarCode}
+        Dim ticket = DirectCast(Client.BookOrders({ServiceFixture.TicketOrder(id, barcode.Identificator)}).Single().OrderItemConfirmations.Single(), TicketOrderItemConfirmation).TicketItemConfirmations.Single()
+        Assert.Equal("T-DAY-ADULT", Client.GetPermission($"PSN-{id}-0").ProductId)
+        Assert.Empty(Client.BlockIdentifications({New BlockIdentificationCallItem With {.Identification = barcode}}))
+        Assert.Equal(PermissionStatusEnum.Blocked, Client.GetPermissions(barcode, Nothing, False, Nothing, False, False).Single().Status)
+        Client.CancelTicketItems({New TicketItemIdentifier With {.TicketOrderItemID = id & "-T",
+            .TicketItems = {New TicketIdentifier With {.TicketItemID = ticket.TicketItemID, .ReservationNumber = ticket.ReservationNumber}}}})
+        Assert.Equal(PermissionStatusEnum.Invalidated, Client.GetPermission($"PSN-{id}-0").Status)
+    End Sub
+
+End Class

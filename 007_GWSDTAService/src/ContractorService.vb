@@ -2210,7 +2210,7 @@ Public MustInherit Class ContractorService
 			Return newAttribute
 		End Function
 
-		Private Function GetGender(gender As GWSDTACommon.GenderTypeEnum, genderSpecified As Boolean) As GDeclaration.EGender
+		Private Function GetGender(gender As GWSDTACommon.GenderTypeEnum, genderSpecified As Boolean) As GDta.GDeclaration.EGender
 			If Not genderSpecified Then Return EGender.NONE
 			Select Case gender
 				Case GWSDTACommon.GenderTypeEnum.Female

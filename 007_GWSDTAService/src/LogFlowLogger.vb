@@ -12,11 +12,11 @@ Imports GDta.GDTAPersist
 ''' </summary>
 Public Class LogFlowLogger
 
-    Private ReadOnly _service As GDeclaration.EContractorService
+    Private ReadOnly _service As GDta.GDeclaration.EContractorService
     Private ReadOnly _writer As LogFlowWriter
     Private ReadOnly _partner As GPartner
 
-    Public Sub New(service As GDeclaration.EContractorService, partner As GPartner, writer As LogFlowWriter)
+    Public Sub New(service As GDta.GDeclaration.EContractorService, partner As GPartner, writer As LogFlowWriter)
         _service = service
         _writer = writer
         _partner = partner

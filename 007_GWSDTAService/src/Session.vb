@@ -10,7 +10,7 @@ Imports GWSDTACommon
 Public Class Session
     Implements ISession
 
-    Private _controlType As GDeclaration.EControlType
+    Private _controlType As GDta.GDeclaration.EControlType
 
     Private _Id As String
     Private _catalog As CatalogDefinition
@@ -21,7 +21,7 @@ Public Class Session
     Private ReadOnly _flowWriter As LogFlowWriter
     Private ReadOnly _settings As ApplicationSettings
     Private _flow As LogFlowLogger
-    Private _service As GDeclaration.EContractorService
+    Private _service As GDta.GDeclaration.EContractorService
     Private _watch As Stopwatch
 
     Sub New(appProxy As IApplicationProxy, logWriter As LogWriter,
@@ -37,7 +37,7 @@ Public Class Session
 
     End Sub
 
-    Public Sub Open(service As GDeclaration.EContractorService) Implements ISession.Open
+    Public Sub Open(service As GDta.GDeclaration.EContractorService) Implements ISession.Open
 
         _service = service
         _watch = Stopwatch.StartNew()
@@ -59,7 +59,7 @@ Public Class Session
     ''' Open the session : retrieve catalog, partner and control type from authentication header
     ''' </summary>
     ''' <param name="ahv">Authentification header in session control</param>
-    Public Sub Open(service As GDeclaration.EContractorService, ahv As AuthenticationHeader) Implements ISession.Open
+    Public Sub Open(service As GDta.GDeclaration.EContractorService, ahv As AuthenticationHeader) Implements ISession.Open
         ' The database must exist before the catalog lookup.
         Open(service)
 
@@ -134,7 +134,7 @@ Public Class Session
         Return $"{LogHelper.GetServiceName(_service)}-{transactionId}"
     End Function
 
-    Public ReadOnly Property ControlType As GDeclaration.EControlType Implements ISession.ControlType
+    Public ReadOnly Property ControlType As GDta.GDeclaration.EControlType Implements ISession.ControlType
         Get
             Return _controlType
         End Get
@@ -186,7 +186,7 @@ Public Class Session
         End Get
     End Property
 
-    Public ReadOnly Property Service As GDeclaration.EContractorService
+    Public ReadOnly Property Service As GDta.GDeclaration.EContractorService
         Get
             Return _service
         End Get

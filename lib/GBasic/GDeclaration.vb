@@ -1,8 +1,4 @@
-''' <summary>
-''' A namespace, as the callers need: GBasic.GDeclaration.EDBJob qualified, and GDeclaration of another library
-''' unqualified beside Imports GBasic.
-''' </summary>
-Namespace GDeclaration
+Public Module GDeclaration
 
    Public Enum EDBJob
       MANUAL
@@ -19,7 +15,7 @@ Namespace GDeclaration
       EELError
    End Enum
 
-End Namespace
+End Module
 
 Public Enum ErrEnumeration
    gDENoError = 0

@@ -109,20 +109,6 @@ Public Class GMDB
 
    ''' <summary>Runs a query whose ? markers take the values given, in order.</summary>
    Public Function ExecuteQueryWithParameters(ByVal strQuery As String, ByRef rs As GMDBResultSet, ByVal ParamArray Values() As Object) As Boolean
-      Dim table As New DataTable
-      Try
-         Dim cmd As OdbcCommand = NewCommand(strQuery)
-         For Each Value As Object In Values
-            cmd.Parameters.AddWithValue("p" & cmd.Parameters.Count, Value)
-         Next
-         Using adapter As New OdbcDataAdapter(cmd)
-            adapter.Fill(table)
-         End Using
-      Catch ex As Exception
-         rs = Nothing
-         Return Fail(ex)
-      End Try
-      rs = New GMDBResultSet(table)
-      Return True
+      Return ExecuteQueryWithResultNoNbr(strQuery, rs, Values)
    End Function
 End Class

@@ -8,7 +8,7 @@ Imports GDta.GDTAPersist
 Public MustInherit Class ContractorService
 	Implements IContractorService
 
-	Private ReadOnly _proxy As ApplicationProxy
+	Protected ReadOnly _proxy As ApplicationProxy
 	Private _Session As Session
 
 
@@ -1784,8 +1784,9 @@ Public MustInherit Class ContractorService
 
 #End Region
 
-	Public Sub New(session As Session)
+	Public Sub New(session As Session, proxy As ApplicationProxy)
 		_Session = session
+		_proxy = proxy
 	End Sub
 
 	Protected ReadOnly Property Session As Session
@@ -2209,7 +2210,7 @@ Public MustInherit Class ContractorService
 			Return newAttribute
 		End Function
 
-		Private Function GetGender(gender As GWSDTACommon.GenderTypeEnum, genderSpecified As Boolean) As GDeclaration.EGender
+		Private Function GetGender(gender As GWSDTACommon.GenderTypeEnum, genderSpecified As Boolean) As GDta.GDeclaration.EGender
 			If Not genderSpecified Then Return EGender.NONE
 			Select Case gender
 				Case GWSDTACommon.GenderTypeEnum.Female

@@ -12,6 +12,9 @@ Public Class GError
       SetError(ErrEnumeration.gDENoError, "")
    End Sub
 
+   ''' <summary>The message text of the last error, when a message file gave one.</summary>
+   Public message As New GMessage
+
    Public Level As EErrorLevel
    Public Source As String = ""
    Public Info As String = ""

@@ -34,6 +34,7 @@ namespace Torvozo.CashDeskHost
             orders.DropDownItems.Add("Pending orders due within 7 days", null, delegate { OpenOrderPad(new PendingOrderObjectPadWindowManager(_login, TimeSpan.FromDays(7))); });
             orders.DropDownItems.Add("Produced orders", null, delegate { Open(new ProducedOrderObjectPadWindowManager(_login)); });
             orders.DropDownItems.Add("Letters and labels", null, delegate { Open(new LabelsOrderObjectPadWindowManager(_login)); });
+            orders.DropDownItems.Add("Letter configuration", null, delegate { OpenLetterConfiguration(); });
             menu.Items.Add(customers);
             menu.Items.Add(orders);
             Controls.Add(new Label { Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter, Text = "Logged in as " + login.UserName + ". Open the CRM windows from the menu." });
@@ -62,6 +63,16 @@ namespace Torvozo.CashDeskHost
                         capture.ShowDialog(this);
                     }
                 }
+            }
+        }
+
+        /// <summary>The cash desk's letter, label, mail and export configuration.</summary>
+        private void OpenLetterConfiguration()
+        {
+            using (LetterConfigurationWindowManager configuration = new LetterConfigurationWindowManager(LetterServiceManager.MyInstance.GetLetterConfiguration()))
+            using (LetterConfigurationControl control = new LetterConfigurationControl(configuration))
+            {
+                ShowWindow(new SecondaryWindowEventArgs(configuration, control));
             }
         }
 

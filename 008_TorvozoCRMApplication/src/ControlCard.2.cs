@@ -39,6 +39,15 @@ namespace Torvozo.CRMApplication
             }
             panelBlocked.Visible = !String.IsNullOrEmpty(_currentCard.BlockingReasonId);
             _isInitialized = initialized;
+            // The card takes the type and contract shown (the defaults, for a new card).
+            if (_isInitialized && _currentCard.ContractTypeId != GetSelectedId(oneToOneContractType))
+            {
+                oneToOneContractType_SelectedObjectChanged(oneToOneContractType, EventArgs.Empty);
+            }
+            else
+            {
+                _currentCard.ContractId = GetSelectedId(oneToOneContract);
+            }
         }
 
         private static string GetSelectedId(OneToOneRelation relation)

@@ -13,7 +13,7 @@ namespace Torvozo.CRMApplication
 	/// <summary>
 	/// This manager is the one used for the letter configuration window.
 	/// </summary>
-	internal class LetterConfigWindowManager : SD.Windows.Forms.SecondaryWindowManager, ILetterConfigWindowManager
+	public class LetterConfigWindowManager : SD.Windows.Forms.SecondaryWindowManager, ILetterConfigWindowManager
 	{
 		/// <summary>
 		/// Text settings start empty rather than null, so the change checks in the setters compare

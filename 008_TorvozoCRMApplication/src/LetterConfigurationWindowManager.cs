@@ -20,7 +20,7 @@ namespace Torvozo.CRMApplication
 	/// <summary>
 	/// <para>Work interface that LetterConfigurationWindow depends on</para>
 	/// </summary>
-	internal class LetterConfigurationWindowManager : LetterConfigWindowManager
+	public class LetterConfigurationWindowManager : LetterConfigWindowManager
 	{
 		private enum LocalizationEnum
 		{

@@ -124,6 +124,7 @@ namespace Torvozo.CRMApplication
                 {
                     return false;
                 }
+                controlCard.Card.B2CCustomerId = card.B2CCustomerId;
                 ValidationView result = CardServiceManager.MyInstance.UpdateObject(_login, controlCard.Card);
                 HelperClass.ShowValidationViewMessage(_windowManagerOwner, result);
                 return result.Value;

@@ -94,6 +94,16 @@ namespace Torvozo.CRMApplication.Tests
             return (OrderView)OrderServiceManager.MyInstance.GetFullView(login, order.Id);
         }
 
+        /// <summary>Shows the control in a window, so that its lists select as the user's clicks do.</summary>
+        public static Form Show(Control control)
+        {
+            Form form = new Form();
+            form.Controls.Add(control);
+            form.Show();
+            System.Windows.Forms.Application.DoEvents();
+            return form;
+        }
+
         public static T Field<T>(object owner, string name)
         {
             return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(owner);

@@ -46,7 +46,8 @@ namespace Torvozo.CRMServices
 
         public bool IsMandatoryField(B2CMandatoryFieldsEnum field)
         {
-            return ServerData.Section("B2CMandatoryFields").Any(l => l.Key.Equals(field.ToString(), StringComparison.OrdinalIgnoreCase) && l.Value == "1");
+            B2CMandatoryFieldsEnum listed;
+            return ServerData.Section("B2CMandatoryFields").Any(l => Enum.TryParse(l.Key, true, out listed) && listed == field && l.Value == "1");
         }
 
         protected override ValidationView Validate(BaseView view)
@@ -97,7 +98,7 @@ namespace Torvozo.CRMServices
             return CreateNew(customer);
         }
 
-        /// <summary>A new group holding the given customer as its first member.</summary>
+        /// <summary>A new group named after the given customer (its future member, linked by the caller).</summary>
         public B2CCustomerView CreateNewB2CCustomerGroup(LoginView login, string memberId)
         {
             B2CCustomerView group = CreateNewB2CCustomer(login, B2CCustomerContactTypeEnum.B2COne);
@@ -105,12 +106,9 @@ namespace Torvozo.CRMServices
             {
                 B2CCustomerView stored = Stored<B2CCustomerView>(group.Id);
                 stored.IsGroup = true;
-                stored.LastName = "Group " + NameOf(memberId);
+                B2CCustomerView member = Stored<B2CCustomerView>(memberId);
+                stored.LastName = member == null ? null : member.LastName;
                 stored.StringRepresentation = Represent(stored);
-                if (memberId != null)
-                {
-                    B2CCustomerLinkServiceManager.MyInstance.AddChildLink(login, ToShortView(stored), GetShortView(login, memberId));
-                }
                 group = (B2CCustomerView)stored.Copy();
             }
             return group;
@@ -175,7 +173,7 @@ namespace Torvozo.CRMServices
                 {
                     B2CCustomerView stored = Stored<B2CCustomerView>(member.Id);
                     stored.LastName = group.LastName;
-                    stored.GenericAttributeTypes = FastAttributes("FastMemberAttributes");
+                    stored.GenericAttributeTypes = FastAttributes("FastMemberAttributes", stored);
                     stored.StringRepresentation = Represent(stored);
                     B2CCustomerLinkServiceManager.MyInstance.AddChildLink(login, ToShortView(group), ToShortView(stored));
                     member = (B2CCustomerView)stored.Copy();
@@ -190,15 +188,20 @@ namespace Torvozo.CRMServices
             B2CCustomerView customer = (B2CCustomerView)GetFullView(login, id);
             if (customer != null && customer.GenericAttributeTypes.Count == 0)
             {
-                customer.GenericAttributeTypes = FastAttributes(customer.IsGroup ? "FastGroupAttributes" : "FastMemberAttributes");
+                customer.GenericAttributeTypes = FastAttributes(customer.IsGroup ? "FastGroupAttributes" : "FastMemberAttributes", customer);
             }
             return customer;
         }
 
-        /// <summary>The generic attributes of the fast group wizard ("id=label" lines of the section).</summary>
-        public static Dictionary<string, AttributeTypeView> FastAttributes(string section)
+        /// <summary>The generic attributes of the fast group wizard ("id=label" lines of the section);
+        /// each starts with the value of the customer's field of the same name.</summary>
+        public static Dictionary<string, AttributeTypeView> FastAttributes(string section, B2CCustomerView customer)
         {
-            return ServerData.Section(section).ToDictionary(l => l.Key, l => (AttributeTypeView)new StringAttributeTypeView(l.Key, l.Value, null));
+            return ServerData.Section(section).ToDictionary(l => l.Key, l =>
+            {
+                System.Reflection.PropertyInfo field = customer == null ? null : typeof(B2CCustomerView).GetProperty(l.Key);
+                return (AttributeTypeView)new StringAttributeTypeView(l.Key, l.Value, field == null ? null : field.GetValue(customer, null) as string);
+            });
         }
 
         /// <summary>An unsaved group carrying the attributes that the fast group wizard asks for.</summary>
@@ -206,7 +209,7 @@ namespace Torvozo.CRMServices
         {
             B2CCustomerView group = new B2CCustomerView();
             group.IsGroup = true;
-            group.GenericAttributeTypes = FastAttributes("FastGroupAttributes");
+            group.GenericAttributeTypes = FastAttributes("FastGroupAttributes", null);
             return group;
         }
 

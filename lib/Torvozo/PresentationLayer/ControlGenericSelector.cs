@@ -37,7 +37,7 @@ namespace Torvozo.PresentationLayer
             foreach (IGenericDisplayerControlManager displayer in Manager.ControlManagers)
             {
                 IGenericDisplayerControlManager current = displayer;
-                Panel row = new Panel { Width = 560, AutoSize = true };
+                Panel row = new Panel { Width = 560 };
                 ControlGenericDisplayer control = new ControlGenericDisplayer(displayer) { Width = 500, Dock = DockStyle.Left };
                 Button delete = new Button { Text = "X", Width = 30, Dock = DockStyle.Right };
                 delete.Click += delegate { Manager.DeleteControlManager(current); };

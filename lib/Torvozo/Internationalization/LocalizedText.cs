@@ -76,16 +76,4 @@ namespace Torvozo.Internationalization
             return texts;
         }
     }
-
-    /// <summary>Names the framework text (MessageDataLiteral) of an enum member.</summary>
-    [AttributeUsage(AttributeTargets.Field)]
-    public sealed class LocalizationCoreAttribute : Attribute
-    {
-        public LocalizationCoreAttribute(MessageDataLiteral literal)
-        {
-            Literal = literal;
-        }
-
-        public MessageDataLiteral Literal { get; private set; }
-    }
 }

@@ -7,9 +7,6 @@ using TorvoZo.Windows.Forms;
 
 namespace Torvozo.PresentationLayer
 {
-    [Flags]
-    public enum EnabledActions4AdditionalDataWindowEnum { None = 0, Back = 1, Finish = 2, Help = 4, Next = 8, Previous = 32, Skip = 64 }
-
     public abstract class AdditionalDataWindowManager : SecondaryWindowManager
     {
         protected AdditionalDataWindowManager()

@@ -86,13 +86,4 @@ namespace Torvozo.PresentationLayer
             base.Dispose(disposing);
         }
     }
-
-    /// <summary>The window manager of the photo window.</summary>
-    public class PhotoWindowManager : TorvoZo.Windows.Forms.SecondaryWindowManager
-    {
-        public PhotoWindowManager()
-        {
-            TitleText = "Photo";
-        }
-    }
 }

@@ -6,36 +6,6 @@ using Torvozo.Services;
 
 namespace Torvozo.PresentationLayer
 {
-    /// <summary>An item of a list as the controls hold it.</summary>
-    public class ListItem
-    {
-        public ListItem(string id, string text)
-        {
-            Id = id;
-            Text = text;
-        }
-
-        public string Id { get; private set; }
-        public string Text { get; private set; }
-
-        public override string ToString()
-        {
-            return Text;
-        }
-    }
-
-    public interface IListDataControlManager : IDisposable
-    {
-        event ValueChangedEventHandler ValueChanged;
-
-        ListItem[] Items { get; }
-
-        /// <summary>The ListItem chosen, or null.</summary>
-        object Value { get; set; }
-
-        bool ReadOnly { get; }
-    }
-
     public class ListDataControlManager : IListDataControlManager
     {
         public ListDataControlManager(ListAttributeTypeView attribute)
@@ -70,25 +40,5 @@ namespace Torvozo.PresentationLayer
         public void Dispose()
         {
         }
-    }
-
-    /// <summary>Shows the items of a list attribute; a double click chooses one.</summary>
-    public class ControlListData : UserControl
-    {
-        private readonly ListBox _list = new ListBox { Dock = DockStyle.Fill };
-
-        public ControlListData(IListDataControlManager manager)
-        {
-            Manager = manager;
-            _list.Items.AddRange(manager.Items);
-            _list.SelectedItem = manager.Value;
-            _list.SelectedIndexChanged += delegate { Manager.Value = _list.SelectedItem; };
-            _list.DoubleClick += delegate { if (SelectByDoubleClick != null) SelectByDoubleClick(this, EventArgs.Empty); };
-            Controls.Add(_list);
-        }
-
-        public event EventHandler SelectByDoubleClick;
-
-        public IListDataControlManager Manager { get; private set; }
     }
 }

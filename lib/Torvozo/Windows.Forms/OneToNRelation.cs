@@ -7,9 +7,6 @@ using System.Windows.Forms;
 
 namespace TorvoZo.Windows.Forms
 {
-    [Flags]
-    public enum OneToNRelationCustomization { None = 0, Delete = 1, Open = 2, Right = 4, Top = 8 }
-
     public class OneToNRelation : UserControl
     {
         protected ListView listViewSelection = new ListView();

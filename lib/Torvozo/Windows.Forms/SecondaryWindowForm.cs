@@ -156,40 +156,4 @@ namespace TorvoZo.Windows.Forms
             }
         }
     }
-
-    /// <summary>Marks the window managers whose window is a property sheet.</summary>
-    public interface IPropertySheetWindowManager
-    {
-    }
-
-    /// <summary>The window of a property sheet: the same frame, named apart.</summary>
-    public class PropertySheetForm : SecondaryWindowForm
-    {
-        public PropertySheetForm(ISecondaryWindowManager manager, Control content)
-            : base(manager, content)
-        {
-        }
-
-        /// <summary>Saves the objects of the sheet shown; SetSaved marks them saved.</summary>
-        public void SaveStorableObjects(SaveOption option)
-        {
-            Torvozo.Application.PropertySheetControl sheet = UserControl as Torvozo.Application.PropertySheetControl;
-            if (sheet == null || sheet.IsReadOnly)
-            {
-                return;
-            }
-            sheet.SaveBoundObjects();
-            if (option == SaveOption.SetSaved)
-            {
-                foreach (IStorableObject storable in sheet.BoundObjects)
-                {
-                    StorableObject saved = storable as StorableObject;
-                    if (saved != null)
-                    {
-                        saved.SetSaved();
-                    }
-                }
-            }
-        }
-    }
 }

@@ -3,19 +3,6 @@ using System;
 
 namespace TorvoZo.Windows.Forms
 {
-    public enum StandardMessageBoxIcon { None, Information, Question, Warning, Error }
-
-    public enum StandardMessageBoxButtons { None, Ok, Cancel, Yes, No, YesNo, OkCancel }
-
-
-    public class StandardMessageBoxParameters
-    {
-        public string Text { get; set; }
-        public string Caption { get; set; }
-        public StandardMessageBoxIcon StandardMessageBoxIcon { get; set; }
-        public StandardMessageBoxButtons StandardMessageBoxButtons { get; set; }
-    }
-
     public class StandardMessageBoxEventArgs : EventArgs
     {
         public StandardMessageBoxEventArgs(string text, string caption)

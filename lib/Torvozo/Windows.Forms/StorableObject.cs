@@ -3,22 +3,6 @@ using System;
 
 namespace TorvoZo.Windows.Forms
 {
-    public interface IStorableObject : ICloneable
-    {
-        event EventHandler SaveRequired;
-
-        object UniqueId { get; }
-
-        /// <summary>True while changes wait to be saved.</summary>
-        bool IsSaveRequired { get; }
-
-        void Save();
-        void Delete();
-        void Retrieve();
-    }
-
-    public enum SaveOption { None, SetSaved }
-
     public abstract class StorableObject : IStorableObject
     {
         public event EventHandler SaveRequired;

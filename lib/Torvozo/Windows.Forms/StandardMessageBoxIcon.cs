@@ -1,0 +1,7 @@
+// TorvoZo.Windows.Forms: the framework's message boxes, asked of the host like windows.
+using System;
+
+namespace TorvoZo.Windows.Forms
+{
+    public enum StandardMessageBoxIcon { None, Information, Question, Warning, Error }
+}

@@ -27,6 +27,7 @@ namespace Torvozo.CashDeskHost
             customers.DropDownItems.Add("Group pad", null, delegate { Open(new B2CParentsObjectPadWindowManager(_login, null)); });
             customers.DropDownItems.Add("Customer list", null, delegate { Open(new B2CCustomerListWindowManager(_login)); });
             customers.DropDownItems.Add("Fast group wizard", null, delegate { Open(new FastB2CCustomersAdditionalDataWindowManager(_login, null)); });
+            customers.DropDownItems.Add("Use a customer's card", null, delegate { UseCard(); });
             ToolStripMenuItem orders = new ToolStripMenuItem("Orders");
             orders.DropDownItems.Add("All orders", null, delegate { OpenOrderPad(new OrderObjectPadWindowManager(_login)); });
             orders.DropDownItems.Add("Orders of a customer", null, delegate { OpenCustomerOrders(); });
@@ -73,6 +74,41 @@ namespace Torvozo.CashDeskHost
             using (LetterConfigurationControl control = new LetterConfigurationControl(configuration))
             {
                 ShowWindow(new SecondaryWindowEventArgs(configuration, control));
+            }
+        }
+
+        /// <summary>
+        /// The cash desk's sale window: it opens a customer's sheet, whose "use card" hands one of the
+        /// customer's cards to the sale and closes the sheet and this window.
+        /// </summary>
+        private void UseCard()
+        {
+            string customerId = null;
+            using (B2CCustomerObjectPadWindowManager customerPad = new B2CCustomerObjectPadWindowManager(_login, false))
+            {
+                ShowWindow(new SecondaryWindowEventArgs(customerPad, null));
+                if (customerPad.DialogResult == DialogResult.OK && customerPad.SelectedIds.Length == 1)
+                {
+                    customerId = (string)customerPad.SelectedIds[0];
+                }
+            }
+            if (customerId == null)
+            {
+                return;
+            }
+            CardServiceManager.MyInstance.SetCapturedCardId(_login, null);
+            using (Form sale = new Form { Text = "Sale", Size = new System.Drawing.Size(300, 120), StartPosition = FormStartPosition.CenterScreen })
+            using (B2CCustomerPropertySheetWindowManager customerWindow = new B2CCustomerPropertySheetWindowManager(_login, customerId, false, true))
+            {
+                Button open = new Button { Text = "Customer's cards...", Dock = DockStyle.Fill };
+                open.Click += delegate { SecondaryWindowForm.Show(sale, new SecondaryWindowEventArgs(customerWindow, null)); };
+                sale.Controls.Add(open);
+                sale.ShowDialog(this);
+            }
+            string cardId = CardServiceManager.MyInstance.GetCapturedCardId(_login);
+            if (cardId != null)
+            {
+                MessageBox.Show("Card " + cardId + " is used for the sale.", Text);
             }
         }
 

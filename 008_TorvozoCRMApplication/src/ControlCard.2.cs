@@ -72,6 +72,7 @@ namespace Torvozo.CRMApplication
             OneToOneRelationStruct[] values = Array.ConvertAll(contracts, c => new OneToOneRelationStruct(c, c.StringRepresentation));
             _newDefaultContractToSelect = (values.Length > 0) ? values[0] : new OneToOneRelationStruct();
             oneToOneContract.FillValuesList(values);
+            oneToOneContract.Enabled = values.Length > 0;
             oneToOneContract.SelectedObject = (values.Length > 0) ? _newDefaultContractToSelect : null;
             _currentCard.ContractId = GetSelectedId(oneToOneContract);
         }

@@ -5,6 +5,7 @@ using Torvozo.Helpers;
 using Torvozo.PresentationLayer;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.Application
 {
@@ -62,11 +63,11 @@ namespace Torvozo.Application
         {
             if (configuration == null || string.IsNullOrEmpty(configuration.SmtpServer))
             {
-                return new ValidationView(false, "No mail server is configured.");
+                return new ValidationView(false, FrameworkTexts.Get(FrameworkText.NoMailServer));
             }
             if (!EMailHelper.IsEmailAddress(configuration.Sender))
             {
-                return new ValidationView(false, "The mail sender is not a valid address.");
+                return new ValidationView(false, FrameworkTexts.Get(FrameworkText.InvalidMailSender));
             }
             return new ValidationView(true);
         }

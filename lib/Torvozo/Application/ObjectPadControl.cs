@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using TorvoZo.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.Application
 {
@@ -24,14 +25,14 @@ namespace Torvozo.Application
             foreach (TypeDisplay type in pad.HandledTypes)
             {
                 TypeDisplay created = type;
-                AddButton("New " + type.SingularText, delegate
+                AddButton(FrameworkTexts.Get(FrameworkText.New) + " " + type.SingularText, delegate
                 {
                     object id = _pad.CreateObject(created.Type);
                     Reload(id ?? _pad.LastUpdatedObjectId);
                 });
             }
-            AddButton("Open", delegate { Open(); });
-            AddButton("Delete", delegate
+            AddButton(FrameworkTexts.Get(FrameworkText.Open), delegate { Open(); });
+            AddButton(FrameworkTexts.Get(FrameworkText.Delete), delegate
             {
                 if (_pad.SelectedIds.Length > 0)
                 {

@@ -9,6 +9,7 @@ using System.Linq;
 using System.Windows.Forms;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.Application
 {
@@ -138,7 +139,7 @@ namespace Torvozo.Application
         public void DeleteObject(object id)
         {
             IStorableObject storable = GetObject(id);
-            if (storable != null && HelperClass.ShowQuestionMessageBox(this, "Delete " + storable + "?", TitleText) == StandardMessageBoxButtons.Yes)
+            if (storable != null && HelperClass.ShowQuestionMessageBox(this, string.Format(FrameworkTexts.Get(FrameworkText.DeleteQuestion), storable), TitleText) == StandardMessageBoxButtons.Yes)
             {
                 storable.Delete();
             }

@@ -3,6 +3,7 @@
 using System.Windows.Forms;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.Application
 {
@@ -50,7 +51,7 @@ namespace Torvozo.Application
             }
             if (!_propertySheetControl.IsMandatoryDataFilled)
             {
-                HelperClass.ShowInformationMessageBox(this, "Mandatory data are missing.", TitleText);
+                HelperClass.ShowInformationMessageBox(this, FrameworkTexts.Get(FrameworkText.MandatoryDataMissing), TitleText);
                 return false;
             }
             _propertySheetControl.SaveBoundObjects();

@@ -4,6 +4,7 @@ using System;
 using System.ComponentModel;
 using System.Windows.Forms;
 using TorvoZo.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.PresentationLayer
 {
@@ -40,11 +41,11 @@ namespace Torvozo.PresentationLayer
         {
             private readonly AdditionalDataWindowManager _manager;
             private readonly Panel _stepPanel = new Panel { Dock = DockStyle.Fill, AutoScroll = true };
-            private readonly Button _back = new Button { Text = "< Back" };
-            private readonly Button _skip = new Button { Text = "Skip" };
-            private readonly Button _next = new Button { Text = "Next >" };
-            private readonly Button _finish = new Button { Text = "Finish" };
-            private readonly Button _cancel = new Button { Text = "Cancel" };
+            private readonly Button _back = new Button { Text = FrameworkTexts.Get(FrameworkText.Back) };
+            private readonly Button _skip = new Button { Text = FrameworkTexts.Get(FrameworkText.Skip) };
+            private readonly Button _next = new Button { Text = FrameworkTexts.Get(FrameworkText.Next) };
+            private readonly Button _finish = new Button { Text = FrameworkTexts.Get(FrameworkText.Finish) };
+            private readonly Button _cancel = new Button { Text = FrameworkTexts.Get(FrameworkText.Cancel) };
 
             public WizardControl(AdditionalDataWindowManager manager)
             {

@@ -2,6 +2,7 @@
 // add, search and delete functions.
 using System.Windows.Forms;
 using Torvozo.Application;
+using Torvozo.Internationalization;
 
 namespace Torvozo.PresentationLayer
 {
@@ -13,9 +14,9 @@ namespace Torvozo.PresentationLayer
         {
             Manager = manager;
             FlowLayoutPanel buttons = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 34 };
-            Button add = new Button { Text = "Add", Width = 90 };
+            Button add = new Button { Text = FrameworkTexts.Get(FrameworkText.Add), Width = 90 };
             add.Click += delegate { manager.AddNewControlManagers(false); };
-            Button search = new Button { Text = "Search", Width = 90 };
+            Button search = new Button { Text = FrameworkTexts.Get(FrameworkText.Search), Width = 90 };
             search.Click += delegate { manager.AddNewControlManagers(true); };
             buttons.Controls.Add(add);
             buttons.Controls.Add(search);

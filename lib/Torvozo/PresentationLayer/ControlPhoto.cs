@@ -5,6 +5,7 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.PresentationLayer
 {
@@ -18,9 +19,9 @@ namespace Torvozo.PresentationLayer
         {
             Photo = photo;
             FlowLayoutPanel buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 34 };
-            Button capture = new Button { Text = "Capture", Width = 90 };
+            Button capture = new Button { Text = FrameworkTexts.Get(FrameworkText.Capture), Width = 90 };
             capture.Click += delegate { Capture(); };
-            Button delete = new Button { Text = "Delete", Width = 90 };
+            Button delete = new Button { Text = FrameworkTexts.Get(FrameworkText.Delete), Width = 90 };
             delete.Click += delegate { Photo = null; ShowPhoto(); };
             buttons.Controls.Add(capture);
             buttons.Controls.Add(delete);

@@ -5,6 +5,7 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace Torvozo.PresentationLayer
 {
@@ -13,7 +14,7 @@ namespace Torvozo.PresentationLayer
     {
         public PhotoWindowManager()
         {
-            TitleText = "Photo";
+            TitleText = FrameworkTexts.Get(FrameworkText.Photo);
         }
     }
 }

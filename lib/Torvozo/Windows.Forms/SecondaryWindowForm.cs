@@ -3,6 +3,7 @@
 using System;
 using System.Drawing;
 using System.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace TorvoZo.Windows.Forms
 {
@@ -38,9 +39,9 @@ namespace TorvoZo.Windows.Forms
             header.Controls.Add(new Label { Text = manager.DefinitionText, Location = new Point(44, 4), Size = new Size(Width - 60, 38), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top });
 
             FlowLayoutPanel buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 36, FlowDirection = FlowDirection.RightToLeft };
-            _cancelButton.Text = "Cancel";
+            _cancelButton.Text = FrameworkTexts.Get(FrameworkText.Cancel);
             _cancelButton.Click += delegate { Manager.DialogResult = DialogResult.Cancel; DialogResult = DialogResult.Cancel; };
-            _okButton.Text = "OK";
+            _okButton.Text = FrameworkTexts.Get(FrameworkText.Ok);
             _okButton.Click += delegate { Accept(); };
             buttons.Controls.Add(_cancelButton);
             buttons.Controls.Add(_okButton);

@@ -84,16 +84,15 @@ namespace Torvozo.Application
             {
                 return;
             }
-            BindProperties();
+            // A field is editable when its label is enabled and the sheet is not read-only; in mass
+            // edition only once its label is checked. The sheet's own binding refines this.
             foreach (KeyValuePair<MassEditionLabel, Control> pair in _labelControls)
             {
                 pair.Key.MassEdition = IsMassEdition;
-                if (IsMassEdition)
-                {
-                    pair.Key.Checked = false;
-                    pair.Value.Enabled = false;
-                }
+                pair.Key.Checked = false;
+                pair.Value.Enabled = pair.Key.Enabled && !IsReadOnly && !IsMassEdition;
             }
+            BindProperties();
         }
 
         protected virtual void BindProperties()

@@ -35,6 +35,9 @@ namespace TorvoZo.Windows.Forms
             _buttonEdit.Width = 26;
             _buttonEdit.Text = ">";
             _buttonEdit.Click += delegate { if (EditButtonClicked != null) EditButtonClicked(this, EventArgs.Empty); };
+            // The buttons keep a small font of their own, so their marks fit whatever the field's font.
+            _buttonBrowse.Font = _buttonEdit.Font = new Font(FontFamily.GenericSansSerif, 7f);
+            _buttonBrowse.Padding = _buttonEdit.Padding = Padding.Empty;
             Controls.Add(_comboBox);
             Controls.Add(_buttonBrowse);
             Controls.Add(_buttonEdit);

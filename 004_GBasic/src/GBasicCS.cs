@@ -267,3 +267,16 @@ namespace GBasicCS
 		}
 	}
 }
+
+namespace GBasicCS
+{
+	/// <summary>Helpers of the programs' screens.</summary>
+	public static class Tool
+	{
+		/// <summary>Opens the text file in the system's viewer for it (a browser or text viewer).</summary>
+		public static void ShowTextFileInBrowser(string path)
+		{
+			System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(path.Replace('\\', System.IO.Path.DirectorySeparatorChar)) { UseShellExecute = true });
+		}
+	}
+}

@@ -22,6 +22,11 @@ Public Class GDeclaration
         EFPTAsked = 2 ' path is asked for at running time
         EFPTUseCurrent = 3 ' CurrentDirectory
         EFPTBuilt = 4 ' path is built base on curtrent date
+        ECONAbsoluteFilePath = EFPTFixed
+        EFPTEXE = EFPTUseCurrent
+        EFPTBuilderType = EFPTBuilt
+        EFPTDIR = EFPTAsked
+        EFPTFile = EFPTFixed
     End Enum
 
     ''' <summary>
@@ -58,6 +63,7 @@ Public Class GDeclaration
         EDOInsertUpdate = 2
         EDODelete = 3
         EDOUpdate = 4
+        EDOAdd = EDOInsert
     End Enum
 
     Public Enum EDataOperationType
@@ -210,6 +216,21 @@ Public Class GDeclaration
         ERI_CC_Bmail = 138
 		ERI_CLI_CommercialMailing = 139
 		ERI_CLI_ThirdPartMailing = 140
+        ERICNone = ERINone
+        ERISex = ERI_CLI_Sex
+        ERIGender = ERI_CLI_Sex
+        ERICMemberGender = ERI_CLI_Sex
+        ERISaleCardType = ERI_BH_CardType
+        ERICodeCurrency = ERI_SO_CurrencyCode
+        ERICreationDate = ERI_SCS_AccountingDate
+        ERILineNumber = 141
+        ERICodeImp = 142
+        ERICodeExp = 143
+        ERICodeAscii = 144
+        ERICodeSeason = 145
+        ERIDayType = 146
+        ERIAccountType = 147
+        ERICSaleCodeValidityReason = 148
 	End Enum
 
 	''' <summary>
@@ -331,6 +352,7 @@ Public Class GDeclaration
         EDTNum = 1
         EDTDate = 2
         EDTBit = 3
+        EDBoolean = EDTBit
     End Enum
 
     ''' <summary>
@@ -349,6 +371,15 @@ Public Class GDeclaration
         EBITOrderCode = 8
         EBITFamilyCode = 9
         EBITPaymentOrderCode = 10
+        EBITConst = EBITConstValue
+        EBITField = EBITFieldLinked
+        EBITFirstLetter = EBITFieldX
+        EBITBKVariable = EBITFilePrefix
+        EBITPages = EBITNow
+        EBITSCACode = EBITClientCode
+        EBITSCCCode = EBITOrderCode
+        EBITPrinterCode = EBITFamilyCode
+        EBITPrinterSerialNumber = EBITPaymentOrderCode
     End Enum
 
     ''' <summary>
@@ -388,12 +419,17 @@ Public Class GDeclaration
         EONRefInfo = 5
         EONBuilder = 6
 		EONTaskImp = 7
+        EONDataOperation = 8
+        EONTypeImpTask = 9
+        EONTaskStartType = 10
 	End Enum
 
     Public Enum ETaskImpType
         ETITNone = 0
         ETITShellCmd = 1
         ETITDeteteFile = 2
+        ETIPTaskType_Program = ETITShellCmd
+        ETIPTaskType_Call = 3
     End Enum
 
     ''' <summary>
@@ -446,6 +482,45 @@ Public Class GDeclaration
         EGMFirstTransaction = 21
         EGMOtherValue = 22
         EGMParameters = 23
+    End Enum
+
+
+    ' Other names of message groups and data types that some files use.
+    Public Enum EMessageType
+        EMT_ImportType = EGGIMPDomain.EGGIMPDTypeImp
+        EMT_Form = EGGIMPDomain.EGGIMPDfrmLine
+    End Enum
+
+    Public Enum EMType
+        EMTypeImp = EGGIMPDomain.EGGIMPDTypeImp
+    End Enum
+
+    Public Enum EDomain
+        EDOBuilderItemType = EGGIMPDomain.EGGIMPDBuilderItemType
+    End Enum
+
+    Public Enum EMessageGroup
+        EMGSaleCards = 41
+    End Enum
+
+    Public Enum EFieldValueType
+        EFVTBoolean = EDataType.EDTBit
+    End Enum
+
+    Public Enum EFieldType
+        EFTBoolean = EDataType.EDTBit
+        EFTMoney = EDataType.EDTNum
+    End Enum
+
+    ' The error levels of GBasic, under the name some files give them.
+    Public Enum EErrorLevel
+        NoError = GBasic.GDeclaration.EErrorLevel.NoError
+        EELError = GBasic.GDeclaration.EErrorLevel.EELError
+        ELError = GBasic.GDeclaration.EErrorLevel.EELError
+        EEError = GBasic.GDeclaration.EErrorLevel.EEError
+        EERROR = GBasic.GDeclaration.EErrorLevel.EEError
+        EEMajor = GBasic.GDeclaration.EErrorLevel.EEMajor
+        ERLFatal = GBasic.GDeclaration.EErrorLevel.ERLFatal
     End Enum
 
 End Class

@@ -97,4 +97,15 @@ Module GGlobal
             Application.DoEvents()
         End If
     End Sub
+
+    ' The message groups that frmWorking reads, as GDeclaration.EGGIMPDomain numbers them.
+    Public Enum EMessageId
+        EMsgImportFunction = EGGIMPDomain.EGGIMPDfrmWorking
+        EMsgCommon = EGGIMPDomain.EGGIMPDfrmWorking
+    End Enum
+
+    Public Enum ECommonMessageId
+        ECommonTrace = 8
+        ECommonSummuary = 9
+    End Enum
 End Module

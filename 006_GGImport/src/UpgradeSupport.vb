@@ -14,4 +14,11 @@ Module UpgradeSupport
     Friend GSaleGSLGlobal_definst As New GSale.GSLGlobal()
     Friend GUIGUIGlobal_definst As New GUI.GUIGlobal()
     Friend GGPLApplication_definst As New GPLApplication.GGPLApplication()
+
+    Friend Class Modules
+        ''' <summary>The form's icon, or the import tool's when the form has none.</summary>
+        Public Shared Function GeskiConvertIcon(ByVal Icon As System.Drawing.Icon) As System.Drawing.Icon
+            Return If(Icon, GGPLApplication_definst.GetApplicationIcon(GPLApplication.ApplicationEnum.EImport))
+        End Function
+    End Class
 End Module

@@ -47,7 +47,7 @@ Friend Class frmBatch
 
     Dim AllowUpd As Boolean
     Private formLoaded As Boolean
-    Private oldAtomicity As GGImport.EAtomicity
+    Private oldAtomicity As GGImport.GDeclaration.EAtomicity
     Public Sub Init(ByRef pBatch As GGImport.GBatch)
         Batch = pBatch
     End Sub
@@ -145,22 +145,22 @@ Friend Class frmBatch
                 If GCreate Then
                     Batch.Code.Value = mskCode.Text
                     Batch.CompanyCode.Value = GGIMPI.Cashier.CompanyCode.Value
-                    result = Batch.AddNew()
+                    result = Batch.AddNew(False)
                 Else
-                    result = Batch.Update
+                    result = Batch.Update(False)
                 End If
             End If
             If result Then
                 ' Links are removed and rewritten from the grid on every save, so the stored order
                 ' always equals the row order. All steps share one transaction and EndTransaction
                 ' receives the overall result.
-                result = MBatch.UnlinkAllImportFromBatch(Batch)
+                result = MBatch.UnlinkAllImportFromBatch(Batch, False)
             End If
             If result Then
                 For I = 0 To nbList - 1
                     tmpImport.Value = XTab.Value(I, CCODE)
                     ' Positions are 1-based: three rows are linked as 1, 2, 3.
-                    result = MBatch.LinkImportToBatch(Batch, tmpImport, I + 1)
+                    result = MBatch.LinkImportToBatch(Batch, tmpImport, I + 1, False)
                     If Not result Then
                         Exit For
                     End If
@@ -314,7 +314,7 @@ Friend Class frmBatch
 
         ' formLoaded stays False while the controls are filled, so the archive-path handler
         ' neither marks the form modified nor scans the history folders.
-        oldAtomicity = GGImport.EAtomicity.EABatch
+        oldAtomicity = GGImport.GDeclaration.EAtomicity.EABatch
         formLoaded = False
 
         LoadMessage()

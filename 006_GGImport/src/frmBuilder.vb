@@ -149,13 +149,13 @@ Friend Class frmBuilder
                 If GCreate Then
                     Builder.Code.Value = mskCode.Text
                     Builder.CompanyCode.Value = GGIMPI.Cashier.CompanyCode.Value
-                    OK = Builder.AddNew()
+                    OK = Builder.AddNew(False)
                 Else
-                    OK = Builder.Update()
+                    OK = Builder.Update(False)
                 End If
                 ' This result replaces the one from AddNew or Update, so only SaveAllItem's
                 ' outcome reaches EndTransaction and the check below.
-                OK = Builder.SaveAllItem()
+                OK = Builder.SaveAllItem(False)
 
                 ' The same OK value decides how the transaction ends and whether the form closes
                 ' or shows the error.

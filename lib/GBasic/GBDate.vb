@@ -21,4 +21,44 @@ Public Class GBDate
    Public Function DateTimeVBtoSQL(ByVal BaseType As EBaseType) As String
       Return Literal(BaseType, "yyyyMMdd HH:mm:ss", "yyyy-MM-dd HH:mm:ss")
    End Function
+
+   Public Sub SetDateNull()
+      Value = Date.MinValue
+   End Sub
+
+   ''' <summary>The date as the user reads it (short date of the current culture); "" when unset.</summary>
+   Public Function DateFormatString() As String
+      Return If(Value = Date.MinValue, "", Value.ToString("d"))
+   End Function
+
+   Public Function DateTimeFormatString() As String
+      Return If(Value = Date.MinValue, "", Value.ToString("G"))
+   End Function
+
+   Private Shared Function DateOf(ByVal d As Object) As Date
+      If TypeOf d Is GBDate Then Return CType(d, GBDate).Value
+      Return CDate(d)
+   End Function
+
+   Public Function IsSupOrEgalTo(ByVal Other As Object) As Boolean
+      Return Value.Date >= DateOf(Other).Date
+   End Function
+
+   Public Function IsInfOrEgalTo(ByVal Other As Object) As Boolean
+      Return Value.Date <= DateOf(Other).Date
+   End Function
+
+   ''' <summary>The date in s, read as written in the culture (the current culture when empty).</summary>
+   Public Shared Function StringToDate(ByVal s As String, ByVal CultureName As String) As Date
+      Dim c As Globalization.CultureInfo = If(String.IsNullOrEmpty(CultureName), Globalization.CultureInfo.CurrentCulture, New Globalization.CultureInfo(CultureName))
+      Return Date.Parse(s.Trim(), c)
+   End Function
+
+   Public Function DateIsNull() As Boolean
+      Return Value = Date.MinValue
+   End Function
+
+   Public Function StartOfDay() As Date
+      Return Value.Date
+   End Function
 End Class

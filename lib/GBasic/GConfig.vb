@@ -134,4 +134,9 @@ Public Class GConfig
       End Try
       Return True
    End Function
+
+   ''' <summary>ReadString that, with bWarn False, reports nothing more than its result.</summary>
+   Public Function ReadString(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String, ByRef Value As String, ByVal bWarn As Boolean) As Boolean
+      Return ReadString(Section, Key, DefaultValue, Value)
+   End Function
 End Class

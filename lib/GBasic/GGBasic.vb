@@ -27,4 +27,77 @@ Public Class GGBasic
       FilePath = If(i >= 0, Path.Substring(0, i), "")
       FileName = Path.Substring(i + 1)
    End Sub
+
+   Public Enum EInitMessages
+      ERIMessage
+      ERIDataBase
+   End Enum
+
+   Public FSystem As New GFSystem
+   Public SQLConverter As New GSQLConverter
+   ''' <summary>The user's language (1 is the message files' own); the login of the database, if any.</summary>
+   Public Language As Integer = 1
+   Public UserName As String = ""
+   Public Password As String = ""
+   ''' <summary>The label of the season being worked on; the suite works on the current one.</summary>
+   Public ActiveSeasonLabel As String = CStr(Year(Now))
+   Public IsSeasonCurrent As Boolean = True
+   Private LastInternalRef As Long
+
+   ''' <summary>The text of an init failure, completed by the name of what failed.</summary>
+   Public Shared Function MessageForInit(ByVal Which As EInitMessages) As String
+      Return If(Which = EInitMessages.ERIMessage, "Cannot read the message file of", "Cannot open the database")
+   End Function
+
+   ''' <summary>Records an init failure in Error and on the error output.</summary>
+   Public Sub ErrorInitMessage(ByVal Text As String, ByVal ClassName As String, ByVal Method As String, ByVal Info As String)
+      [Error].InitWithString(Text, GDeclaration.EErrorLevel.ERLFatal, ClassName, Method, Info, [Error].System)
+      Console.Error.WriteLine(Text & " (" & ClassName & "." & Method & ") " & [Error].System)
+   End Sub
+
+   Public Function ReplaceAllSubString(ByVal Text As String, ByVal Find As String, ByVal ReplaceWith As String) As String
+      If String.IsNullOrEmpty(Text) OrElse String.IsNullOrEmpty(Find) Then Return Text
+      Return Text.Replace(Find, ReplaceWith)
+   End Function
+
+   ''' <summary>A text written into a report formula between single quotes.</summary>
+   Public Function VBtoCR(ByVal Text As String) As String
+      Return If(Text, "").Replace("'", "''")
+   End Function
+
+   ''' <summary>A new unique reference: the time in ticks, growing at each call.</summary>
+   Public Function InternalRef() As String
+      SyncLock Me
+         LastInternalRef = Math.Max(LastInternalRef + 1, Date.UtcNow.Ticks \ 1000)
+         Return CStr(LastInternalRef)
+      End SyncLock
+   End Function
+
+   Public Function FileIsAccessible(ByVal Path As String, Optional ByVal bWrite As Boolean = False) As Boolean
+      Return File.Exists(Path)
+   End Function
+
+   Public Function DirIsAccessible(ByVal Path As String, Optional ByVal bWrite As Boolean = False) As Boolean
+      Return Directory.Exists(Path)
+   End Function
+
+   Public Function MakeDirectory(ByVal Path As String) As Boolean
+      Try
+         Directory.CreateDirectory(Path)
+      Catch ex As Exception
+         [Error].SetError(ErrEnumeration.gDEFile, ex.Message)
+         Return False
+      End Try
+      Return True
+   End Function
+
+   Public Function DeleteAllDirectory(ByVal Path As String) As Boolean
+      Try
+         If Directory.Exists(Path) Then Directory.Delete(Path, True)
+      Catch ex As Exception
+         [Error].SetError(ErrEnumeration.gDEFile, ex.Message)
+         Return False
+      End Try
+      Return True
+   End Function
 End Class

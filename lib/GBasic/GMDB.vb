@@ -77,15 +77,26 @@ Public Class GMDB
       Return True
    End Function
 
-   Public Sub BeginTransaction()
-      Transaction = Connection.BeginTransaction()
-   End Sub
+   Public Function BeginTransaction() As Boolean
+      Try
+         Transaction = Connection.BeginTransaction()
+      Catch ex As Exception
+         Return Fail(ex)
+      End Try
+      Return True
+   End Function
 
-   Public Sub EndTransaction(ByVal bCommit As Boolean)
-      If Transaction Is Nothing Then Return
-      If bCommit Then Transaction.Commit() Else Transaction.Rollback()
-      Transaction = Nothing
-   End Sub
+   Public Function EndTransaction(ByVal bCommit As Boolean) As Boolean
+      If Transaction Is Nothing Then Return True
+      Try
+         If bCommit Then Transaction.Commit() Else Transaction.Rollback()
+      Catch ex As Exception
+         Return Fail(ex)
+      Finally
+         Transaction = Nothing
+      End Try
+      Return True
+   End Function
 
    ''' <summary>Writes the bytes into the column of the rows that whereClause selects.</summary>
    Public Function UpdateBlob(ByVal Table As String, ByVal Column As String, ByVal whereClause As String, ByVal Data() As Byte) As Boolean
@@ -106,4 +117,9 @@ Public Class GMDB
          Connection = Nothing
       End If
    End Sub
+
+   ''' <summary>Opens the DSN with the login it names.</summary>
+   Public Function Init(ByVal DSN As String) As Boolean
+      Return Init(DSN, EDBJob.MANUAL, "", "", False)
+   End Function
 End Class

@@ -35,6 +35,20 @@ Public Class GMDBResultSet
    Public Sub Close()
       Table = New DataTable
    End Sub
+
+   ''' <summary>The current row's values by column name (lower case), for copying into an object.</summary>
+   Public ReadOnly Property CurrentRow As DataRow
+      Get
+         Return Table.Rows(Position)
+      End Get
+   End Property
+
+   ''' <summary>All the rows, for a grid to show.</summary>
+   Public ReadOnly Property DataTable As DataTable
+      Get
+         Return Table
+      End Get
+   End Property
 End Class
 
 ''' <summary>One column of the current row.</summary>

@@ -1,6 +1,7 @@
 ''' <summary>The applications of the platform.</summary>
 Public Enum ApplicationEnum
    GTSKPhoto
+   EImport
 End Enum
 
 ''' <summary>The platform's application services: the running application's name and icon.</summary>

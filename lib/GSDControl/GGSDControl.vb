@@ -10,7 +10,7 @@ Public Class GGSDControl
    Public Function Init() As Boolean
       Dim rs As GMDBResultSet = Nothing
       MDB = New GMDB
-      If MDB.Init(GDGlobal.GD.DSN, GDeclaration.EDBJob.MANUAL, "", "", False) = False Then
+      If MDB.Init(GDGlobal.GD.DSN, GBasic.GDeclaration.EDBJob.MANUAL, "", "", False) = False Then
          MDB = Nothing
          Return False
       End If
@@ -34,6 +34,22 @@ Public Class GGSDControl
          MDB = Nothing
       End If
    End Sub
+   ''' <summary>The tickets linked to the access references (table G7Link); a reference of -1 is not given.</summary>
+   Public Function FindG7Link(ByVal RefRight As Integer, ByVal RefLeft As Integer) As GDeclaration.FindG7LinkAnswer
+      Dim answer As New GDeclaration.FindG7LinkAnswer, rs As GMDBResultSet = Nothing
+      Dim tickets As New List(Of GTicketCodeUsage)
+      If MDB.ExecuteQueryWithResultNoNbr("SELECT TicketCode, Usage FROM G7Link WHERE (RefRight=? OR ?=-1) AND (RefLeft=? OR ?=-1) ORDER BY TicketCode", rs, RefRight, RefRight, RefLeft, RefLeft) Then
+         While Not rs.EOF
+            Dim t As New GTicketCodeUsage(RTrim(CStr(rs.rdoColumns("TicketCode").Value)), "")
+            t.Usage = CStr(rs.rdoColumns("Usage").Value)
+            tickets.Add(t)
+            rs.MoveNext()
+         End While
+      End If
+      answer.Tickets = tickets
+      answer.Success = tickets.Count > 0
+      Return answer
+   End Function
 End Class
 
 ''' <summary>The settings shared by the access-control components.</summary>

@@ -11,4 +11,13 @@ Public Class GGUI
       Next
       Return Nothing
    End Function
+
+   ''' <summary>Asks for a folder, starting at Path; "" when the user gives up.</summary>
+   Public Shared Function ShowFolders(ByVal Path As String, Optional ByVal Owner As Object = Nothing) As String
+      Using d As New System.Windows.Forms.FolderBrowserDialog
+         d.SelectedPath = Path
+         If d.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return ""
+         Return d.SelectedPath
+      End Using
+   End Function
 End Class

@@ -1,0 +1,36 @@
+''' <summary>A file named by Path: its name, prefix (name without extension), copy and delete.</summary>
+Public Class GBasicFile
+   Public Path As String = ""
+
+   Public Function GetName() As String
+      Return IO.Path.GetFileName(Path.Replace("\"c, "/"c))
+   End Function
+
+   Public Function GetPrefix() As String
+      Return IO.Path.GetFileNameWithoutExtension(Path.Replace("\"c, "/"c))
+   End Function
+
+   Public Function IsAccessible() As Boolean
+      Return File.Exists(Path)
+   End Function
+
+   Public Function Copy(ByVal Destination As String, ByVal Overwrite As Boolean) As Boolean
+      Try
+         File.Copy(Path, Destination, Overwrite)
+      Catch ex As Exception
+         GBGlobal.GB.Error.SetError(ErrEnumeration.gDEFile, ex.Message)
+         Return False
+      End Try
+      Return True
+   End Function
+
+   Public Function Delete() As Boolean
+      Try
+         If File.Exists(Path) Then File.Delete(Path)
+      Catch ex As Exception
+         GBGlobal.GB.Error.SetError(ErrEnumeration.gDEFile, ex.Message)
+         Return False
+      End Try
+      Return True
+   End Function
+End Class

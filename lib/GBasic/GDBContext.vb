@@ -1,0 +1,3 @@
+''' <summary>The base of the classes that work on the suite's databases.</summary>
+Public Class GDBContext
+End Class

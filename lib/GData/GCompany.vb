@@ -1,0 +1,25 @@
+''' <summary>A company (table Company) and the rights given to it (table CompanyRight).</summary>
+Public Class GCompany
+   Inherits GDataObject
+
+   Public Code As New GBasic.GBString
+   Public Name As New GBasic.GBString
+
+   Protected Overrides ReadOnly Property TableName() As String
+      Get
+         Return "Company"
+      End Get
+   End Property
+
+   Protected Overrides ReadOnly Property KeyFields() As String()
+      Get
+         Return New String() {"Code"}
+      End Get
+   End Property
+
+   ''' <summary>True when the company holds the right.</summary>
+   Public Function Allow(ByVal RightCode As String) As Boolean
+      Dim rs As GBasic.GMDBResultSet = Nothing
+      Return Database.ExecuteQueryWithResultNoNbr("SELECT RightCode FROM CompanyRight WHERE CompanyCode=? AND RightCode=?", rs, Code.Value, RightCode) AndAlso Not rs.EOF
+   End Function
+End Class

@@ -1,0 +1,20 @@
+''' <summary>A price group (table PriceGroup).</summary>
+Public Class GPriceGroup
+   Inherits GDataObject
+
+   Public CompanyCode As New GBasic.GBString
+   Public Code As New GBasic.GBString
+   Public Label As New GBasic.GBString
+
+   Protected Overrides ReadOnly Property TableName() As String
+      Get
+         Return "PriceGroup"
+      End Get
+   End Property
+
+   Protected Overrides ReadOnly Property KeyFields() As String()
+      Get
+         Return New String() {"CompanyCode", "Code"}
+      End Get
+   End Property
+End Class

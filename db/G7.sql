@@ -9,3 +9,112 @@ CREATE TABLE SDCommonConfig (RegionId integer, SqlLogin varchar(60), SqlPassword
 INSERT INTO SDCommonConfig VALUES (0, 'postgres', '', 0, 0);
 CREATE TABLE SDSkiCompany (CompanyCode varchar(10) PRIMARY KEY, DAZServer varchar(60), DAZDatabase varchar(60));
 INSERT INTO SDSkiCompany VALUES ('01', '127.0.0.1', 'SD370');
+
+-- GGImport (006): the login's company, cashier and cash desk with their rights, the pick lists, the season and
+-- the tables its workers write (one column per member of the GData, GGCLient and GSale objects).
+CREATE TABLE Company (Code varchar(255), Name varchar(255));
+CREATE TABLE Cashier (CompanyCode varchar(255), Code varchar(255), Name varchar(255), Surname varchar(255));
+CREATE TABLE CashDesk (CompanyCode varchar(255), Code varchar(255), Label varchar(255), CashDeskModel_Code 
+  varchar(255));
+CREATE TABLE ContractCustomer (AccountCode varchar(255), AccountCompanyCode varchar(255), ActCalendar_Code 
+  varchar(255), ActCalendar_CompanyCode varchar(255), ActCalendar_Type varchar(255), ActivityCode varchar(255), 
+  Address1 varchar(255), Address2 varchar(255), Address3 varchar(255), BAddress1 varchar(255), BAddress2 varchar(255), 
+  BAddress3 varchar(255), BContactName varchar(255), BCountry varchar(255), BFaxNumber varchar(255), BMail 
+  varchar(255), BPostCode varchar(255), BTelephonNumber varchar(255), BTown varchar(255), BigDeliveryNote integer, 
+  BillingPeriod varchar(255), BillingPeriod_CompanyCode varchar(255), CashDeskPayment varchar(255), Code varchar(255), 
+  Comment varchar(255), CompanyCode varchar(255), ContactJob varchar(255), ContactName varchar(255), ContactSurName 
+  varchar(255), ContractType integer, Contract_Code varchar(255), Contract_CompanyCode varchar(255), Country 
+  varchar(255), CustomerType varchar(255), CustomerType_CompanyCode varchar(255), DateOfPayment varchar(255), 
+  DateOfPaymentType varchar(255), DateOfPaymentType_CompanyCode varchar(255), DateOfPayment_CompanyCode varchar(255), 
+  DefaultPayment varchar(255), DefaultPayment_CompanyCode varchar(255), DeliveryNoteCopyQuantity smallint, 
+  DeliveryNoteValid varchar(255), DunningDate_Code varchar(255), DunningDate_CompanyCode varchar(255), ExternalRef 
+  varchar(255), FaxNumber varchar(255), Group_Code varchar(255), Group_CompanyCode varchar(255), Group_Type 
+  varchar(255), InsertDate timestamp, InvoicingWithGroup varchar(255), LegalStatus varchar(255), Mail varchar(255), 
+  Name varchar(255), Nationality varchar(255), Nationality_CompanyCode varchar(255), NumberOfVoucher varchar(255), 
+  OrderEntry varchar(255), PaymentGroup_Code varchar(255), PaymentGroup_CompanyCode varchar(255), PaymentGroup_Type 
+  varchar(255), PostCode varchar(255), SmallDeliveryNote integer, SortOrder smallint, TaxID varchar(255), 
+  TelephonNumber varchar(255), Town varchar(255), UpdateDate timestamp, Valid smallint);
+CREATE TABLE InfoList (Code varchar(255), CompanyCode varchar(255), Label varchar(255));
+CREATE TABLE InfoListItem (Code varchar(255), CompanyCode varchar(255), InfoList_Code varchar(255), Label 
+  varchar(255));
+CREATE TABLE Ticket (Code varchar(255), Label varchar(255), MinUnit smallint, TaxCode varchar(255), CompanyCode 
+  varchar(255), Usage smallint, Price double precision, PriceGroup_Code varchar(255), ValidityDays smallint);
+CREATE TABLE PriceGroup (CompanyCode varchar(255), Code varchar(255), Label varchar(255));
+CREATE TABLE DConfig (StartDate timestamp, EndDate timestamp, FrenchFiscalRule smallint, TermPayment_Code 
+  varchar(255));
+CREATE TABLE TCurrency (CompanyCode varchar(255), Code varchar(255), CurrencyFormat varchar(255), Decimals smallint, 
+  Main smallint, Label varchar(60));
+CREATE TABLE Client (Address1 varchar(255), Address2 varchar(255), Address3 varchar(255), Address4 varchar(255), 
+  BirthDate timestamp, CExternalRef varchar(255), ClientType varchar(255), Code varchar(255), Comment varchar(255), 
+  CommercialMailing smallint, CompanyCode varchar(255), ContractCustomer_Code varchar(255), 
+  ContractCustomer_CompanyCode varchar(255), Country_ListCode varchar(255), FaxNumber varchar(255), Heading_ListCode 
+  varchar(255), IdentityNum varchar(255), Identity_ListCode varchar(255), InsertDate timestamp, Mail varchar(255), 
+  Mailing smallint, MobilNumber varchar(255), NPAI smallint, Name varchar(255), Nationality_ListCode varchar(255), 
+  PostCode varchar(255), Sex varchar(255), SurName varchar(255), TelephonNumber varchar(255), ThirdPartMailing 
+  smallint, Town varchar(255), UpdateDate timestamp, Valid smallint);
+CREATE TABLE Family (Code varchar(255), CompanyCode varchar(255), FExternalRef varchar(255), FamilyType_ListCode 
+  varchar(255), Label varchar(255), Mailing smallint);
+CREATE TABLE Member (Client_Code varchar(255), CompanyCode varchar(255), FamilyChef smallint, FamilyLink_ListCode 
+  varchar(255), Family_Code varchar(255));
+CREATE TABLE BadgeHisto (CardSystemCode smallint, CardType smallint, CashState_InternalRef varchar(255), CauseDate 
+  timestamp, Cause_ListCode varchar(255), Client_Code varchar(255), CompanyCode varchar(255), ContractCode 
+  varchar(255), DeliveryDate timestamp, EndValidityDate timestamp, InternalRef varchar(255), Manual varchar(255), 
+  NumBadge varchar(255), Valid smallint);
+CREATE TABLE COrder (Address1 varchar(255), Address2 varchar(255), Address3 varchar(255), Client_Code varchar(255), 
+  Code varchar(255), Comment varchar(255), CompanyCode varchar(255), Country_ListCode varchar(255), ExpectedSaleDate 
+  timestamp, ExternalRef varchar(255), OrderDate timestamp, OrderSource_ListCode varchar(255), PostCode varchar(255), 
+  SaleCashDeskModel varchar(255), SendToHome smallint, Status_ListCode varchar(255), TotalAmount double precision, Town 
+  varchar(255));
+CREATE TABLE SOOrder (Amount double precision, ClientCompanyCode varchar(255), Client_Code varchar(255), CompanyCode 
+  varchar(255), Deposit smallint, EndValidityDate timestamp, ExternalRef varchar(255), InsertNum smallint, InternalRef 
+  bigint, MainCurrencyCode varchar(255), MainInternalRef bigint, OrderCompanyCode varchar(255), Order_Code 
+  varchar(255), PriceGroupCode varchar(255), Quantity smallint, StartValidityDate timestamp, TaxRate double precision, 
+  TicketCode varchar(255), TicketCompanyCode varchar(255), TicketLabel varchar(255), TicketMinUnit smallint, 
+  TicketPrice double precision, TicketUsage smallint);
+CREATE TABLE SMIOrder (Companycode varchar(255), Info varchar(255), InternalRef bigint, MoreInfoCode varchar(255), 
+  MoreInfoCompanyCode varchar(255), NumOrder smallint, Order_Code varchar(255), SOOrder_InternalRef bigint);
+CREATE TABLE PaymentOrder (Amount double precision, Client_Code varchar(255), Code varchar(255), Comment 
+  varchar(255), CompanyCode varchar(255), CurrencyAmount double precision, CurrencyCode varchar(255), 
+  Currency_CompanyCode varchar(255), EndValidityDate timestamp, ExternalRef varchar(255), MainCurrencyCode 
+  varchar(255), MainCurrency_CompanyCode varchar(255), PaymentDate timestamp, PaymentTypeCode varchar(255), 
+  Payment_CompanyCode varchar(255));
+CREATE TABLE CConfig (CompanyCode varchar(255), InfoListCause varchar(255), InfoListCountry varchar(255), 
+  FamilyLinkList varchar(255), FamilyTypeList varchar(255), OrderSourceList varchar(255), OrderStatusList varchar(255));
+CREATE TABLE SCashState (AccountingDate timestamp, CashDeskCode varchar(255), CashDeskModelCode varchar(255), 
+  UserCode varchar(255), CompanyCode varchar(255), InternalRef varchar(255), Stopped smallint, Signature varchar(255));
+CREATE TABLE SOperation (Amount double precision, Amountlabel varchar(255), ClientCode varchar(255), 
+  ClientCompanyCode varchar(255), CompanyCode varchar(255), ContractCustomerCode varchar(255), CurrencyAmount double 
+  precision, CurrencyCode varchar(255), Deposit smallint, Difference double precision, EndValidityDate timestamp, 
+  ExternalRef varchar(255), InternalRef bigint, Label varchar(255), LinkQuantity smallint, NumFirstTicket integer, 
+  OperationDate timestamp, OperationType integer, OrderCode varchar(255), OrderCompanyCode varchar(255), 
+  PaymentTypeCode varchar(255), PriceGroupCode varchar(255), Quantity smallint, SCashState_InternalRef varchar(255), 
+  StartValidityDate timestamp, TaxRate double precision, TicketCode varchar(255), TicketCompanyCode varchar(255), 
+  TicketLabel varchar(255), TicketMinUnit smallint, TicketPrice double precision, TransactionCode integer, Usage 
+  smallint, Voucher varchar(255));
+CREATE TABLE SSaleMoreInfo (Code varchar(255), CompanyCode varchar(255), Info varchar(255), InternalRef bigint, 
+  NumOrder smallint, Quantity smallint, SCashState_InternalRef varchar(255), SOperation_InternalRef bigint, Store 
+  smallint);
+CREATE TABLE SPaymentMoreInfo (Code varchar(255), CompanyCode varchar(255), Info varchar(255), SCashState_InternalRef 
+  varchar(255), SOperation_InternalRef bigint);
+CREATE TABLE CompanyRight (CompanyCode varchar(10), RightCode varchar(40));
+CREATE TABLE CashierRight (CompanyCode varchar(10), Cashier_Code varchar(10), RightCode varchar(40));
+CREATE TABLE CashDeskModel (CompanyCode varchar(10), Code varchar(10), Label varchar(60));
+CREATE TABLE PaymentType (CompanyCode varchar(10), Code varchar(10), Label varchar(60));
+CREATE TABLE MoreInfo (CompanyCode varchar(10), Code varchar(10), Label varchar(60));
+CREATE TABLE Account (CompanyCode varchar(10), Code varchar(10), Label varchar(60));
+CREATE TABLE TaxRate (CompanyCode varchar(10), TaxCode varchar(10), StartDate timestamp, Rate double precision);
+CREATE TABLE G7Link (RefRight integer, RefLeft integer, TicketCode varchar(20), Usage smallint);
+INSERT INTO Company VALUES ('01', 'Demo company');
+INSERT INTO CompanyRight VALUES ('01', 'SCRMOrderManagement');
+INSERT INTO Cashier VALUES ('01', 'C1', 'Admin', 'Import');
+INSERT INTO CashierRight VALUES ('01', 'C1', 'SIUpdate');
+INSERT INTO CashDeskModel VALUES ('01', 'M1', 'Main desk model');
+INSERT INTO CashDesk VALUES ('01', 'D1', 'Main desk', 'M1');
+INSERT INTO DConfig VALUES ('2026-01-01', '2027-12-31', 0, '');
+INSERT INTO TCurrency VALUES ('01', 'EUR', '0.00', 2, 1, 'Euro');
+INSERT INTO PaymentType VALUES ('01', 'CASH', 'Cash'), ('01', 'CARD', 'Card');
+INSERT INTO PriceGroup VALUES ('01', 'PUB', 'Public');
+INSERT INTO TaxRate VALUES ('01', 'T1', '2000-01-01', 5.5);
+INSERT INTO Ticket VALUES ('DAY', 'Day pass', 1, 'T1', '01', 1, 30, 'PUB', 1);
+INSERT INTO MoreInfo VALUES ('01', 'NOTE', 'Note');
+INSERT INTO Account VALUES ('01', 'A1', 'Main account');

@@ -419,9 +419,9 @@ Public Class GDeclaration
         EONRefInfo = 5
         EONBuilder = 6
 		EONTaskImp = 7
-        EONDataOperation = 8
-        EONTypeImpTask = 9
-        EONTaskStartType = 10
+        EONDataOperation = EGGIMPDomain.EGGIMPDDataOperation
+        EONTypeImpTask = EGGIMPDomain.EGGIMPDTaskImpType
+        EONTaskStartType = EGGIMPDomain.EGGIMPDTaskStartType
 	End Enum
 
     Public Enum ETaskImpType

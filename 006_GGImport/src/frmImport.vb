@@ -940,17 +940,17 @@ cmdDeleteClick_Error:
         cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBAcceptKey, GUI.GDeclaration.EGGUIDglobalMessages))
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBCancelKey, GUI.GDeclaration.EGGUIDglobalMessages))
 
-        msgFilePath = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.EmsgFilePath))
-        msgDefaultFileDir = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.EmsgDefaultFileDir))
+        msgFilePath = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.EmsgFilePath))
+        msgDefaultFileDir = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.EmsgDefaultFileDir))
         ' The builder label gets an access-key prefix and the same " :" suffix as the other field
         ' labels.
         msgPathBuilder = "&" & GGlobal.MMsg.GetSingleObjectName(EObjectName.EONBuilder, True) & " :"
 
-        lblDataOperation.Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.ElblDataOperation))
-        SSTab1.TabPages.Item(TABSECTION).Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.EfraSection))
+        lblDataOperation.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblDataOperation))
+        SSTab1.TabPages.Item(TABSECTION).Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.EfraSection))
         SSTab1.TabPages.Item(TABPARAM).Text = GGlobal.MMsg.GetGlobalMessage(EGlobalMessage.EGMParameters, True)
 
-        SSTab1.TabPages.Item(TABTASK).Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.EtabTask))
+        SSTab1.TabPages.Item(TABTASK).Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.EtabTask))
 
         'to load the Grid TASK
         List.Columns(CTASKTYPE).Caption = GGlobal.MMsg.GetTaskImpProperty(ETaskImpProperty.ETIPTaskType, True)
@@ -961,14 +961,14 @@ cmdDeleteClick_Error:
         cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBDeleteRecordKey, GUI.GDeclaration.EGGUIDglobalMessages))
         lblMove.Text = GGlobal.MMsg.GetGlobalMessage(EGlobalMessage.EGMMoveItem, False)
 
-        optSectionNum.Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.ElblFirstLineNumber))
+        optSectionNum.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblFirstLineNumber))
 
-        lblLastLineNumber.Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.ElblLastLineNumber))
+        lblLastLineNumber.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblLastLineNumber))
 
-        optSectionTag.Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.ElblStartSectionTag))
-        lblEndSectionTag.Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.ElblEndSectionTag))
+        optSectionTag.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblStartSectionTag))
+        lblEndSectionTag.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblEndSectionTag))
 
-        lblFilePathType.Text = GGlobal.MMessage.FindMessage(EObjectName.EONImport, CShort(EfrmExport.ElblFilePathType))
+        lblFilePathType.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblFilePathType))
 
     End Sub
 

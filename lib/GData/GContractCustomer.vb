@@ -52,7 +52,7 @@ Public Class GContractCustomer
    Public Group_Code As New GBasic.GBString
    Public Group_CompanyCode As New GBasic.GBString
    Public Group_Type As New GBasic.GBString
-   Public InsertDate As New GBasic.GBString
+   Public InsertDate As New GBasic.GBDate
    Public InvoicingWithGroup As New GBasic.GBString
    Public LegalStatus As New GBasic.GBString
    Public Mail As New GBasic.GBString
@@ -70,7 +70,7 @@ Public Class GContractCustomer
    Public TaxID As New GBasic.GBString
    Public TelephonNumber As New GBasic.GBString
    Public Town As New GBasic.GBString
-   Public UpdateDate As New GBasic.GBString
+   Public UpdateDate As New GBasic.GBDate
    Public Valid As New GBasic.GBBoolean
 
    Protected Overrides ReadOnly Property TableName() As String

@@ -20,7 +20,7 @@ Public Class GClient
    Public Heading_ListCode As New GBasic.GBString
    Public IdentityNum As New GBasic.GBString
    Public Identity_ListCode As New GBasic.GBString
-   Public InsertDate As New GBasic.GBString
+   Public InsertDate As New GBasic.GBDate
    Public Mail As New GBasic.GBString
    Public Mailing As New GBasic.GBBoolean
    Public MobilNumber As New GBasic.GBString
@@ -33,7 +33,7 @@ Public Class GClient
    Public TelephonNumber As New GBasic.GBString
    Public ThirdPartMailing As New GBasic.GBBoolean
    Public Town As New GBasic.GBString
-   Public UpdateDate As New GBasic.GBString
+   Public UpdateDate As New GBasic.GBDate
    Public Valid As New GBasic.GBBoolean
 
    Protected Overrides ReadOnly Property TableName() As String

@@ -105,7 +105,7 @@ CREATE TABLE Account (CompanyCode varchar(10), Code varchar(10), Label varchar(6
 CREATE TABLE TaxRate (CompanyCode varchar(10), TaxCode varchar(10), StartDate timestamp, Rate double precision);
 CREATE TABLE G7Link (RefRight integer, RefLeft integer, TicketCode varchar(20), Usage smallint);
 INSERT INTO Company VALUES ('01', 'Demo company');
-INSERT INTO CompanyRight VALUES ('01', 'SCRMOrderManagement');
+INSERT INTO CompanyRight VALUES ('01', 'SCRMClientManagement'), ('01', 'SCRMFamilyManagement'), ('01', 'SCRMOrderManagement');
 INSERT INTO Cashier VALUES ('01', 'C1', 'Admin', 'Import');
 INSERT INTO CashierRight VALUES ('01', 'C1', 'SIUpdate');
 INSERT INTO CashDeskModel VALUES ('01', 'M1', 'Main desk model');

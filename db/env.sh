@@ -5,3 +5,4 @@ export SUITE_SCRATCH=${SUITE_SCRATCH:-$root/scratch}
 export ODBCINI=$SUITE_SCRATCH/odbc.ini
 export SUITE_RUNTIME=${SUITE_RUNTIME:-$root/runtime}
 export MONO_IOMAP=all
+export FONTCONFIG_FILE=${FONTCONFIG_FILE:-$SUITE_RUNTIME/fonts.conf}

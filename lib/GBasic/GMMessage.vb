@@ -5,6 +5,7 @@ Public Class GMMessage
    Private Messages As New GConfig
 
    Public Function Init(ByVal strFileName As String) As Boolean
+      Source = strFileName
       Return Messages.Init(strFileName)
    End Function
 
@@ -15,6 +16,7 @@ Public Class GMMessage
       Return text
    End Function
 
+   ''' <summary>The message file read.</summary>
    Public Source As String = ""
    Private Ids() As String
    Private Texts() As String

@@ -7,6 +7,7 @@ Namespace Global.GXCombo
    ''' </summary>
    Public Class GCombo
       Inherits ComboBox
+      Implements System.ComponentModel.ISupportInitialize
 
       Public Event Change(ByVal sender As Object, ByVal e As EventArgs)
       Public Tabul As Boolean
@@ -144,6 +145,13 @@ Namespace Global.GXCombo
       Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
          MyBase.OnTextChanged(e)
          If SelectedIndex < 0 Then RaiseEvent Change(Me, EventArgs.Empty)
+      End Sub
+
+      ''' <summary>The designer's initialisation brackets; the control needs nothing done there.</summary>
+      Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+      End Sub
+
+      Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
       End Sub
    End Class
 End Namespace

@@ -7,6 +7,7 @@ Namespace Global.GXECombo
    ''' </summary>
    Public Class GECombo
       Inherits ComboBox
+      Implements System.ComponentModel.ISupportInitialize
 
       Public Event Change(ByVal sender As Object, ByVal e As EventArgs)
       Public Language As Object
@@ -44,7 +45,7 @@ Namespace Global.GXECombo
       Private Sub Fill()
          Dim bound As String = BoundText
          Dim msg As New GBasic.GMMessage, m As New GBasic.GMessage, found As Boolean
-         Dim items As New List(Of KeyValuePair(Of String, String))
+         Dim texts As New List(Of KeyValuePair(Of String, String))
          Dim limit As New List(Of String)
          For Each x As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(CodeLimit, "-?\d+")
             limit.Add(x.Value)
@@ -55,12 +56,12 @@ Namespace Global.GXECombo
          msg.Init(mDatabaseName)
          found = msg.FindFirstMessage(CInt(mDomain), m)
          While found
-            If limit.Count = 0 OrElse limit.Contains(CStr(m.Code)) Then items.Add(New KeyValuePair(Of String, String)(CStr(m.Code), m.Message))
+            If limit.Count = 0 OrElse limit.Contains(CStr(m.Code)) Then texts.Add(New KeyValuePair(Of String, String)(CStr(m.Code), m.Message))
             found = msg.FindNextMessage(m)
          End While
-         If OrderBy.StartsWith("Label", StringComparison.OrdinalIgnoreCase) Then items.Sort(Function(a, b) String.Compare(a.Value, b.Value))
-         If EmptyAllowed Then items.Insert(0, New KeyValuePair(Of String, String)("", ""))
-         For Each kv In items
+         If OrderBy.StartsWith("Label", StringComparison.OrdinalIgnoreCase) Then texts.Sort(Function(a, b) String.Compare(a.Value, b.Value))
+         If EmptyAllowed Then texts.Insert(0, New KeyValuePair(Of String, String)("", ""))
+         For Each kv In texts
             Codes.Add(kv.Key)
             Me.Items.Add(kv.Value)
          Next
@@ -102,6 +103,13 @@ Namespace Global.GXECombo
       Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
          MyBase.OnSelectedIndexChanged(e)
          RaiseEvent Change(Me, EventArgs.Empty)
+      End Sub
+
+      ''' <summary>The designer's initialisation brackets; the control needs nothing done there.</summary>
+      Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+      End Sub
+
+      Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
       End Sub
    End Class
 End Namespace

@@ -1,17 +1,18 @@
 Imports System.Windows.Forms
 
 Namespace Global.GXMask
-   ''' <summary>A text field with an input mask (# digit, A letter or digit...), upper case when UpperLower.</summary>
+   ''' <summary>
+   ''' A text field with an input mask: # a digit, A or a a letter or digit, ? a letter, &amp; or C any character;
+   ''' other mask characters are literals, written as the user reaches them. Upper case when UpperLower.
+   ''' </summary>
    Public Class GMask
-      Inherits MaskedTextBox
+      Inherits TextBox
+      Implements System.ComponentModel.ISupportInitialize
 
       Public Shadows Event Change(ByVal sender As Object, ByVal e As EventArgs)
       Public UpperLower As Boolean
-
-      Public Sub New()
-         TextMaskFormat = MaskFormat.IncludeLiterals
-         PromptChar = " "c
-      End Sub
+      Public PromptInclude As Boolean
+      Private mMask As String = ""
 
       Public Property GEnabled() As Boolean
          Get
@@ -22,21 +23,23 @@ Namespace Global.GXMask
          End Set
       End Property
 
-      Public Shadows Property Mask() As String
+      Public Property Mask() As String
          Get
-            Return MyBase.Mask
+            Return mMask
          End Get
          Set(ByVal value As String)
-            MyBase.Mask = If(value, "")
+            mMask = If(value, "")
+            If mMask <> "" Then MyBase.MaxLength = mMask.Length
          End Set
       End Property
 
-      Public Property PromptInclude() As Boolean
+      ''' <summary>The most characters typed; 0 is no limit but the mask's.</summary>
+      Public Shadows Property MaxLength() As Integer
          Get
-            Return TextMaskFormat = MaskFormat.IncludePromptAndLiterals
+            Return MyBase.MaxLength
          End Get
-         Set(ByVal value As Boolean)
-            TextMaskFormat = If(value, MaskFormat.IncludePromptAndLiterals, MaskFormat.IncludeLiterals)
+         Set(ByVal value As Integer)
+            MyBase.MaxLength = If(value > 0, value, If(mMask <> "", mMask.Length, 32767))
          End Set
       End Property
 
@@ -76,24 +79,42 @@ Namespace Global.GXMask
          End Set
       End Property
 
-      ''' <summary>The text typed, without the blanks the mask leaves.</summary>
-      Public Overrides Property Text() As String
-         Get
-            Return MyBase.Text.TrimEnd()
-         End Get
-         Set(ByVal value As String)
-            MyBase.Text = value
-         End Set
-      End Property
+      Private Shared Function Fits(ByVal m As Char, ByVal c As Char) As Boolean
+         Select Case m
+            Case "#"c : Return Char.IsDigit(c)
+            Case "A"c, "a"c : Return Char.IsLetterOrDigit(c)
+            Case "?"c : Return Char.IsLetter(c)
+            Case Else : Return True
+         End Select
+      End Function
+
+      Private Shared Function IsPlaceholder(ByVal m As Char) As Boolean
+         Return "#Aa?&C".IndexOf(m) >= 0
+      End Function
 
       Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
          If UpperLower Then e.KeyChar = Char.ToUpper(e.KeyChar)
+         If mMask <> "" AndAlso Not Char.IsControl(e.KeyChar) Then
+            Dim p As Integer = SelectionStart
+            While p < mMask.Length AndAlso Not IsPlaceholder(mMask(p)) AndAlso e.KeyChar <> mMask(p)
+               SelectedText = mMask(p)
+               p += 1
+            End While
+            If p >= mMask.Length OrElse Not Fits(mMask(p), e.KeyChar) Then e.Handled = True
+         End If
          MyBase.OnKeyPress(e)
       End Sub
 
       Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
          MyBase.OnTextChanged(e)
          RaiseEvent Change(Me, EventArgs.Empty)
+      End Sub
+
+      ''' <summary>The designer's initialisation brackets; the control needs nothing done there.</summary>
+      Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+      End Sub
+
+      Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
       End Sub
    End Class
 End Namespace

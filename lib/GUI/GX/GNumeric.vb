@@ -4,6 +4,7 @@ Namespace Global.GXNumeric
    ''' <summary>A number field: digits only (a leading minus when Negative), empty only when GAllowEmpty.</summary>
    Public Class GNumeric
       Inherits TextBox
+      Implements System.ComponentModel.ISupportInitialize
 
       Public Class ChangeEventArgs
          Inherits EventArgs
@@ -52,6 +53,13 @@ Namespace Global.GXNumeric
       Protected Overrides Sub OnLeave(ByVal e As EventArgs)
          If Text = "" AndAlso Not GAllowEmpty Then Text = "0"
          MyBase.OnLeave(e)
+      End Sub
+
+      ''' <summary>The designer's initialisation brackets; the control needs nothing done there.</summary>
+      Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+      End Sub
+
+      Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
       End Sub
    End Class
 End Namespace

@@ -7,6 +7,7 @@ Namespace Global.GXSelector
    ''' </summary>
    Public Class GSelector
       Inherits UserControl
+      Implements System.ComponentModel.ISupportInitialize
 
       Public Event Change(ByVal sender As Object, ByVal e As EventArgs)
       Public Event ButtonClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -208,5 +209,12 @@ Namespace Global.GXSelector
             cmdButton.Image = value
          End Set
       End Property
+
+      ''' <summary>The designer's initialisation brackets; the control needs nothing done there.</summary>
+      Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+      End Sub
+
+      Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+      End Sub
    End Class
 End Namespace

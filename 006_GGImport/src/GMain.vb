@@ -12,7 +12,7 @@ Module GMain
         Dim Automatic As Boolean = Args.Length > 3
         Dim Cashier As New GData.GCashier
         Dim CashDesk As New GData.GCashDesk
-        Dim Company As GData.GCompany = Nothing
+        Dim Company As New GData.GCompany
 
         If Args.Length < 3 Then
             Console.Error.WriteLine("GGImport CompanyCode CashierCode CashDeskCode [BatchCode]")

@@ -66,4 +66,8 @@ Public Class GBString
    Public Function VBtoCR() As String
       Return If(Value, "").Replace("'", "''")
    End Function
+
+   Public Overrides Function ToString() As String
+      Return Value
+   End Function
 End Class

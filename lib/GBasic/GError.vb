@@ -16,6 +16,8 @@ Public Class GError
    Public Method As String = ""
    Public Info As String = ""
    Public MoreDetails As String = ""
+   ''' <summary>Where the error arose: Class.Method.</summary>
+   Public Source As String = ""
    Public Level As GDeclaration.EErrorLevel
    Public message As New GMessage
 
@@ -34,6 +36,7 @@ Public Class GError
       Me.Info = Info
       Me.MoreDetails = MoreDetails
       Me.ErrNumber = ErrNumber
-      Me.System = System
+      Me.System = If(System = "", Text, System)
+      Source = ClassName & "." & Method
    End Sub
 End Class

@@ -42,7 +42,6 @@ Public Class GGBasic
    ''' <summary>The label of the season being worked on; the suite works on the current one.</summary>
    Public ActiveSeasonLabel As String = CStr(Year(Now))
    Public IsSeasonCurrent As Boolean = True
-   Private LastInternalRef As Long
 
    ''' <summary>The text of an init failure, completed by the name of what failed.</summary>
    Public Shared Function MessageForInit(ByVal Which As EInitMessages) As String
@@ -63,14 +62,6 @@ Public Class GGBasic
    ''' <summary>A text written into a report formula between single quotes.</summary>
    Public Function VBtoCR(ByVal Text As String) As String
       Return If(Text, "").Replace("'", "''")
-   End Function
-
-   ''' <summary>A new unique reference: the time in ticks, growing at each call.</summary>
-   Public Function InternalRef() As String
-      SyncLock Me
-         LastInternalRef = Math.Max(LastInternalRef + 1, Date.UtcNow.Ticks \ 1000)
-         Return CStr(LastInternalRef)
-      End SyncLock
    End Function
 
    Public Function FileIsAccessible(ByVal Path As String, Optional ByVal bWrite As Boolean = False) As Boolean
@@ -100,4 +91,28 @@ Public Class GGBasic
       End Try
       Return True
    End Function
+   ''' <summary>Init of a web service: the same paths.</summary>
+   Public Function InitFromWebService() As Boolean
+      Return Init(True)
+   End Function
+
+   Private InternalRefCount As Integer
+
+   ''' <summary>A new reference unique in this process: the time to the second and a counter.</summary>
+   Public Function InternalRef() As String
+      SyncLock Me
+         InternalRefCount = (InternalRefCount + 1) Mod 1000000
+         Return Now.ToString("yyMMddHHmmss", Globalization.CultureInfo.InvariantCulture) & InternalRefCount.ToString("000000")
+      End SyncLock
+   End Function
+
+   ''' <summary>The season the cash desk sells in, set at login.</summary>
+   Public ActiveSeasonCode As String = ""
+
+   ''' <summary>The program's current folder.</summary>
+   Public ReadOnly Property GCurrentPath() As String
+      Get
+         Return Directory.GetCurrentDirectory()
+      End Get
+   End Property
 End Class

@@ -1,17 +1,19 @@
 ''' <summary>
-''' A ticket code with its usage. Given as one text "code/usage" (or "code" alone), the two parts are split.
+''' A ticket as sold: the company, the three-character ticket code and its usage, written together
+''' as code and usage ("SKI3" is ticket SKI with usage 3).
 ''' </summary>
+<Serializable()>
 Public Class GTicketCodeUsage
-   Public Code As String = ""
-   Public Usage As String = ""
+   Public CompanyCode As String
+   Public Code As String
+   Public Usage As Short
 
-   Public Sub New(ByVal Code As String, ByVal CodeUsage As String)
-      Dim i As Integer = CodeUsage.IndexOf("/"c)
-      If i >= 0 Then
-         Me.Code = CodeUsage.Substring(0, i).Trim()
-         Usage = CodeUsage.Substring(i + 1).Trim()
-      Else
-         Me.Code = If(Code <> "", Code, CodeUsage)
-      End If
+   Public Sub New()
+   End Sub
+
+   Public Sub New(ByVal CompanyCode As String, ByVal CodeUsage As String)
+      Me.CompanyCode = CompanyCode
+      Code = Left(CodeUsage, 3)
+      Usage = CShort(Val(Mid(CodeUsage, 4)))
    End Sub
 End Class

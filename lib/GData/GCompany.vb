@@ -1,9 +1,9 @@
-''' <summary>A company (table Company) and the rights given to it (table CompanyRight).</summary>
+''' <summary>A company of the installation (table Company) and the rights given to it (table CompanyRight).</summary>
 Public Class GCompany
    Inherits GDataObject
 
-   Public Code As New GBasic.GBString
-   Public Name As New GBasic.GBString
+   Public Code As New GBString
+   Public Name As New GBString
 
    Protected Overrides ReadOnly Property TableName() As String
       Get
@@ -19,7 +19,7 @@ Public Class GCompany
 
    ''' <summary>True when the company holds the right.</summary>
    Public Function Allow(ByVal RightCode As String) As Boolean
-      Dim rs As GBasic.GMDBResultSet = Nothing
+      Dim rs As GMDBResultSet = Nothing
       Return Database.ExecuteQueryWithResultNoNbr("SELECT RightCode FROM CompanyRight WHERE CompanyCode=? AND RightCode=?", rs, Code.Value, RightCode) AndAlso Not rs.EOF
    End Function
 End Class

@@ -35,8 +35,80 @@ Public Class GGData
       End If
    End Sub
 
+   Private _GDConfig As GData.GDConfig
+
+   ''' <summary>The season settings, read from table GDConfig at first use.</summary>
+   Public ReadOnly Property GDConfig As GData.GDConfig
+      Get
+         If _GDConfig Is Nothing Then
+            Dim rs As GMDBResultSet = Nothing
+            If MDB.ExecuteQueryWithResultNoNbr("SELECT StartDate, EndDate, FrenchFiscalRule, TermPayment_Code FROM GDConfig", rs) = False OrElse rs.EOF Then Return New GData.GDConfig
+            _GDConfig = New GData.GDConfig
+            _GDConfig.StartDate.Value = CDate(rs.rdoColumns("StartDate").Value)
+            _GDConfig.EndDate.Value = CDate(rs.rdoColumns("EndDate").Value)
+            _GDConfig.FrenchFiscalRule = CInt(rs.rdoColumns("FrenchFiscalRule").Value) <> 0
+            _GDConfig.TermPayment_Code.Value = CStr(rs.rdoColumns("TermPayment_Code").Value)
+            rs.Close()
+         End If
+         Return _GDConfig
+      End Get
+   End Property
+
+   Public Function FindCompany(ByVal Code As GBString, ByRef Company As GCompany) As Boolean
+      Dim rs As GMDBResultSet = Nothing
+      If MDB.ExecuteQueryWithParameters("SELECT Code, Name FROM Company WHERE Code = ?", rs, Code.Value) = False OrElse rs.EOF Then Return False
+      Company.Code.Value = CStr(rs.rdoColumns("Code").Value)
+      Company.Name.Value = CStr(rs.rdoColumns("Name").Value)
+      rs.Close()
+      Return True
+   End Function
+
+   Public Function FindMoreInfo(ByVal CompanyCode As GBString, ByVal Code As GBString, ByRef MoreInfo As GMoreInfo) As Boolean
+      Dim rs As GMDBResultSet = Nothing
+      If MDB.ExecuteQueryWithParameters("SELECT CompanyCode, Code, MIType FROM MoreInfo WHERE CompanyCode = ? AND Code = ?", rs, CompanyCode.Value, Code.Value) = False OrElse rs.EOF Then Return False
+      MoreInfo.CompanyCode.Value = CStr(rs.rdoColumns("CompanyCode").Value)
+      MoreInfo.Code.Value = CStr(rs.rdoColumns("Code").Value)
+      MoreInfo.MIType = CType(CInt(rs.rdoColumns("MIType").Value), GData.GDeclaration.EMoreInfoType)
+      rs.Close()
+      Return True
+   End Function
+
+   Public Function FindUnit(ByVal CompanyCode As GBString, ByVal Code As GBString, ByRef Unit As GUnit) As Boolean
+      Dim rs As GMDBResultSet = Nothing
+      If MDB.ExecuteQueryWithParameters("SELECT CompanyCode, Code, NumberOfRefUnit, RefUnit FROM Unit WHERE CompanyCode = ? AND Code = ?", rs, CompanyCode.Value, Code.Value) = False OrElse rs.EOF Then Return False
+      Unit.CompanyCode.Value = CStr(rs.rdoColumns("CompanyCode").Value)
+      Unit.Code.Value = CStr(rs.rdoColumns("Code").Value)
+      Unit.NumberOfRefUnit.Value = CInt(rs.rdoColumns("NumberOfRefUnit").Value)
+      Unit.RefUnit = CType(CInt(rs.rdoColumns("RefUnit").Value), GData.GDeclaration.ERefUnit)
+      rs.Close()
+      Return True
+   End Function
+
+   ''' <summary>The DateAdd interval ("n", "h", "d", "ww", "m", "yyyy") of a reference unit.</summary>
+   Public Function UnitRefInterval(ByVal RefUnit As GData.GDeclaration.ERefUnit, ByRef Interval As String) As Boolean
+      Select Case RefUnit
+         Case GData.GDeclaration.ERefUnit.EMinute : Interval = "n"
+         Case GData.GDeclaration.ERefUnit.EHour : Interval = "h"
+         Case GData.GDeclaration.ERefUnit.EDay : Interval = "d"
+         Case GData.GDeclaration.ERefUnit.EWeek : Interval = "ww"
+         Case GData.GDeclaration.ERefUnit.EMonth : Interval = "m"
+         Case GData.GDeclaration.ERefUnit.EYear : Interval = "yyyy"
+         Case Else : Return False
+      End Select
+      Return True
+   End Function
+
+   ''' <summary>The company's ticket when some price group sells it with the usage.</summary>
+   Public Function FindTicketWithoutKey(ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
+      Return Ticket.Load("t.CompanyCode = ? AND t.Code = ? AND EXISTS (SELECT 1 FROM PriceGroupTicket p WHERE p.TicketCompanyCode = t.CompanyCode AND p.TicketCode = t.Code AND p.Usage = ?)", CompanyCode.Value, Code.Value, CInt(Usage))
+   End Function
+
+   ''' <summary>The company's ticket when the price group sells it with the usage.</summary>
+   Public Function FindTicketWithoutKeyInPG(ByVal PriceGroupCompanyCode As GBString, ByVal PriceGroupCode As GBString, ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
+      Return Ticket.Load("t.CompanyCode = ? AND t.Code = ? AND EXISTS (SELECT 1 FROM PriceGroupTicket p WHERE p.TicketCompanyCode = t.CompanyCode AND p.TicketCode = t.Code AND p.PriceGroupCompanyCode = ? AND p.PriceGroupCode = ? AND p.Usage = ?)", CompanyCode.Value, Code.Value, PriceGroupCompanyCode.Value, PriceGroupCode.Value, CInt(Usage))
+   End Function
+
    Public MMessage As New GMMessage
-   Public GDConfig As New GDConfigX
    Public MainCurrency As New GCurrencyX
    ''' <summary>The price group kept for the system, left out of the pick lists.</summary>
    Public ReservedPriceGroup As New GBString
@@ -45,14 +117,13 @@ Public Class GGData
 
    ''' <summary>
    ''' The rest of GData.ini ([Database] Message: GData's message file under GB.G7Path; [Config] ReservedPriceGroup,
-   ''' LongProductCode) and, from the database, the season (DConfig) and the company's main currency (TCurrency).
+   ''' LongProductCode) and, from the database, the company's main currency (TCurrency).
    ''' </summary>
    Private Function LoadSettings(ByVal Config As GConfig) As Boolean
       Dim s As String = ""
       If Config.ReadString("Database", "Message", "", s) Then MMessage.Init(GBGlobal.GB.G7Path & "\" & s)
       If Config.ReadString("Config", "ReservedPriceGroup", "", s) Then ReservedPriceGroup.Value = s
       Config.ReadBoolean("Config", "LongProductCode", False, IsLongProductCode)
-      GDConfig.FindBy()
       MainCurrency.FindBy("CompanyCode", CompanyCode, "Main", 1S)
       Return True
    End Function
@@ -77,11 +148,6 @@ Public Class GGData
       Return MDB.EndTransaction(bCommit)
    End Function
 
-   Public Function FindCompany(ByVal Code As GBString, ByRef Company As GCompany) As Boolean
-      If Company Is Nothing Then Company = New GCompany
-      Return Company.FindBy("Code", Code)
-   End Function
-
    Public Function FindContractCustomer(ByVal CompanyCode As GBString, ByVal Code As GBString, ByRef Customer As GContractCustomer) As Boolean
       Return Customer.FindBy("CompanyCode", CompanyCode, "Code", Code)
    End Function
@@ -104,19 +170,5 @@ Public Class GGData
       If Not MDB.ExecuteQueryWithResultNoNbr("SELECT Rate FROM TaxRate WHERE CompanyCode=? AND TaxCode=? AND StartDate<=? ORDER BY StartDate DESC", rs, CompanyCode.Value, TaxCode.Value, OnDate.Value) OrElse rs.EOF Then Return False
       Rate = CDbl(rs.rdoColumns("Rate").Value)
       Return True
-   End Function
-
-   ''' <summary>The ticket of the code and usage (any usage when Usage is 0).</summary>
-   Public Function FindTicketWithoutKey(ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
-      If Ticket Is Nothing Then Ticket = New GTicket
-      If Usage = 0 Then Return Ticket.FindBy("CompanyCode", CompanyCode, "Code", Code)
-      Return Ticket.FindBy("CompanyCode", CompanyCode, "Code", Code, "Usage", Usage)
-   End Function
-
-   ''' <summary>FindTicketWithoutKey, for a ticket sold in the price group.</summary>
-   Public Function FindTicketWithoutKeyInPG(ByVal PGCompanyCode As GBString, ByVal PriceGroupCode As GBString, ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
-      If Ticket Is Nothing Then Ticket = New GTicket
-      If Usage = 0 Then Return Ticket.FindBy("CompanyCode", CompanyCode, "Code", Code, "PriceGroup_Code", PriceGroupCode)
-      Return Ticket.FindBy("CompanyCode", CompanyCode, "Code", Code, "Usage", Usage, "PriceGroup_Code", PriceGroupCode)
    End Function
 End Class

@@ -1,10 +1,9 @@
-''' <summary>A price group (table PriceGroup).</summary>
+''' <summary>A price group of a company (table PriceGroup).</summary>
 Public Class GPriceGroup
    Inherits GDataObject
 
-   Public CompanyCode As New GBasic.GBString
-   Public Code As New GBasic.GBString
-   Public Label As New GBasic.GBString
+   Public CompanyCode As New GBString
+   Public Code As New GBString
 
    Protected Overrides ReadOnly Property TableName() As String
       Get

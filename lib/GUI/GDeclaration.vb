@@ -1,75 +1,79 @@
+''' <summary>Enumerations of the user interface library.</summary>
 Public Class GDeclaration
-   ''' <summary>
-   ''' The common words of the screens, as ids of group 0 of GUI.msg. Names that mean the same word share its id.
-   ''' </summary>
+   ''' <summary>Ids of the global texts in group 1 of msg\GUI.msg; names that mean the same word share its id.</summary>
    Public Enum EGGUIDglobalMessages
-      EGGBTNOk = 1
-      EGUIGMOK = 1
-      EGUIcmdOK = 1
-      EGIDOK = 1
-      EMOK = 1
-      EMsgOK = 1
-      eButtonOK = 1
-      EGMGOK = 1
-      EGGUIMCmdOK = 1
-      EGGMGM_Accept = 1
-      ENGUIValidate = 1
-      EGBAcceptKey = 1
-      EGGBTNCancel = 2
-      EGUIcmdCancel = 2
-      EGIDCancel = 2
-      EMCancel = 2
-      EMsgCancel = 2
-      eButtonCancel = 2
-      EGMGCancel = 2
-      EGGUIMCmdCancel = 2
-      EGGMGM_Cancel = 2
-      ENGUICancel = 2
-      EGBCancelKey = 2
-      EGClose = 3
-      EGGClose = 3
-      EGGUIDMClose = 3
-      EGUClose = 3
-      EGDelete = 4
-      EGGDelete = 4
-      EGGUIDMDelete = 4
-      EGUDelete = 4
-      EGUIcmdDelete = 4
-      EGMGDelete = 4
-      EGGUIMCmdDelete = 4
-      ENGUIDelete = 4
-      EGBDeleteRecordKey = 4
-      EGGNew = 5
-      EGGUIDMNew = 5
-      EGNew = 5
-      EGUNew = 5
-      EGGopen = 6
-      EGOpen = 6
-      EGUOpen = 6
-      EGUIcmdAdd = 7
-      EGMGAdd = 7
-      EGGUIMCmdAdd = 7
-      ENGUIAdd = 7
-      EGBAppendRecordKey = 7
-      EGUIcmdEdit = 8
-      EGMGModify = 8
-      EGGUIMCmdModify = 8
-      EGBEditRecordSetKey = 8
-      EGGPrint = 9
-      EGMGPrint = 9
-      EGGUIDMNewFrom = 10
-      EGUCreateFrom = 10
-      EGGUIDMSelect = 11
-      EGUIYes = 12
-      EMTrue = 12
-      EGIDBOOLEANTRUE = 12
-      EGUINo = 13
-      EMFalse = 13
-      EGIDBOOLEANFALSE = 13
-      EGIDQuestionNotSaved = 14
+      OK
+      Cancel
+      CmdClear
+      Success
+      Failed
+      EGGBTNOk = OK
+      EGUIGMOK = OK
+      EGUIcmdOK = OK
+      EGIDOK = OK
+      EMOK = OK
+      EMsgOK = OK
+      eButtonOK = OK
+      EGMGOK = OK
+      EGGUIMCmdOK = OK
+      EGGMGM_Accept = OK
+      ENGUIValidate = OK
+      EGBAcceptKey = OK
+      EGGBTNCancel = Cancel
+      EGUIcmdCancel = Cancel
+      EGIDCancel = Cancel
+      EMCancel = Cancel
+      EMsgCancel = Cancel
+      eButtonCancel = Cancel
+      EGMGCancel = Cancel
+      EGGUIMCmdCancel = Cancel
+      EGGMGM_Cancel = Cancel
+      ENGUICancel = Cancel
+      EGBCancelKey = Cancel
+      EGClose = 5
+      EGGClose = 5
+      EGGUIDMClose = 5
+      EGUClose = 5
+      EGDelete = 6
+      EGGDelete = 6
+      EGGUIDMDelete = 6
+      EGUDelete = 6
+      EGUIcmdDelete = 6
+      EGMGDelete = 6
+      EGGUIMCmdDelete = 6
+      ENGUIDelete = 6
+      EGBDeleteRecordKey = 6
+      EGGNew = 7
+      EGGUIDMNew = 7
+      EGNew = 7
+      EGUNew = 7
+      EGGopen = 8
+      EGOpen = 8
+      EGUOpen = 8
+      EGUIcmdAdd = 9
+      EGMGAdd = 9
+      EGGUIMCmdAdd = 9
+      ENGUIAdd = 9
+      EGBAppendRecordKey = 9
+      EGUIcmdEdit = 10
+      EGMGModify = 10
+      EGGUIMCmdModify = 10
+      EGBEditRecordSetKey = 10
+      EGGPrint = 11
+      EGMGPrint = 11
+      EGGUIDMNewFrom = 12
+      EGUCreateFrom = 12
+      EGGUIDMSelect = 13
+      EGUIYes = 14
+      EMTrue = 14
+      EGIDBOOLEANTRUE = 14
+      EGUINo = 15
+      EMFalse = 15
+      EGIDBOOLEANFALSE = 15
+      EGIDQuestionNotSaved = 16
    End Enum
 
-   ''' <summary>The questions GMessageBox asks, as ids of group 1 of GUI.msg; names of one question share its id.</summary>
+   ''' <summary>The questions GMessageBox asks, as ids of group 2 of GUI.msg; names of one question share its id.</summary>
    Public Enum ETypeMessageBox
       QUESTION = 0
       EMBYesNo = 0

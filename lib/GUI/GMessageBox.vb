@@ -1,5 +1,7 @@
-''' <summary>Asks one of the common questions (texts of group 1 of GUI.msg) and returns the answer.</summary>
+''' <summary>Asks one of the common questions (texts of group 2 of GUI.msg) and returns the answer.</summary>
 Public Class GMessageBox
+   Private Shared Questions As GMMessage
+
    Public Shared Function Display(ByVal Type As GDeclaration.ETypeMessageBox) As MsgBoxResult
       Dim style As MsgBoxStyle
       Select Case Type
@@ -7,6 +9,10 @@ Public Class GMessageBox
          Case GDeclaration.ETypeMessageBox.YesNoCancel : style = MsgBoxStyle.YesNoCancel
          Case Else : style = MsgBoxStyle.YesNo
       End Select
-      Return MsgBox(GUIGlobal.GU.Translator.Messages.FindMessage(1, Type), style Or MsgBoxStyle.Question)
+      If Questions Is Nothing Then
+         Questions = New GMMessage
+         Questions.Init(IO.Path.Combine(GBGlobal.GB.GPath, "msg", "GUI.msg"))
+      End If
+      Return MsgBox(Questions.FindMessage(2, Type), style Or MsgBoxStyle.Question)
    End Function
 End Class

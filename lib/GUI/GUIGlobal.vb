@@ -1,4 +1,4 @@
-''' <summary>Holds the one GGUIX instance that every part reaches as GUIGlobal.GU.</summary>
+''' <summary>Holds the one GGUI instance, reached as GUIGlobal.GU.</summary>
 Public Class GUIGlobal
-   Public Shared GU As New GGUIX
+   Public Shared GU As New GGUI
 End Class

@@ -57,8 +57,9 @@ Namespace CrystalDecisions.CrystalReports.Engine
             Parameters(Name) = Value
         End Sub
 
-        ''' <summary>The rows of the report, read on the ODBC connection (DSN=...;UID=...;PWD=...).</summary>
+        ''' <summary>The rows of the report, read on the ODBC connection (DSN=...;UID=...;PWD=...); an empty login is the DSN's.</summary>
         Public Function GetRows(ByVal ConnectionString As String) As DataTable
+            ConnectionString = Text.RegularExpressions.Regex.Replace(ConnectionString, "(?i)\b(UID|PWD)=;", "")
             Dim values As New List(Of Object)
             Dim sql As String = Text.RegularExpressions.Regex.Replace(Query, "\{\?(\w+)\}", Function(m)
                                                                                              values.Add(If(Parameters.ContainsKey(m.Groups(1).Value), Parameters(m.Groups(1).Value), DBNull.Value))

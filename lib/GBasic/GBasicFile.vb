@@ -11,12 +11,12 @@ Public Class GBasicFile
    End Function
 
    Public Function IsAccessible() As Boolean
-      Return File.Exists(Path)
+      Return File.Exists(GGBasic.LocalPath(Path))
    End Function
 
    Public Function Copy(ByVal Destination As String, ByVal Overwrite As Boolean) As Boolean
       Try
-         File.Copy(Path, Destination, Overwrite)
+         File.Copy(GGBasic.LocalPath(Path), GGBasic.LocalPath(Destination), Overwrite)
       Catch ex As Exception
          GBGlobal.GB.Error.SetError(ErrEnumeration.gDEFile, ex.Message)
          Return False
@@ -26,7 +26,7 @@ Public Class GBasicFile
 
    Public Function Delete() As Boolean
       Try
-         If File.Exists(Path) Then File.Delete(Path)
+         If File.Exists(GGBasic.LocalPath(Path)) Then File.Delete(GGBasic.LocalPath(Path))
       Catch ex As Exception
          GBGlobal.GB.Error.SetError(ErrEnumeration.gDEFile, ex.Message)
          Return False

@@ -16,7 +16,7 @@ Public Class GDirectory
 
    ''' <summary>The first file matching Pattern; Nothing when there is none.</summary>
    Public Function FindFirstFile(ByVal Pattern As String) As GBasicFile
-      Found = If(Directory.Exists(Root), Directory.GetFiles(Root, Pattern), New String() {})
+      Found = If(Directory.Exists(GGBasic.LocalPath(Root)), Directory.GetFiles(GGBasic.LocalPath(Root), Pattern), New String() {})
       Array.Sort(Found)
       For i As Integer = 0 To Found.Length - 1
          Found(i) = IO.Path.GetFileName(Found(i))
@@ -32,7 +32,7 @@ Public Class GDirectory
    End Function
 
    Public Function FindFirstSubDirectoryWithoutPath(ByRef Name As String) As Boolean
-      Found = If(Directory.Exists(Root), Directory.GetDirectories(Root), New String() {})
+      Found = If(Directory.Exists(GGBasic.LocalPath(Root)), Directory.GetDirectories(GGBasic.LocalPath(Root)), New String() {})
       Array.Sort(Found)
       For i As Integer = 0 To Found.Length - 1
          Found(i) = IO.Path.GetFileName(Found(i))

@@ -64,17 +64,22 @@ Public Class GGBasic
       Return If(Text, "").Replace("'", "''")
    End Function
 
+   ''' <summary>A path written with '\' separators, as this system writes it.</summary>
+   Public Shared Function LocalPath(ByVal Path As String) As String
+      Return Path.Replace("\"c, IO.Path.DirectorySeparatorChar)
+   End Function
+
    Public Function FileIsAccessible(ByVal Path As String, Optional ByVal bWrite As Boolean = False) As Boolean
-      Return File.Exists(Path)
+      Return File.Exists(LocalPath(Path))
    End Function
 
    Public Function DirIsAccessible(ByVal Path As String, Optional ByVal bWrite As Boolean = False) As Boolean
-      Return Directory.Exists(Path)
+      Return Directory.Exists(LocalPath(Path))
    End Function
 
    Public Function MakeDirectory(ByVal Path As String) As Boolean
       Try
-         Directory.CreateDirectory(Path)
+         Directory.CreateDirectory(LocalPath(Path))
       Catch ex As Exception
          [Error].SetError(ErrEnumeration.gDEFile, ex.Message)
          Return False
@@ -84,7 +89,7 @@ Public Class GGBasic
 
    Public Function DeleteAllDirectory(ByVal Path As String) As Boolean
       Try
-         If Directory.Exists(Path) Then Directory.Delete(Path, True)
+         If Directory.Exists(LocalPath(Path)) Then Directory.Delete(LocalPath(Path), True)
       Catch ex As Exception
          [Error].SetError(ErrEnumeration.gDEFile, ex.Message)
          Return False

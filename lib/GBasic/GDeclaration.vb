@@ -44,4 +44,6 @@ Public Enum ErrEnumeration
    gDESetFound = 1
    gDEDatabase = 2
    gDEFile = 3
+   ''' <summary>The row to add is already there (same key).</summary>
+   gDEDuplicate = 3
 End Enum

@@ -54,8 +54,18 @@ Public MustInherit Class GDataObject
       Return s
    End Function
 
+   ''' <summary>Adds the row; a row with the same key already there is an error gDEDuplicate.</summary>
    Public Overridable Function AddNew(Optional ByVal GCommit As Boolean = True) As Boolean
-      Dim names As New List(Of String), values As New List(Of Object)
+      Dim names As New List(Of String), values As New List(Of Object), rs As GBasic.GMDBResultSet = Nothing
+      If KeyFields.Length > 0 Then
+         Dim where As String = KeyWhere(values)
+         If Not Database.ExecuteQueryWithResultNoNbr("SELECT 1 FROM " & TableName & where, rs, values.ToArray()) Then Return False
+         If Not rs.EOF Then
+            GBasic.GBGlobal.GB.Error.SetError(GBasic.ErrEnumeration.gDEDuplicate, TableName & ": the row" & where & " is already there")
+            Return False
+         End If
+         values.Clear()
+      End If
       For Each f As FieldInfo In Columns()
          names.Add(f.Name)
          values.Add(ValueOf(f))

@@ -171,4 +171,9 @@ Public Class GGData
       Rate = CDbl(rs.rdoColumns("Rate").Value)
       Return True
    End Function
+
+   ''' <summary>Runs a query of the business database (the pick lists of the import tool).</summary>
+   Public Function ExecuteQueryWithResultNoNbr(ByVal strQuery As String, ByRef rs As GMDBResultSet) As Boolean
+      Return MDB.ExecuteQueryWithResultNoNbr(strQuery, rs)
+   End Function
 End Class

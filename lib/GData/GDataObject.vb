@@ -23,7 +23,7 @@ Public MustInherit Class GDataObject
    Private Function ValueOf(ByVal f As FieldInfo) As Object
       Dim v As Object = f.GetValue(Me)
       If TypeOf v Is GBasic.GBString Then v = If(CType(v, GBasic.GBString).Value = "", Nothing, CType(v, GBasic.GBString).Value)
-      If TypeOf v Is GBasic.GBDate Then v = If(CType(v, GBasic.GBDate).Value = Date.MinValue, Nothing, CType(v, GBasic.GBDate).Value)
+      If TypeOf v Is GBasic.GBDate Then v = If(CType(v, GBasic.GBDate).Value = Date.MinValue, Nothing, CObj(CType(v, GBasic.GBDate).Value))
       If TypeOf v Is GBasic.GBBoolean Then v = CShort(If(CType(v, GBasic.GBBoolean).Value, 1, 0))
       If TypeOf v Is GBasic.GBDouble Then v = CType(v, GBasic.GBDouble).Value
       If TypeOf v Is Boolean Then v = CShort(If(v, 1, 0))

@@ -42,6 +42,14 @@ Public NotInheritable Class GDeclaration
       EYear = 5
    End Enum
 
+   Public Enum EContractCUType
+      ECUT_None = 0
+   End Enum
+
+   Public Enum EDeliveryNoteProperties
+      EDNP_NoneDelivery = 0
+   End Enum
+
    Private Sub New()
    End Sub
 End Class

@@ -135,6 +135,11 @@ Public Class GConfig
       Return True
    End Function
 
+   ''' <summary>ReadString that, with bWarn False, reports nothing more than its result.</summary>
+   Public Function ReadString(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String, ByRef Value As String, ByVal bWarn As Boolean) As Boolean
+      Return ReadString(Section, Key, DefaultValue, Value)
+   End Function
+
    Public Sub New()
    End Sub
 

@@ -12,18 +12,31 @@ Public Class GError
       SetError(ErrEnumeration.gDENoError, "")
    End Sub
 
-   ''' <summary>The message text of the last error, when a message file gave one.</summary>
+   Public [Class] As String = ""
+   Public Method As String = ""
+   Public Info As String = ""
+   Public MoreDetails As String = ""
+   ''' <summary>Where the error arose: Class.Method.</summary>
+   Public Source As String = ""
+   Public Level As GDeclaration.EErrorLevel
    Public message As New GMessage
 
-   Public Level As EErrorLevel
-   Public Source As String = ""
-   Public Info As String = ""
+   ''' <summary>Sets the error from the text found in a message file (group, id).</summary>
+   Public Sub Init(ByVal Messages As GMMessage, ByVal Group As Integer, ByVal Id As Integer, ByVal Level As GDeclaration.EErrorLevel, ByVal ClassName As String, ByVal Method As String, Optional ByVal Info As String = "", Optional ByVal MoreDetails As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal System As String = "")
+      InitWithString(If(Messages Is Nothing, "", Messages.FindMessage(Group, Id)), Level, ClassName, Method, Info, MoreDetails, ErrNumber, System)
+      message.Code = Id
+   End Sub
 
-   ''' <summary>Records an error of a class's method with its level, number and the key it concerns.</summary>
-   Public Sub InitWithString(ByVal Text As String, ByVal Level As EErrorLevel, ByVal ClassName As String, ByVal MethodName As String, ByVal Info As String, ByVal Detail As String, ByVal Number As Integer, ByVal HelpText As String)
-      SetError(Number, Text)
+   ''' <summary>Sets the error from its text, level and the place where it arose.</summary>
+   Public Sub InitWithString(ByVal Text As String, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.EEError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal MoreDetails As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal System As String = "")
+      message = New GMessage With {.Message = Text}
       Me.Level = Level
-      Source = ClassName & "." & MethodName
+      [Class] = ClassName
+      Me.Method = Method
       Me.Info = Info
+      Me.MoreDetails = MoreDetails
+      Me.ErrNumber = ErrNumber
+      Me.System = If(System = "", Text, System)
+      Source = ClassName & "." & Method
    End Sub
 End Class

@@ -1,5 +1,19 @@
-''' <summary>A price group of a company.</summary>
+''' <summary>A price group of a company (table PriceGroup).</summary>
 Public Class GPriceGroup
+   Inherits GDataObject
+
    Public CompanyCode As New GBString
    Public Code As New GBString
+
+   Protected Overrides ReadOnly Property TableName() As String
+      Get
+         Return "PriceGroup"
+      End Get
+   End Property
+
+   Protected Overrides ReadOnly Property KeyFields() As String()
+      Get
+         Return New String() {"CompanyCode", "Code"}
+      End Get
+   End Property
 End Class

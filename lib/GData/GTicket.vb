@@ -20,8 +20,10 @@ Public Class GTicket
    Public WithoutUsage As New GBBoolean
    Public EndSeason As New GBBoolean
    Public ValidityDate As New GBDate
+   Public MinUnit As Short
+   Public TaxCode As New GBString
 
-   Private Const Columns As String = "t.CompanyCode, t.Code, t.Label, t.ProductType_Code, t.CustomerType_Code, t.Unit_CompanyCode, t.Unit_Code, t.PermissionType, t.PermissionNumberOfUnits, t.DepositAllowed, t.ValidityDateType, t.Duration, t.DurationUnit, t.WithoutUsage, t.EndSeason, t.ValidityDate"
+   Private Const Columns As String = "t.CompanyCode, t.Code, t.Label, t.ProductType_Code, t.CustomerType_Code, t.Unit_CompanyCode, t.Unit_Code, t.PermissionType, t.PermissionNumberOfUnits, t.DepositAllowed, t.ValidityDateType, t.Duration, t.DurationUnit, t.WithoutUsage, t.EndSeason, t.ValidityDate, t.MinUnit, t.TaxCode"
 
    ''' <summary>Loads the first ticket that the condition (on Ticket t) selects; False when none.</summary>
    Friend Function Load(ByVal Condition As String, ByVal ParamArray Values() As Object) As Boolean
@@ -44,6 +46,8 @@ Public Class GTicket
       WithoutUsage.Value = CInt(rs.rdoColumns("WithoutUsage").Value) <> 0
       EndSeason.Value = CInt(rs.rdoColumns("EndSeason").Value) <> 0
       If Not IsDBNull(rs.rdoColumns("ValidityDate").Value) Then ValidityDate.Value = CDate(rs.rdoColumns("ValidityDate").Value)
+      MinUnit = CShort(rs.rdoColumns("MinUnit").Value)
+      TaxCode.Value = If(IsDBNull(rs.rdoColumns("TaxCode").Value), "", CStr(rs.rdoColumns("TaxCode").Value))
       rs.Close()
       Return True
    End Function
@@ -79,5 +83,30 @@ Public Class GTicket
       Dim Result As New GTicketCodeUsage(CompanyCode.Value, CStr(rs.rdoColumns("Code").Value) & CStr(rs.rdoColumns("Usage").Value))
       rs.Close()
       Return Result
+   End Function
+   ''' <summary>
+   ''' The last moment the ticket, bought for Usage units from StartDate, is valid: the season's end for an
+   ''' end-of-season ticket, its fixed date, its duration, or Usage times its validity unit.
+   ''' </summary>
+   Public Function CalculateStopValidityDateInPG(ByVal PriceGroup As GPriceGroup, ByVal StartDate As GBDate, ByVal Usage As Short, ByRef EndDate As GBDate) As Boolean
+      Dim Interval As String = "", Count As Integer
+      If EndSeason.Value Then
+         EndDate.Value = GDGlobal.GD.GDConfig.EndDate.EndOfDay
+         Return True
+      End If
+      Select Case ValidityDateType
+         Case GDeclaration.EValidityDateMode.EVDTDate
+            EndDate.Value = ValidityDate.EndOfDay
+            Return True
+         Case GDeclaration.EValidityDateMode.EVDTDuration
+            If Not GDGlobal.GD.UnitRefInterval(DurationUnit, Interval) Then Return False
+            Count = CInt(Duration.Value)
+         Case Else
+            Dim Unit As New GUnit
+            If Not GDGlobal.GD.FindUnit(Unit_CompanyCode, Unit_Code, Unit) OrElse Not GDGlobal.GD.UnitRefInterval(Unit.RefUnit, Interval) Then Return False
+            Count = CInt(Unit.NumberOfRefUnit.Value) * Math.Max(1, CInt(Usage))
+      End Select
+      EndDate.Value = DateAdd(Interval, Count, StartDate.Value.Date).AddSeconds(-1)
+      Return True
    End Function
 End Class

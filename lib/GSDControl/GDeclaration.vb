@@ -8,6 +8,12 @@ Public NotInheritable Class GDeclaration
       ELCHours = 3
    End Enum
 
+   ''' <summary>The answer of FindG7Link: found or not, and the linked tickets (a List(Of GTicketCodeUsage)).</summary>
+   Public Structure FindG7LinkAnswer
+      Public Success As Boolean
+      Public Tickets As Object
+   End Structure
+
    Private Sub New()
    End Sub
 End Class

@@ -41,6 +41,23 @@ Public Class GGSDControl
          MDB = Nothing
       End If
    End Sub
+   ''' <summary>The tickets linked to the access references (table G7Link); a reference of -1 is not given.</summary>
+   Public Function FindG7Link(ByVal RefRight As Integer, ByVal RefLeft As Integer) As GDeclaration.FindG7LinkAnswer
+      Dim answer As New GDeclaration.FindG7LinkAnswer, rs As GMDBResultSet = Nothing
+      Dim tickets As New List(Of GTicketCodeUsage)
+      If MDB.ExecuteQueryWithResultNoNbr("SELECT TicketCode, Usage FROM G7Link WHERE (RefRight=? OR ?=-1) AND (RefLeft=? OR ?=-1) ORDER BY TicketCode", rs, RefRight, RefRight, RefLeft, RefLeft) Then
+         While Not rs.EOF
+            Dim t As New GTicketCodeUsage
+            t.Code = RTrim(CStr(rs.rdoColumns("TicketCode").Value))
+            t.Usage = CShort(rs.rdoColumns("Usage").Value)
+            tickets.Add(t)
+            rs.MoveNext()
+         End While
+      End If
+      answer.Tickets = tickets
+      answer.Success = tickets.Count > 0
+      Return answer
+   End Function
 
    ''' <summary>The more-info code whose scanned photo goes with a permission ("" = any photo field).</summary>
    Public MoreInfoPhotoControl As String = ""

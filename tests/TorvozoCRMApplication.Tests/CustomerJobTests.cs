@@ -47,6 +47,13 @@ namespace Torvozo.CRMApplication.Tests
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "History");
             OrderView order = TestHost.NewOrderWithOperations(_admin, customer.Id, 11m);
+            FamilyView family = FamilyServiceManager.MyInstance.CreateNewFamily(_admin, "Historians");
+            B2CCustomerView relative = TestHost.NewCustomer(_admin, "Relative");
+            foreach (B2CCustomerView member in new[] { customer, relative })
+            {
+                member.FamilyId = family.Id;
+                B2CCustomerServiceManager.MyInstance.UpdateObject(_admin, member);
+            }
             using (TestHost host = new TestHost())
             using (B2CCustomerPropertySheetWindowManager window = OpenCustomer(customer.Id))
             {
@@ -56,6 +63,11 @@ namespace Torvozo.CRMApplication.Tests
 
                 ReportViewerControl history = TestHost.Field<ReportViewerControl>(sheet, "controlReportViewerOrderHistory");
                 Assert.Equal(order.InternalReference, history.ReportDocument.Data.Rows[0]["Order"]);
+
+                TestHost.Call(sheet, "tabControl_Selecting", tabs, new TabControlCancelEventArgs(TestHost.Field<TabPage>(sheet, "tabPageFamily"), 0, false, TabControlAction.Selecting));
+                ReportViewerControl familyReport = TestHost.Field<ReportViewerControl>(sheet, "controlReportViewerFamily");
+                Assert.Equal("Family Historians", familyReport.ReportDocument.SummaryInfo.ReportTitle);
+                Assert.Equal(2, familyReport.ReportDocument.Data.Rows.Count);
             }
         }
 

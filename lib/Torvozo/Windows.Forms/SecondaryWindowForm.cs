@@ -134,6 +134,11 @@ namespace TorvoZo.Windows.Forms
             using (SecondaryWindowForm form = e.WindowManager is IPropertySheetWindowManager ? new PropertySheetForm(e.WindowManager, content) : new SecondaryWindowForm(e.WindowManager, content))
             {
                 e.WindowManager.DialogResult = DialogResult.None;
+                Torvozo.Application.ObjectPadWindowManager pad = e.WindowManager as Torvozo.Application.ObjectPadWindowManager;
+                if (pad != null && !string.IsNullOrEmpty(pad.AcceptButtonText))
+                {
+                    form.AcceptButtonText = pad.AcceptButtonText;
+                }
                 if (manager != null)
                 {
                     manager.Form = form;

@@ -262,19 +262,16 @@ namespace Torvozo.CRMServices
             return report;
         }
 
-        /// <summary>The members of the customer's groups and the groups of the customer.</summary>
+        /// <summary>The members of the customer's family (the customers with the same family).</summary>
         public ReportDocument GetFamilyMembersReport(LoginView login, B2CCustomerView customer)
         {
-            ReportDocument report = Reports.Create("Family " + (customer == null ? "" : customer.StringRepresentation), "Group", "Member");
-            if (customer != null)
+            FamilyView family = customer == null ? null : FamilyServiceManager.MyInstance.Stored<FamilyView>(customer.FamilyId);
+            ReportDocument report = Reports.Create("Family " + (family == null ? "" : family.Name), "Member", "Head of family", "Bond");
+            if (family != null)
             {
-                ShortView self = ToShortView(customer);
-                foreach (ShortView parent in B2CCustomerLinkServiceManager.MyInstance.GetParents(login, self).Concat(new[] { self }))
+                foreach (B2CCustomerView member in StoredViews.Cast<B2CCustomerView>().Where(c => c.FamilyId == family.Id))
                 {
-                    foreach (ShortView child in B2CCustomerLinkServiceManager.MyInstance.GetChildren(login, parent))
-                    {
-                        Reports.AddRow(report, parent.StringRepresentation, child.StringRepresentation);
-                    }
+                    Reports.AddRow(report, member.StringRepresentation, member.FamilyHead ? "X" : "", member.FiliationBondId);
                 }
             }
             return report;

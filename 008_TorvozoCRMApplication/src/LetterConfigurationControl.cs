@@ -46,7 +46,7 @@ namespace Torvozo.CRMApplication
         private readonly LetterConfigWindowManager _windowManager;
         private readonly TableLayoutPanel _table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 3, AutoScroll = true };
         private TextBox _textBoxFilePathDataExport;
-        private Form _parentForm;
+        private TorvoZo.Windows.Forms.SecondaryWindowForm _parentForm;
 
         public LetterConfigurationControl(LetterConfigWindowManager windowManager)
         {
@@ -119,27 +119,19 @@ namespace Torvozo.CRMApplication
             base.OnParentChanged(e);
             if (_parentForm != null)
             {
-                _parentForm.FormClosing -= ParentForm_FormClosing;
+                _parentForm.Accepting -= ParentForm_Accepting;
             }
-            _parentForm = FindForm();
+            _parentForm = FindForm() as TorvoZo.Windows.Forms.SecondaryWindowForm;
             if (_parentForm != null)
             {
-                _parentForm.FormClosing += ParentForm_FormClosing;
+                _parentForm.Accepting += ParentForm_Accepting;
             }
         }
 
         /// <summary>An accepted configuration that is not valid keeps the window open.</summary>
-        private void ParentForm_FormClosing(object sender, FormClosingEventArgs e)
+        private void ParentForm_Accepting(object sender, CancelEventArgs e)
         {
-            if (((Form)sender).DialogResult == DialogResult.OK && _windowManager.IsLetterConfigurationValid() != LetterConfigurationValidityEnum.LetterConfigurationIsValid)
-            {
-                e.Cancel = true;
-                ((Form)sender).DialogResult = DialogResult.None;
-            }
-            else if (((Form)sender).DialogResult == DialogResult.OK)
-            {
-                _windowManager.DialogResult = DialogResult.OK;
-            }
+            e.Cancel = _windowManager.IsLetterConfigurationValid() != LetterConfigurationValidityEnum.LetterConfigurationIsValid;
         }
 
         protected override void Dispose(bool disposing)
@@ -149,7 +141,7 @@ namespace Torvozo.CRMApplication
                 _windowManager.PropertyChanged -= WindowManager_PropertyChanged;
                 if (_parentForm != null)
                 {
-                    _parentForm.FormClosing -= ParentForm_FormClosing;
+                    _parentForm.Accepting -= ParentForm_Accepting;
                 }
             }
             base.Dispose(disposing);

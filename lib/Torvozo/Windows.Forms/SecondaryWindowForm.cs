@@ -1,6 +1,7 @@
 // TorvoZo.Windows.Forms: the window that shows a window manager: its definition (image and text) at
 // the top, its control in the middle and the validation buttons.
 using System;
+using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using Torvozo.Internationalization;
@@ -89,9 +90,21 @@ namespace TorvoZo.Windows.Forms
 
         private bool _finished;
 
+        /// <summary>Raised when the user accepts the window; a cancelled acceptance keeps it open.</summary>
+        public event CancelEventHandler Accepting;
+
         /// <summary>Accepts the window: the manager's FinishProcess decides whether it closes.</summary>
         public void Accept()
         {
+            CancelEventArgs accepting = new CancelEventArgs();
+            if (Accepting != null)
+            {
+                Accepting(this, accepting);
+            }
+            if (accepting.Cancel)
+            {
+                return;
+            }
             Manager.DialogResult = DialogResult.OK;
             if (Manager.FinishProcess())
             {

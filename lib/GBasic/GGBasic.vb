@@ -103,11 +103,12 @@ Public Class GGBasic
 
    Private InternalRefCount As Integer
 
-   ''' <summary>A new reference unique in this process: the time to the second and a counter.</summary>
+   ''' <summary>A new reference unique in this process: the time to the second and a three-digit counter; its 15 digits
+   ''' stay exact in a Double (GBDouble), where callers keep it.</summary>
    Public Function InternalRef() As String
       SyncLock Me
-         InternalRefCount = (InternalRefCount + 1) Mod 1000000
-         Return Now.ToString("yyMMddHHmmss", Globalization.CultureInfo.InvariantCulture) & InternalRefCount.ToString("000000")
+         InternalRefCount = (InternalRefCount + 1) Mod 1000
+         Return Now.ToString("yyMMddHHmmss", Globalization.CultureInfo.InvariantCulture) & InternalRefCount.ToString("000")
       End SyncLock
    End Function
 

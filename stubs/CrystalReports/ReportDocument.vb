@@ -1,7 +1,8 @@
 ' Stand-in for CrystalDecisions.CrystalReports.Engine (the Crystal Reports engine, a report renderer, can't be
 ' had here): a plain report that the members 006's GUI.GReportDoc calls drive. A report file is a plain text
 ' file: ';' comment lines, then the SQL query whose rows the report lists; {?Name} in it takes the parameter
-' Name. Formulas are kept as texts; the rows are read through ODBC with the connection string given.
+' Name. Formulas are kept as texts; the rows are read through ODBC with the connection string given, or
+' handed over as a data table (SetDataSource).
 Option Strict Off
 Imports System.Data
 Imports System.Data.Odbc
@@ -38,6 +39,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class ReportDocument
+        Inherits System.ComponentModel.Component
         Public ReadOnly DataDefinition As New DataDefinition
         Public ReadOnly SummaryInfo As New SummaryInfo
         Public FileName As String = ""
@@ -51,6 +53,17 @@ Namespace CrystalDecisions.CrystalReports.Engine
                 If Not line.TrimStart().StartsWith(";") Then lines.Add(line)
             Next
             Query = String.Join(" ", lines).Trim()
+        End Sub
+
+        ''' <summary>The rows handed to the report (SetDataSource), which a viewer shows.</summary>
+        Public ReadOnly Property Data As DataTable
+
+        Public Sub SetDataSource(ByVal Data As DataTable)
+            _Data = Data
+        End Sub
+
+        Public Sub Close()
+            _Data = Nothing
         End Sub
 
         Public Sub SetParameterValue(ByVal Name As String, ByVal Value As Object)

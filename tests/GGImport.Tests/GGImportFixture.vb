@@ -3,6 +3,7 @@
 ''' database must be running: ./test.sh sources db/env.sh) and removes the definitions the tests write.
 ''' </summary>
 Public Class GGImportFixture
+   Implements IDisposable
    Public ReadOnly Started As Boolean
 
    Public Sub New()
@@ -12,6 +13,14 @@ Public Class GGImportFixture
          AndAlso GData.GDGlobal.GD.FindCompany(New GBString("01"), Company) _
          AndAlso Cashier.FindBy("CompanyCode", "01", "Code", "C1") AndAlso CashDesk.FindBy("CompanyCode", "01", "Code", "D1")
       Global_.GGIMP.InitAfterConnect(Cashier, CashDesk, Company)
+      Dispose()
+   End Sub
+
+   ''' <summary>Removes the definitions (codes T...) and clients (codes 9...) that the tests write.</summary>
+   Public Sub Dispose() Implements IDisposable.Dispose
+      If Not Started Then Return
+      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%'")
+      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM InfoList WHERE Code LIKE 'T%'")
       For Each Table As String In New String() {"Batch", "Import", "Line", "Translation", "Builder"}
          GGlobal.MDB.ExecuteQuery("DELETE FROM " & Table & " WHERE CompanyCode='01' AND Code LIKE 'T%'")
       Next

@@ -11,8 +11,7 @@ Public Class RunTests
    Public Sub New(ByVal Fixture As GGImportFixture)
       Assert.True(Fixture.Started, GBGlobal.GB.Error.System)
       GGlobal.Automatic = True
-      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%'")
-      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM InfoList WHERE Code LIKE 'T%'")
+      Fixture.Dispose()
    End Sub
 
    ''' <summary>

@@ -294,7 +294,7 @@ Trap:
     If CurField.Value.Value = "" Then
       DBField.SetDateNull()
     Else
-      If Batch.CultureName.Value <> "" Then
+      If Batch.CultureName.Value = "" Then
         DBField.Value = CDate(CurField.Value.Value)
       Else
         DBField.Value = GBDate.StringToDate(CurField.Value.Value,Batch.CultureName.Value)
@@ -367,7 +367,7 @@ Trap:
     ElseIf TypeOf DBField Is Integer Then
       DBField = CInt(CurField.Value.Value)
     ElseIf TypeOf DBField Is Double Then
-      If batch.CultureName.Value <> "" Then
+      If batch.CultureName.Value = "" Then
         DBField = CDbl(CurField.Value.Value)
       Else
         DBField = GBDouble.StringToDouble( CurField.Value.Value , batch.CultureName.Value)
@@ -379,7 +379,7 @@ Trap:
     ElseIf TypeOf DBField Is Byte Then
       DBField = CByte(CurField.Value.Value)
     ElseIf TypeOf DBField Is GBDouble Then
-      If Batch.CultureName.Value <> "" Then
+      If Batch.CultureName.Value = "" Then
         DBField.Value = CDbl(CurField.Value.Value)
       Else
         DBField.Value = GBDouble.StringToDouble( CurField.Value.Value , Batch.CultureName.Value)

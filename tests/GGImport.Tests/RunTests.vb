@@ -22,7 +22,7 @@ Public Class RunTests
       Return RunBatch(TypeImp, Operation, Lines, Separated, 1, 0, False, Columns)
    End Function
 
-   Private Shared Function RunBatch(ByVal TypeImp As EImportType, ByVal Operation As EDataOperation, ByVal Lines As String, ByVal Separated As Boolean, ByVal First As Short, ByVal Last As Short, ByVal Simulation As Boolean, ByVal Columns() As GColImp) As Boolean
+   Private Shared Function RunBatch(ByVal TypeImp As EImportType, ByVal Operation As EDataOperation, ByVal Lines As String, ByVal Separated As Boolean, ByVal First As Short, ByVal Last As Short, ByVal Simulation As Boolean, ByVal Columns() As GColImp, Optional ByVal Culture As String = "") As Boolean
       Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "ggimport-test.txt")
       Dim Line As New GLine, Import As New GImport, Batch As New GBatch, n As Byte = 0
       File.WriteAllText(Path, Lines)
@@ -66,6 +66,7 @@ Public Class RunTests
       Batch.Atomicity = EAtomicity.EABatch
       Batch.AllowAutomatic.Value = True
       Batch.Simulation.Value = Simulation
+      Batch.CultureName.Value = Culture
       Assert.True(Batch.AddNew(True) AndAlso GGlobal.MBatch.LinkImportToBatch(Batch, Import.Code, 1, True))
       Return Batch.Run()
    End Function
@@ -153,5 +154,14 @@ Public Class RunTests
       Assert.True(RunBatch(EImportType.EITClient, EDataOperation.EDOInsert, "900000010;Blanc;H" & vbCrLf, True, Field(ERefInfoCode.ERI_CLI_Code), Field(ERefInfoCode.ERI_CLI_Name), Field(ERefInfoCode.ERI_CLI_Sex, 0, "TRS")))
       Assert.True(GGCLient.GGCGlobal.GGC.FindClient(Company, New GBString("900000010"), Client))
       Assert.Equal("M", Client.Sex.Value)
+   End Sub
+
+   ''' <summary>A batch's culture reads the file's dates (day first in fr-FR).</summary>
+   <Fact>
+   Public Sub TheBatchCultureReadsTheDates()
+      Dim Client As New GGCLient.GClient
+      Assert.True(RunBatch(EImportType.EITClient, EDataOperation.EDOInsert, "900000011;Roux;15/12/1990" & vbCrLf, True, 1, 0, False, {Field(ERefInfoCode.ERI_CLI_Code), Field(ERefInfoCode.ERI_CLI_Name), Field(ERefInfoCode.ERI_CLI_BirthDate)}, "fr-FR"))
+      Assert.True(GGCLient.GGCGlobal.GGC.FindClient(Company, New GBString("900000011"), Client))
+      Assert.Equal(New Date(1990, 12, 15), Client.BirthDate.Value)
    End Sub
 End Class

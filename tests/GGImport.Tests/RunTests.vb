@@ -49,7 +49,6 @@ Public Class RunTests
          c.CompanyCode.Value = "01"
          c.Line_Code.Value = "TRL"
          c.NumOrder = n
-         c.Visible.Value = True
          Assert.True(GGlobal.MColImp.AddNew(c, True))
       Next
       Import.CompanyCode.Value = "01"
@@ -76,6 +75,7 @@ Public Class RunTests
       c.RefInfo_Code = Code
       c.Length = Length
       c.Translation_Code.Value = Translation
+      c.Visible.Value = True
       Return c
    End Function
 
@@ -163,5 +163,32 @@ Public Class RunTests
       Assert.True(RunBatch(EImportType.EITClient, EDataOperation.EDOInsert, "900000011;Roux;15/12/1990" & vbCrLf, True, 1, 0, False, {Field(ERefInfoCode.ERI_CLI_Code), Field(ERefInfoCode.ERI_CLI_Name), Field(ERefInfoCode.ERI_CLI_BirthDate)}, "fr-FR"))
       Assert.True(GGCLient.GGCGlobal.GGC.FindClient(Company, New GBString("900000011"), Client))
       Assert.Equal(New Date(1990, 12, 15), Client.BirthDate.Value)
+   End Sub
+   ''' <summary>A column built by a builder (a constant and a counter, not read from the file) numbers the records; the
+   ''' counter is saved.</summary>
+   <Fact>
+   Public Sub ABuilderNumbersTheRecordsAndKeepsItsCounter()
+      Dim Builder As New GBuilder, Found As New GBuilder, Code As GColImp = Field(ERefInfoCode.ERI_CLI_Code)
+      For Each Item As GBuilderItem In New GBuilderItem() {New GBuilderItem, New GBuilderItem}
+         Item.CompanyCode.Value = "01"
+         Item.NumOrder = CByte(Builder.ItemList.Count + 1)
+         Item.ItemType = If(Builder.ItemList.Count = 0, EBuilderItemType.EBITConstValue, EBuilderItemType.EBITCounter)
+         Item.ConstValue.Value = "9"
+         Item.CounterValue = 20
+         Item.CounterStep = 1
+         Item.CounterFormat.Value = "00000000"
+         Builder.ItemList.Add(Item)
+      Next
+      Builder.CompanyCode.Value = "01"
+      Builder.Code.Value = "TRU"
+      Assert.True(GGlobal.MDB.BeginTransaction() AndAlso Builder.AddNew(False) AndAlso Builder.SaveAllItem(False))
+      GGlobal.MDB.EndTransaction(True)
+      Code.Builder_Code.Value = "TRU"
+      Code.Visible.Value = False
+      Assert.True(RunBatch(EImportType.EITClient, EDataOperation.EDOInsert, "Alpha" & vbCrLf & "Beta" & vbCrLf, True, Code, Field(ERefInfoCode.ERI_CLI_Name)))
+      Assert.Equal("Alpha", ClientName("900000020"))
+      Assert.Equal("Beta", ClientName("900000021"))
+      Assert.True(Found.Find(Company, New GBString("TRU")) AndAlso Found.GetAllItem())
+      Assert.Equal(22, Found.ItemList.Item(2).CounterValue)
    End Sub
 End Class

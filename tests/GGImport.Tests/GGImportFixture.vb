@@ -16,11 +16,13 @@ Public Class GGImportFixture
       Dispose()
    End Sub
 
-   ''' <summary>Removes the definitions (codes T...) and clients (codes 9...) that the tests write.</summary>
+   ''' <summary>Removes the definitions (codes T...) and the business rows (codes T..., 9...) that the tests write.</summary>
    Public Sub Dispose() Implements IDisposable.Dispose
       If Not Started Then Return
       GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%'")
-      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM InfoList WHERE Code LIKE 'T%'")
+      For Each Sql As String In New String() {"InfoList WHERE Code LIKE 'T%'", "InfoListItem WHERE InfoList_Code LIKE 'T%'", "ContractCustomer WHERE Code LIKE 'T%'", "Family WHERE Code LIKE 'T%'", "Member WHERE Family_Code LIKE 'T%'", "BadgeHisto WHERE NumBadge LIKE 'T%'", "COrder WHERE Code LIKE '9999%'", "SOOrder WHERE Order_Code LIKE '9999%'", "SMIOrder WHERE Order_Code LIKE '9999%'", "PaymentOrder WHERE Code LIKE '9999%'"}
+         GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM " & Sql)
+      Next
       For Each Table As String In New String() {"Batch", "Import", "Line", "Translation", "Builder"}
          GGlobal.MDB.ExecuteQuery("DELETE FROM " & Table & " WHERE CompanyCode='01' AND Code LIKE 'T%'")
       Next

@@ -15,22 +15,27 @@ Public Class RunTests
    End Sub
 
    ''' <summary>
-   ''' Defines line TRL (the columns in order; separated by ';' when Separated, else fixed length), import TRI on the
-   ''' file and batch TRB, and runs the batch.
+   ''' Defines a line (the columns in order; separated by ';' when Separated, else fixed length), an import on the
+   ''' file and a batch, and runs the batch.
    ''' </summary>
    Private Shared Function RunBatch(ByVal TypeImp As EImportType, ByVal Operation As EDataOperation, ByVal Lines As String, ByVal Separated As Boolean, ByVal ParamArray Columns() As GColImp) As Boolean
       Return RunBatch(TypeImp, Operation, Lines, Separated, 1, 0, False, Columns)
    End Function
 
    Private Shared Function RunBatch(ByVal TypeImp As EImportType, ByVal Operation As EDataOperation, ByVal Lines As String, ByVal Separated As Boolean, ByVal First As Short, ByVal Last As Short, ByVal Simulation As Boolean, ByVal Columns() As GColImp, Optional ByVal Culture As String = "") As Boolean
-      Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "ggimport-test.txt")
-      Dim Line As New GLine, Import As New GImport, Batch As New GBatch, n As Byte = 0
+      Return RunImports(Simulation, Culture, DefineImport(1, TypeImp, Operation, Lines, Separated, First, Last, Columns))
+   End Function
+
+   ''' <summary>Line TRL&lt;Index&gt; and import TRI&lt;Index&gt; reading the lines from file ggimport-test&lt;Index&gt;.txt.</summary>
+   Private Shared Function DefineImport(ByVal Index As Integer, ByVal TypeImp As EImportType, ByVal Operation As EDataOperation, ByVal Lines As String, ByVal Separated As Boolean, ByVal First As Short, ByVal Last As Short, ByVal ParamArray Columns() As GColImp) As GImport
+      Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "ggimport-test" & Index & ".txt")
+      Dim Line As New GLine, Import As New GImport, n As Byte = 0
       File.WriteAllText(Path, Lines)
-      For Each Sql As String In New String() {"DELETE FROM Line WHERE Code='TRL'", "DELETE FROM ColImp WHERE Line_Code='TRL'", "DELETE FROM Import WHERE Code='TRI'", "DELETE FROM Batch WHERE Code='TRB'", "DELETE FROM BatchImport WHERE Batch_Code='TRB'"}
-         GGlobal.MDB.ExecuteQuery(Sql)
+      For Each Sql As String In New String() {"DELETE FROM Line WHERE Code='TRL{0}'", "DELETE FROM ColImp WHERE Line_Code='TRL{0}'", "DELETE FROM Import WHERE Code='TRI{0}'"}
+         GGlobal.MDB.ExecuteQuery(String.Format(Sql, Index))
       Next
       Line.CompanyCode.Value = "01"
-      Line.Code.Value = "TRL"
+      Line.Code.Value = "TRL" & Index
       Line.TypeImp = TypeImp
       Assert.True(Line.AddNew(True))
       For Each c As GColImp In Columns
@@ -38,7 +43,7 @@ Public Class RunTests
             n = CByte(n + 1)
             Dim Sep As New GColImp
             Sep.CompanyCode.Value = "01"
-            Sep.Line_Code.Value = "TRL"
+            Sep.Line_Code.Value = Line.Code.Value
             Sep.RefInfo_Code = ERefInfoCode.ERISeparator
             Sep.DefaultValue.Value = ";"
             Sep.Visible.Value = True
@@ -47,26 +52,37 @@ Public Class RunTests
          End If
          n = CByte(n + 1)
          c.CompanyCode.Value = "01"
-         c.Line_Code.Value = "TRL"
+         c.Line_Code.Value = Line.Code.Value
          c.NumOrder = n
          Assert.True(GGlobal.MColImp.AddNew(c, True))
       Next
       Import.CompanyCode.Value = "01"
-      Import.Code.Value = "TRI"
-      Import.Line_Code.Value = "TRL"
+      Import.Code.Value = "TRI" & Index
+      Import.Line_Code.Value = Line.Code.Value
       Import.FilePath.Value = Path
       Import.FilePathType = EFilePathType.EFPTFixed
       Import.FirstLineNumber = First
       Import.lastLineNumber = Last
       Import.DataOperation = Operation
       Assert.True(Import.AddNew(True))
+      Return Import
+   End Function
+
+   ''' <summary>Batch TRB running the imports in order, with the batch's atomicity.</summary>
+   Private Shared Function RunImports(ByVal Simulation As Boolean, ByVal Culture As String, ByVal ParamArray ImportList() As GImport) As Boolean
+      Dim Batch As New GBatch
+      GGlobal.MDB.ExecuteQuery("DELETE FROM Batch WHERE Code='TRB'")
+      GGlobal.MDB.ExecuteQuery("DELETE FROM BatchImport WHERE Batch_Code='TRB'")
       Batch.CompanyCode.Value = "01"
       Batch.Code.Value = "TRB"
       Batch.Atomicity = EAtomicity.EABatch
       Batch.AllowAutomatic.Value = True
       Batch.Simulation.Value = Simulation
       Batch.CultureName.Value = Culture
-      Assert.True(Batch.AddNew(True) AndAlso GGlobal.MBatch.LinkImportToBatch(Batch, Import.Code, 1, True))
+      Assert.True(Batch.AddNew(True))
+      For i As Integer = 0 To ImportList.Length - 1
+         Assert.True(GGlobal.MBatch.LinkImportToBatch(Batch, ImportList(i).Code, CShort(i + 1), True))
+      Next
       Return Batch.Run()
    End Function
 
@@ -190,5 +206,69 @@ Public Class RunTests
       Assert.Equal("Beta", ClientName("900000021"))
       Assert.True(Found.Find(Company, New GBString("TRU")) AndAlso Found.GetAllItem())
       Assert.Equal(22, Found.ItemList.Item(2).CounterValue)
+   End Sub
+   Private Shared Function Fields(ByVal ParamArray Codes() As ERefInfoCode) As GColImp()
+      Return Array.ConvertAll(Codes, Function(c) Field(c))
+   End Function
+
+   Private Shared Function Count(ByVal Sql As String, ByVal ParamArray Values() As Object) As Integer
+      Dim rs As GMDBResultSet = Nothing
+      Assert.True(GData.GDGlobal.GD.MDB.ExecuteQueryWithResultNoNbr(Sql, rs, Values))
+      Return CInt(rs.rdoColumns("n").Value)
+   End Function
+
+   <Fact>
+   Public Sub ContractCustomersAndInfoListItemsAreInserted()
+      Dim Customer As New GData.GContractCustomer, Item As New GData.GInfoListItem
+      Assert.True(RunImports(False, "",
+         DefineImport(1, EImportType.EITContractCustomer, EDataOperation.EDOInsert, "TCC01;Acme;1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CC_Code, ERefInfoCode.ERI_CC_Name, ERefInfoCode.ERI_CC_Valid)),
+         DefineImport(2, EImportType.EITInfoListItem, EDataOperation.EDOInsert, "TIL;ITA;Italy" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_IL_Code, ERefInfoCode.ERI_ILI_Code, ERefInfoCode.ERI_ILI_Label))))
+      Assert.True(GData.GDGlobal.GD.FindContractCustomer(Company, New GBString("TCC01"), Customer))
+      Assert.Equal("Acme", Customer.Name.Value)
+      Assert.True(GData.GDGlobal.GD.FindInfoListItem(Company, New GBString("TIL"), New GBString("ITA"), Item))
+      Assert.Equal("Italy", Item.Label.Value)
+   End Sub
+
+   <Fact>
+   Public Sub FamiliesMembersAndBadgesAreInserted()
+      Dim Member As New GGCLient.GMember, Badge As New GGCLient.GBadgeHisto
+      Assert.True(RunImports(False, "",
+         DefineImport(1, EImportType.EITClient, EDataOperation.EDOInsert, "900000012;Smith" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_CLI_Name)),
+         DefineImport(2, EImportType.EITFamily, EDataOperation.EDOInsert, "TF001;Smith family" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_FMY_Code, ERefInfoCode.ERI_FMY_Label)),
+         DefineImport(3, EImportType.EITMember, EDataOperation.EDOInsert, "TF001;900000012;1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_FMY_Code, ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_MBR_FamilyChef)),
+         DefineImport(4, EImportType.EITBadgeHisto, EDataOperation.EDOInsert, "900000012;TBADGE1;1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_BH_NumBadge, ERefInfoCode.ERI_BH_Valid))))
+      Assert.True(GGCLient.GGCGlobal.GGC.FindMember(Company, New GBString("TF001"), New GBString("900000012"), Member))
+      Assert.True(Member.FamilyChef.Value)
+      Assert.True(GGCLient.GGCGlobal.GGC.FindBadgeHistoFromClientAndSerialNumber(Company, New GBString("TBADGE1"), New GBString("900000012"), True, Badge))
+   End Sub
+
+   ''' <summary>An order, its sale line (whose amount makes the order's total), the line's more-info and a payment.</summary>
+   <Fact>
+   Public Sub OrdersTheirLinesMoreInfosAndPaymentsAreInserted()
+      Dim Order As New GGCLient.GOrder
+      Assert.True(RunImports(False, "",
+         DefineImport(1, EImportType.EITClient, EDataOperation.EDOInsert, "900000014;Lebrun" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_CLI_Name)),
+         DefineImport(2, EImportType.EITOrder, EDataOperation.EDOInsert, "99999999999901;900000014;TEXT1;2026-12-15" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_Order_Code, ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_Order_ExternalRef, ERefInfoCode.ERI_Order_OrderDate)),
+         DefineImport(3, EImportType.EITOrderOperation, EDataOperation.EDOInsert, "TEXT1;SKD1;2;104;PUB;TLN1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_Order_ExternalRef, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef)),
+         DefineImport(4, EImportType.EITOrderMoreInfo, EDataOperation.EDOInsert, "TEXT1;TLN1;NM;Lebrun" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_Order_ExternalRef, ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info)),
+         DefineImport(5, EImportType.EITPaymentOrder, EDataOperation.EDOInsert, "99999999999902;CASH;104;2026-12-15;TPAY1;TEXT1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_PORD_Code, ERefInfoCode.ERI_PORD_PaymentTypeCode, ERefInfoCode.ERI_PORD_Amount, ERefInfoCode.ERI_PORD_PaymentDate, ERefInfoCode.ERI_PORD_ExternalRef, ERefInfoCode.ERI_Order_ExternalRef))))
+      Assert.True(Order.Find(GGCLient.GDeclaration.EOrderWorkTable.EOWTOrder, Company, New GBString("99999999999901")))
+      Assert.Equal(104.0, Order.TotalAmount.Value)
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SMIOrder WHERE Order_Code=? AND Info=?", "99999999999901", "Lebrun"))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM PaymentOrder WHERE Code=? AND Amount=104", "99999999999902"))
+   End Sub
+
+   ''' <summary>A cash state with a sale and its payment, each with a more-info; the balance holds, so the run closes it.</summary>
+   <Fact>
+   Public Sub ACashStateTakesSalesPaymentsAndTheirMoreInfos()
+      Assert.True(RunImports(False, "",
+         DefineImport(1, EImportType.EITSCashState, EDataOperation.EDOInsert, "C1;M1;2026-12-15" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SCS_UserCode, ERefInfoCode.ERI_SCS_CashDeskModelCode, ERefInfoCode.ERI_SCS_AccountingDate)),
+         DefineImport(2, EImportType.EITSOperation, EDataOperation.EDOInsert, "2;SKD1;1;52;PUB;TOP1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef)),
+         DefineImport(3, EImportType.EITSSaleMoreInfo, EDataOperation.EDOInsert, "TOP1;NM;Martin" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info)),
+         DefineImport(4, EImportType.EITSOperation, EDataOperation.EDOInsert, "10;52;CASH;TOP2" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PaymentTypeCode, ERefInfoCode.ERI_SO_ExternalRef)),
+         DefineImport(5, EImportType.EITSPaymentMoreInfo, EDataOperation.EDOInsert, "TOP2;NM;Receipt 7" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info))))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SSaleMoreInfo WHERE Info=?", "Martin"))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE Info=?", "Receipt 7"))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SOperation o JOIN SCashState s ON s.InternalRef = o.SCashState_InternalRef WHERE o.ExternalRef=? AND s.Signature IS NOT NULL", "TOP2"))
    End Sub
 End Class

@@ -20,7 +20,7 @@ Public Class GGImportFixture
    Public Sub Dispose() Implements IDisposable.Dispose
       If Not Started Then Return
       GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%'")
-      For Each Sql As String In New String() {"InfoList WHERE Code LIKE 'T%'", "InfoListItem WHERE InfoList_Code LIKE 'T%'", "ContractCustomer WHERE Code LIKE 'T%'", "Family WHERE Code LIKE 'T%'", "Member WHERE Family_Code LIKE 'T%'", "BadgeHisto WHERE NumBadge LIKE 'T%'", "COrder WHERE Code LIKE '9999%'", "SOOrder WHERE Order_Code LIKE '9999%'", "SMIOrder WHERE Order_Code LIKE '9999%'", "PaymentOrder WHERE Code LIKE '9999%'"}
+      For Each Sql As String In New String() {"InfoList WHERE Code LIKE 'T%'", "InfoListItem WHERE InfoList_Code LIKE 'T%'", "ContractCustomer WHERE Code LIKE 'T%'", "Family WHERE Code LIKE 'T%'", "Member WHERE Family_Code LIKE 'T%'", "BadgeHisto WHERE NumBadge LIKE 'T%'", "COrder WHERE Code LIKE '9999%'", "SOOrder WHERE Order_Code LIKE '9999%'", "SMIOrder WHERE Order_Code LIKE '9999%'", "PaymentOrder WHERE Code LIKE '9999%'", "SOperation WHERE ExternalRef LIKE 'T%'", "SSaleMoreInfo WHERE Info LIKE 'T%'", "SPaymentMoreInfo WHERE Info LIKE 'T%'"}
          GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM " & Sql)
       Next
       For Each Table As String In New String() {"Batch", "Import", "Line", "Translation", "Builder"}

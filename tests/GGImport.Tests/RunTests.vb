@@ -264,11 +264,31 @@ Public Class RunTests
       Assert.True(RunImports(False, "",
          DefineImport(1, EImportType.EITSCashState, EDataOperation.EDOInsert, "C1;M1;2026-12-15" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SCS_UserCode, ERefInfoCode.ERI_SCS_CashDeskModelCode, ERefInfoCode.ERI_SCS_AccountingDate)),
          DefineImport(2, EImportType.EITSOperation, EDataOperation.EDOInsert, "2;SKD1;1;52;PUB;TOP1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef)),
-         DefineImport(3, EImportType.EITSSaleMoreInfo, EDataOperation.EDOInsert, "TOP1;NM;Martin" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info)),
+         DefineImport(3, EImportType.EITSSaleMoreInfo, EDataOperation.EDOInsert, "TOP1;NM;TMartin" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info)),
          DefineImport(4, EImportType.EITSOperation, EDataOperation.EDOInsert, "10;52;CASH;TOP2" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PaymentTypeCode, ERefInfoCode.ERI_SO_ExternalRef)),
-         DefineImport(5, EImportType.EITSPaymentMoreInfo, EDataOperation.EDOInsert, "TOP2;NM;Receipt 7" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info))))
-      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SSaleMoreInfo WHERE Info=?", "Martin"))
-      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE Info=?", "Receipt 7"))
+         DefineImport(5, EImportType.EITSPaymentMoreInfo, EDataOperation.EDOInsert, "TOP2;NM;TReceipt 7" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info))))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SSaleMoreInfo WHERE Info=?", "TMartin"))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE Info=?", "TReceipt 7"))
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SOperation o JOIN SCashState s ON s.InternalRef = o.SCashState_InternalRef WHERE o.ExternalRef=? AND s.Signature IS NOT NULL", "TOP2"))
+   End Sub
+   ''' <summary>A program runs before the import reads its file, and the file is deleted after.</summary>
+   <Fact>
+   Public Sub TasksRunBeforeAndAfterTheImport()
+      Dim Marker As String = IO.Path.Combine(IO.Path.GetTempPath(), "ggimport-task.txt")
+      Dim Import As GImport = DefineImport(1, EImportType.EITClient, EDataOperation.EDOInsert, "900000015;Task" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_CLI_Name))
+      File.Delete(Marker)
+      For Each Task As GTaskImp In New GTaskImp() {New GTaskImp, New GTaskImp}
+         Task.CompanyCode.Value = "01"
+         Task.NumOrder = CShort(Import.TaskImpList.Count + 1)
+         Task.TaskType = If(Task.NumOrder = 1, ETaskImpType.ETITShellCmd, ETaskImpType.ETITDeteteFile)
+         Task.StartType = If(Task.NumOrder = 1, ETaskStartType.ETSTBeforeRun, ETaskStartType.ETSTAfterRun)
+         Task.TaskValue.Value = If(Task.NumOrder = 1, "touch " & Marker, "")
+         Import.TaskImpList.Add(Task)
+      Next
+      Assert.True(Import.SaveAllTask(True))
+      Assert.True(RunImports(False, "", Import))
+      Assert.Equal("Task", ClientName("900000015"))
+      Assert.True(File.Exists(Marker))
+      Assert.False(File.Exists(Import.FilePath.Value))
    End Sub
 End Class

@@ -1,12 +1,13 @@
 ''' <summary>Enumerations of the user interface library.</summary>
 Public Class GDeclaration
-   ''' <summary>Ids of the global texts in group 1 of msg\GUI.msg; names that mean the same word share its id.</summary>
+   ''' <summary>Ids of the global texts in group 1 of msg\GUI.msg (006 asks for 4, Cancel, and 5, OK, by number); names that
+   ''' mean the same word share its id.</summary>
    Public Enum EGGUIDglobalMessages
-      OK
-      Cancel
-      CmdClear
-      Success
-      Failed
+      OK = 5
+      Cancel = 4
+      CmdClear = 14
+      Success = 15
+      Failed = 16
       EGGBTNOk = OK
       EGUIGMOK = OK
       EGUIcmdOK = OK
@@ -30,47 +31,47 @@ Public Class GDeclaration
       EGGMGM_Cancel = Cancel
       ENGUICancel = Cancel
       EGBCancelKey = Cancel
-      EGClose = 5
-      EGGClose = 5
-      EGGUIDMClose = 5
-      EGUClose = 5
-      EGDelete = 6
-      EGGDelete = 6
-      EGGUIDMDelete = 6
-      EGUDelete = 6
-      EGUIcmdDelete = 6
-      EGMGDelete = 6
-      EGGUIMCmdDelete = 6
-      ENGUIDelete = 6
-      EGBDeleteRecordKey = 6
-      EGGNew = 7
-      EGGUIDMNew = 7
-      EGNew = 7
-      EGUNew = 7
-      EGGopen = 8
-      EGOpen = 8
-      EGUOpen = 8
-      EGUIcmdAdd = 9
-      EGMGAdd = 9
-      EGGUIMCmdAdd = 9
-      ENGUIAdd = 9
-      EGBAppendRecordKey = 9
-      EGUIcmdEdit = 10
-      EGMGModify = 10
-      EGGUIMCmdModify = 10
-      EGBEditRecordSetKey = 10
-      EGGPrint = 11
-      EGMGPrint = 11
-      EGGUIDMNewFrom = 12
-      EGUCreateFrom = 12
-      EGGUIDMSelect = 13
-      EGUIYes = 14
-      EMTrue = 14
-      EGIDBOOLEANTRUE = 14
-      EGUINo = 15
-      EMFalse = 15
-      EGIDBOOLEANFALSE = 15
-      EGIDQuestionNotSaved = 16
+      EGClose = 0
+      EGGClose = 0
+      EGGUIDMClose = 0
+      EGUClose = 0
+      EGDelete = 1
+      EGGDelete = 1
+      EGGUIDMDelete = 1
+      EGUDelete = 1
+      EGUIcmdDelete = 1
+      EGMGDelete = 1
+      EGGUIMCmdDelete = 1
+      ENGUIDelete = 1
+      EGBDeleteRecordKey = 1
+      EGGNew = 2
+      EGGUIDMNew = 2
+      EGNew = 2
+      EGUNew = 2
+      EGGopen = 3
+      EGOpen = 3
+      EGUOpen = 3
+      EGUIcmdAdd = 6
+      EGMGAdd = 6
+      EGGUIMCmdAdd = 6
+      ENGUIAdd = 6
+      EGBAppendRecordKey = 6
+      EGUIcmdEdit = 7
+      EGMGModify = 7
+      EGGUIMCmdModify = 7
+      EGBEditRecordSetKey = 7
+      EGGPrint = 8
+      EGMGPrint = 8
+      EGGUIDMNewFrom = 9
+      EGUCreateFrom = 9
+      EGGUIDMSelect = 10
+      EGUIYes = 11
+      EMTrue = 11
+      EGIDBOOLEANTRUE = 11
+      EGUINo = 12
+      EMFalse = 12
+      EGIDBOOLEANFALSE = 12
+      EGIDQuestionNotSaved = 13
    End Enum
 
    ''' <summary>The questions GMessageBox asks, as ids of group 2 of GUI.msg; names of one question share its id.</summary>

@@ -443,6 +443,12 @@ Namespace C1.Win.C1TrueDBGrid
             Bookmark = CInt(FromBookmark) + Offset
         End Sub
 
+        ''' <summary>Once the grid is shown (after its form's Load), it takes its first row as the current one and says so.</summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            BeginInvoke(New MethodInvoker(Sub() RaiseEvent RowColChange(Me, New RowColChangeEventArgs With {.LastRow = -1})))
+        End Sub
+
         Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
             MyBase.OnCurrentCellChanged(e)
             If Loading OrElse CurrentCell Is Nothing Then Return

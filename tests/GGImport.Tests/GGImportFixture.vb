@@ -3,6 +3,7 @@
 ''' database must be running: ./test.sh sources db/env.sh) and removes the definitions the tests write.
 ''' </summary>
 Public Class GGImportFixture
+   Implements IDisposable
    Public ReadOnly Started As Boolean
 
    Public Sub New()
@@ -12,6 +13,16 @@ Public Class GGImportFixture
          AndAlso GData.GDGlobal.GD.FindCompany(New GBString("01"), Company) _
          AndAlso Cashier.FindBy("CompanyCode", "01", "Code", "C1") AndAlso CashDesk.FindBy("CompanyCode", "01", "Code", "D1")
       Global_.GGIMP.InitAfterConnect(Cashier, CashDesk, Company)
+      Dispose()
+   End Sub
+
+   ''' <summary>Removes the definitions (codes T...) and the business rows (codes T..., 9...) that the tests write.</summary>
+   Public Sub Dispose() Implements IDisposable.Dispose
+      If Not Started Then Return
+      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%'")
+      For Each Sql As String In New String() {"InfoList WHERE Code LIKE 'T%'", "InfoListItem WHERE InfoList_Code LIKE 'T%'", "ContractCustomer WHERE Code LIKE 'T%'", "Family WHERE Code LIKE 'T%'", "Member WHERE Family_Code LIKE 'T%'", "BadgeHisto WHERE NumBadge LIKE 'T%'", "COrder WHERE Code LIKE '9999%'", "SOOrder WHERE Order_Code LIKE '9999%'", "SMIOrder WHERE Order_Code LIKE '9999%'", "PaymentOrder WHERE Code LIKE '9999%'", "SOperation WHERE ExternalRef LIKE 'T%'", "SSaleMoreInfo WHERE Info LIKE 'T%'", "SPaymentMoreInfo WHERE Info LIKE 'T%'"}
+         GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM " & Sql)
+      Next
       For Each Table As String In New String() {"Batch", "Import", "Line", "Translation", "Builder"}
          GGlobal.MDB.ExecuteQuery("DELETE FROM " & Table & " WHERE CompanyCode='01' AND Code LIKE 'T%'")
       Next

@@ -11,7 +11,14 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.cons
 passed=0; failed=0; rc=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   xml=$(mktemp)
-  mono "$runner" "$dll" -noshadow -xml "$xml" || rc=1
+  # -verbose names each test as it starts, so a test that hangs past the timeout is named.
+  timeout 300 mono "$runner" "$dll" -noshadow -verbose -xml "$xml" > "$xml.log" 2>&1; r=$?
+  grep -vE "\[(STARTING|FINISHED)\]" "$xml.log"
+  if [ $r != 0 ]; then
+    rc=1
+    [ $r = 124 ] && echo "TIMEOUT in $dll at: $(grep '\[STARTING\]' "$xml.log" | tail -1)"
+  fi
+  rm -f "$xml.log"
   p=$(grep -o '<assembly [^>]*' "$xml" | grep -o ' passed="[0-9]*"' | grep -o '[0-9]*')
   f=$(grep -o '<assembly [^>]*' "$xml" | grep -o ' failed="[0-9]*"' | grep -o '[0-9]*')
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0})); rm -f "$xml"

@@ -368,12 +368,15 @@ Namespace C1.Win.C1TrueDBGrid
             End Set
         End Property
 
+        ''' <summary>The room DataGridView takes around a cell's text, which a C1 width does not count.</summary>
+        Private Const CellMargins As Integer = 6
+
         Friend Sub ApplyLayout()
             For i As Integer = 0 To MyBase.Columns.Count - 1
                 Dim g As DataGridViewColumn = MyBase.Columns(i)
                 Dim d As C1DisplayColumn = Splits(0).DisplayColumns(i)
                 g.HeaderText = Columns(i).Caption
-                g.Width = Math.Max(d.Width, 5)
+                g.Width = Math.Max(d.Width, 5) + CellMargins
                 g.Visible = d.Visible
                 g.Resizable = If(d.AllowSizing, DataGridViewTriState.True, DataGridViewTriState.False)
                 g.ReadOnly = d.Locked

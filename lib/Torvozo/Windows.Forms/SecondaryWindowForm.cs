@@ -1,8 +1,10 @@
 // TorvoZo.Windows.Forms: the window that shows a window manager: its definition (image and text) at
 // the top, its control in the middle and the validation buttons.
 using System;
+using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
+using Torvozo.Internationalization;
 
 namespace TorvoZo.Windows.Forms
 {
@@ -38,9 +40,9 @@ namespace TorvoZo.Windows.Forms
             header.Controls.Add(new Label { Text = manager.DefinitionText, Location = new Point(44, 4), Size = new Size(Width - 60, 38), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top });
 
             FlowLayoutPanel buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 36, FlowDirection = FlowDirection.RightToLeft };
-            _cancelButton.Text = "Cancel";
+            _cancelButton.Text = FrameworkTexts.Get(FrameworkText.Cancel);
             _cancelButton.Click += delegate { Manager.DialogResult = DialogResult.Cancel; DialogResult = DialogResult.Cancel; };
-            _okButton.Text = "OK";
+            _okButton.Text = FrameworkTexts.Get(FrameworkText.Ok);
             _okButton.Click += delegate { Accept(); };
             buttons.Controls.Add(_cancelButton);
             buttons.Controls.Add(_okButton);
@@ -88,9 +90,21 @@ namespace TorvoZo.Windows.Forms
 
         private bool _finished;
 
+        /// <summary>Raised when the user accepts the window; a cancelled acceptance keeps it open.</summary>
+        public event CancelEventHandler Accepting;
+
         /// <summary>Accepts the window: the manager's FinishProcess decides whether it closes.</summary>
         public void Accept()
         {
+            CancelEventArgs accepting = new CancelEventArgs();
+            if (Accepting != null)
+            {
+                Accepting(this, accepting);
+            }
+            if (accepting.Cancel)
+            {
+                return;
+            }
             Manager.DialogResult = DialogResult.OK;
             if (Manager.FinishProcess())
             {
@@ -133,6 +147,11 @@ namespace TorvoZo.Windows.Forms
             using (SecondaryWindowForm form = e.WindowManager is IPropertySheetWindowManager ? new PropertySheetForm(e.WindowManager, content) : new SecondaryWindowForm(e.WindowManager, content))
             {
                 e.WindowManager.DialogResult = DialogResult.None;
+                Torvozo.Application.ObjectPadWindowManager pad = e.WindowManager as Torvozo.Application.ObjectPadWindowManager;
+                if (pad != null && !string.IsNullOrEmpty(pad.AcceptButtonText))
+                {
+                    form.AcceptButtonText = pad.AcceptButtonText;
+                }
                 if (manager != null)
                 {
                     manager.Form = form;

@@ -19,7 +19,7 @@ Public Class GGImportFixture
    ''' <summary>Removes the definitions (codes T...) and the business rows (codes T..., 9...) that the tests write.</summary>
    Public Sub Dispose() Implements IDisposable.Dispose
       If Not Started Then Return
-      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%'")
+      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '9%' OR Code LIKE '98%'")
       For Each Sql As String In New String() {"InfoList WHERE Code LIKE 'T%'", "InfoListItem WHERE InfoList_Code LIKE 'T%'", "ContractCustomer WHERE Code LIKE 'T%'", "Family WHERE Code LIKE 'T%'", "Member WHERE Family_Code LIKE 'T%'", "BadgeHisto WHERE NumBadge LIKE 'T%'", "COrder WHERE Code LIKE '9999%'", "SOOrder WHERE Order_Code LIKE '9999%'", "SMIOrder WHERE Order_Code LIKE '9999%'", "PaymentOrder WHERE Code LIKE '9999%'", "SOperation WHERE ExternalRef LIKE 'T%'", "SSaleMoreInfo WHERE Info LIKE 'T%'", "SPaymentMoreInfo WHERE Info LIKE 'T%'"}
          GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM " & Sql)
       Next

@@ -291,4 +291,33 @@ Public Class RunTests
       Assert.True(File.Exists(Marker))
       Assert.False(File.Exists(Import.FilePath.Value))
    End Sub
+   ''' <summary>A client-code builder gives the next codes of a cash desk: its code and a 7-digit number after the last one.</summary>
+   <Fact>
+   Public Sub AClientCodeBuilderGivesTheCashDeskNextCodes()
+      Dim Builder As New GBuilder, Item As New GBuilderItem, Code As GColImp = Field(ERefInfoCode.ERI_CLI_Code)
+      GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Client WHERE Code LIKE '98%'")
+      Item.CompanyCode.Value = "01"
+      Item.NumOrder = 1
+      Item.ItemType = EBuilderItemType.EBITClientCode
+      Item.ConstValue.Value = "98"
+      Builder.ItemList.Add(Item)
+      Builder.CompanyCode.Value = "01"
+      Builder.Code.Value = "TRC"
+      Assert.True(GGlobal.MDB.BeginTransaction() AndAlso Builder.AddNew(False) AndAlso Builder.SaveAllItem(False))
+      GGlobal.MDB.EndTransaction(True)
+      Code.Builder_Code.Value = "TRC"
+      Code.Visible.Value = False
+      Assert.True(RunBatch(EImportType.EITClient, EDataOperation.EDOInsert, "Nord" & vbCrLf & "Sud" & vbCrLf, True, Code, Field(ERefInfoCode.ERI_CLI_Name)))
+      Assert.Equal("Nord", ClientName("980000001"))
+      Assert.Equal("Sud", ClientName("980000002"))
+   End Sub
+
+   ''' <summary>A column whose value is asked when the file leaves it empty cannot run without a window: the automatic run fails.</summary>
+   <Fact>
+   Public Sub AnAskedColumnStopsAnAutomaticRun()
+      Dim Name As GColImp = Field(ERefInfoCode.ERI_CLI_Name)
+      Name.Asked.Value = True
+      Assert.False(RunBatch(EImportType.EITClient, EDataOperation.EDOInsert, "900000016;" & vbCrLf, True, Field(ERefInfoCode.ERI_CLI_Code), Name))
+      Assert.Null(ClientName("900000016"))
+   End Sub
 End Class

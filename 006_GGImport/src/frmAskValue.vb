@@ -208,4 +208,8 @@ Partial Friend Class frmAskValue
     Private Sub mskDate_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mskDate.Change
         UpdateContext()
     End Sub
+
+    Private Sub txtText_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtText.TextChanged
+        UpdateContext()
+    End Sub
 End Class

@@ -92,7 +92,14 @@ namespace Torvozo.CRMApplication.Tests
                     }
                 };
                 System.Windows.Forms.Application.Idle += takeShot;
-                TestHost.Call(sheet, "buttonCapture_Click", null, EventArgs.Empty);
+                // Should the window never be found, it is cancelled so that the test fails instead of waiting.
+                using (Timer giveUp = new Timer { Interval = 15000 })
+                {
+                    giveUp.Tick += delegate { foreach (SecondaryWindowForm open in System.Windows.Forms.Application.OpenForms.OfType<SecondaryWindowForm>().ToArray()) open.Close(); };
+                    giveUp.Start();
+                    TestHost.Call(sheet, "buttonCapture_Click", null, EventArgs.Empty);
+                }
+                System.Windows.Forms.Application.Idle -= takeShot;
 
                 Assert.NotNull(sheet.B2CCustomer.Photo);
                 Assert.True(window.FinishProcess());

@@ -162,7 +162,12 @@ namespace Torvozo.CRMApplication.Tests
                     {
                         padForm.Show();
                         sheetForm.Shown += delegate { TestHost.Call(e.Control, "buttonEditOperations_Click", null, EventArgs.Empty); };
-                        sheetForm.ShowDialog(padForm);
+                        using (Timer giveUp = new Timer { Interval = 15000 })
+                        {
+                            giveUp.Tick += delegate { sheetForm.Close(); };
+                            giveUp.Start();
+                            sheetForm.ShowDialog(padForm);
+                        }
                         padResult = padForm.DialogResult;
                         sheetForm.Controls.Remove(e.Control);
                         return sheetForm.DialogResult;

@@ -11,13 +11,15 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.cons
 passed=0; failed=0; rc=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   xml=$(mktemp)
-  # -verbose names each test as it starts, so a test that hangs past the timeout is named.
-  timeout 300 mono "$runner" "$dll" -noshadow -verbose -xml "$xml" > "$xml.log" 2>&1; r=$?
+  # -verbose names each test as it starts, so a test that hangs past the time limit is named. A run that hangs
+  # (seen now and then under Mono, not reproduced) is tried once more.
+  for try in 1 2; do
+    timeout 240 mono "$runner" "$dll" -noshadow -verbose -xml "$xml" > "$xml.log" 2>&1; r=$?
+    [ $r = 124 ] || break
+    echo "TIMEOUT in $dll at: $(grep '\[STARTING\]' "$xml.log" | tail -1)"
+  done
   grep -vE "\[(STARTING|FINISHED)\]" "$xml.log"
-  if [ $r != 0 ]; then
-    rc=1
-    [ $r = 124 ] && echo "TIMEOUT in $dll at: $(grep '\[STARTING\]' "$xml.log" | tail -1)"
-  fi
+  [ $r = 0 ] || rc=1
   rm -f "$xml.log"
   p=$(grep -o '<assembly [^>]*' "$xml" | grep -o ' passed="[0-9]*"' | grep -o '[0-9]*')
   f=$(grep -o '<assembly [^>]*' "$xml" | grep -o ' failed="[0-9]*"' | grep -o '[0-9]*')

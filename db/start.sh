@@ -22,7 +22,7 @@ psql="psql -q -X -v ON_ERROR_STOP=1 -h 127.0.0.1 -p $SUITE_PGPORT -U postgres"
 for f in "$here"/*.sql; do
   name=$(basename "$f" .sql)
   exists=$($psql -tAc "select 1 from pg_database where datname='$name'" postgres)
-  if [ "${1:-}" = reset ] && [ -n "$exists" ]; then $psql -c "drop database \"$name\"" postgres; exists=""; fi
+  if [ "${1:-}" = reset ] && [ -n "$exists" ]; then $psql -c "drop database \"$name\" with (force)" postgres; exists=""; fi
   if [ -z "$exists" ]; then
     $psql -c "create database \"$name\"" postgres
     $psql -f "$f" "$name" >/dev/null

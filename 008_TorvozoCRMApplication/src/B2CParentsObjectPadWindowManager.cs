@@ -1,28 +1,18 @@
-using System;
-using System.Collections.Generic;
-using System.Drawing;
-using Torvozo.Application;
-using Torvozo.CRMServices;
-using Torvozo.PresentationLayer;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
-using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
 
 namespace Torvozo.CRMApplication
 {
     /// <summary>
     /// Object pad of the groups that a customer (the child, when one is given) can be linked to as parents.
     /// </summary>
-    public class B2CParentsObjectPadWindowManager : ObjectPadWindowManager
+    public class B2CParentsObjectPadWindowManager : B2CCustomerObjectPadWindowManager
     {
-        private readonly LoginView _login;
         private TypeDisplay[] _handledTypes;
-        private List<PropertySheetControl> _createdPropertySheets;
 
         public B2CParentsObjectPadWindowManager(LoginView login, string childId)
-            : base(login, B2CCustomerServiceManager.MyInstance, true)
+            : base(login, true)
         {
-            _login = login;
         }
 
         public override TypeDisplay[] HandledTypes
@@ -40,69 +30,6 @@ namespace Torvozo.CRMApplication
         public override TypeDisplay MyTypeDisplay
         {
             get { return HelperClass.B2CCustomerGroupTypeDisplay; }
-        }
-
-        public override IStorableObject GetObject(object id)
-        {
-            if (id == null || string.IsNullOrEmpty(id.ToString()))
-            {
-                return null;
-            }
-            B2CCustomerView view = B2CCustomerServiceManager.MyInstance.GetFullView(_login, id.ToString()) as B2CCustomerView;
-            return view == null ? null : BasicB2CCustomer.Create(this, _login, view, false);
-        }
-
-        public override IStorableObject AddNewObject(Type objectType)
-        {
-            ValidationView validation = B2CCustomerServiceManager.MyInstance.GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
-            if (validation != null && !validation.Value)
-            {
-                HelperClass.ShowValidationViewMessage(this, validation);
-                return null;
-            }
-            B2CCustomerView view = null;
-            if (objectType == typeof(B2CCustomerGroup))
-            {
-                view = B2CCustomerServiceManager.MyInstance.CreateNewB2CCustomerGroup(_login, null);
-            }
-            else
-            {
-                view = B2CCustomerServiceManager.MyInstance.CreateNewB2CCustomer(_login, objectType == typeof(B2BCustomer) ? B2CCustomerContactTypeEnum.B2BOne : B2CCustomerContactTypeEnum.B2COne);
-            }
-            return view == null ? null : BasicB2CCustomer.Create(this, _login, view, true);
-        }
-
-        public override PropertySheetControl GetPropertySheetControl(object id, out Size propertySheetSize)
-        {
-            propertySheetSize = PresentationLayerHelper.cStandardWindowSize;
-            ShortView sv = (id == null) ? null : B2CCustomerServiceManager.MyInstance.GetShortView(_login, id.ToString());
-            PropertySheetControl ps = HelperClass.CreatePropertySheetB2CCustomer(this, _login, sv, false, FilteredObjectsNumber > 1, false);
-            if (ps != null)
-            {
-                if (_createdPropertySheets == null)
-                {
-                    _createdPropertySheets = new List<PropertySheetControl>();
-                }
-                _createdPropertySheets.Add(ps);
-            }
-            return ps;
-        }
-
-        public override ObjectPadWindowManager GetObjectPadWindowManagerFromAttribute(ObjectPadAttributeTypeView objectPadAttribute)
-        {
-            return HelperClass.CreateObjectPadWindowManagerFromAttribute(_login, objectPadAttribute);
-        }
-
-        protected override void Dispose(bool disposing)
-        {
-            if (!Disposed && disposing && _createdPropertySheets != null)
-            {
-                foreach (PropertySheetControl ps in _createdPropertySheets)
-                {
-                    ps.Dispose();
-                }
-            }
-            base.Dispose(disposing);
         }
     }
 }

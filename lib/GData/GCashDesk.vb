@@ -12,10 +12,4 @@ Public Class GCashDesk
          Return "CashDesk"
       End Get
    End Property
-
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
 End Class

@@ -13,11 +13,6 @@ Public Class GCashier
       End Get
    End Property
 
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
 
    ''' <summary>True when the cashier holds the right.</summary>
    Public Function Allow(ByVal RightCode As String) As Boolean

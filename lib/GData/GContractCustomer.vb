@@ -78,10 +78,4 @@ Public Class GContractCustomer
          Return "ContractCustomer"
       End Get
    End Property
-
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
 End Class

@@ -23,10 +23,4 @@ Public Class GCurrencyX
          Return "TCurrency"
       End Get
    End Property
-
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
 End Class

@@ -7,7 +7,13 @@ Imports System.Reflection
 ''' </summary>
 Public MustInherit Class GDataObject
    Protected MustOverride ReadOnly Property TableName() As String
-   Protected MustOverride ReadOnly Property KeyFields() As String()
+
+   ''' <summary>The fields of the table's key; most objects are keyed by company and code.</summary>
+   Protected Overridable ReadOnly Property KeyFields() As String()
+      Get
+         Return New String() {"CompanyCode", "Code"}
+      End Get
+   End Property
 
    ''' <summary>The connection of the library that owns the object.</summary>
    Protected Overridable ReadOnly Property Database() As GBasic.GMDB

@@ -11,10 +11,4 @@ Public Class GInfoList
          Return "InfoList"
       End Get
    End Property
-
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
 End Class

@@ -10,10 +10,4 @@ Public Class GPriceGroup
          Return "PriceGroup"
       End Get
    End Property
-
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
 End Class

@@ -15,15 +15,9 @@ Public Class GFamily
       End Get
    End Property
 
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
    ''' <summary>Deletes the family, and first its members when WithMembers.</summary>
    Public Overloads Function Delete(ByVal WithMembers As Boolean, ByVal GCommit As Boolean) As Boolean
       If WithMembers AndAlso Not GData.GDGlobal.GD.MDB.ExecuteQuery("DELETE FROM Member WHERE CompanyCode=? AND Family_Code=?", CompanyCode.Value, Code.Value) Then Return False
       Return Delete(GCommit)
    End Function
-
 End Class

@@ -28,11 +28,6 @@ Public Class GOrder
       End Get
    End Property
 
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
    Public Function Find(ByVal WorkTable As GDeclaration.EOrderWorkTable, ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString) As Boolean
       Me.WorkTable = WorkTable
       Return FindBy("CompanyCode", CompanyCode, "Code", Code)
@@ -72,5 +67,4 @@ Public Class GOrder
       If Line Is Nothing Then Line = New GSOOrder
       Return Line.FindBy("OrderCompanyCode", CompanyCode, "Order_Code", Code, "InternalRef", CLng(InternalRef))
    End Function
-
 End Class

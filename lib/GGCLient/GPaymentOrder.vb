@@ -25,14 +25,8 @@ Public Class GPaymentOrder
       End Get
    End Property
 
-   Protected Overrides ReadOnly Property KeyFields() As String()
-      Get
-         Return New String() {"CompanyCode", "Code"}
-      End Get
-   End Property
    Public Function FindFromRef(Optional ByVal WorkTable As GDeclaration.EOrderWorkTable = GDeclaration.EOrderWorkTable.EOWTOrder, Optional ByVal CompanyCode As GBasic.GBString = Nothing, Optional ByVal Ref As GBasic.GBString = Nothing) As Boolean
       Me.WorkTable = WorkTable
       Return FindBy("CompanyCode", CompanyCode, "ExternalRef", Ref)
    End Function
-
 End Class

@@ -7,7 +7,8 @@ Imports System.Net
 ''' sends it: whitelist records insert, top up (consume), cancel, block and unblock permissions of
 ''' data carriers. It answers permission, usage, transaction and counter inquiries from what it
 ''' kept. A gate passage is reported with GET /gate: it is accepted or refused by the permissions
-''' kept (validity, blocks, credit, venue capacity), recorded as a transaction and counted.
+''' kept (validity, blocks, credit, venue capacity; time is paid later), recorded as a
+''' transaction and counted.
 ''' </summary>
 Public Class HS2Server
   Private ReadOnly Listener As New HttpListener
@@ -172,7 +173,9 @@ Public Class HS2Server
 
   ''' <summary>
   ''' A passage at a gate: 0 accepted, 1 no valid permission, 2 blocked, 3 no credit left,
-  ''' 4 venue full. Days are used once a day, points once an entry; exits use nothing.
+  ''' 4 venue full. Days are used once a day, points once an entry; exits use nothing. Time is
+  ''' paid later: a time ticket is let in past its credit, and each stay uses its started hours
+  ''' (the first at the entry, the others at the exit).
   ''' </summary>
   Public Function Pass(ByVal Coding As GGlobal.EACHS2Coding, ByVal UTID As String, ByVal Area As String, ByVal Gate As String, ByVal Checkpoint As String, ByVal Entry As Boolean) As Integer
     SyncLock Tickets
@@ -187,7 +190,7 @@ Public Class HS2Server
           If Not IsInValidity(Permission, Moment) Then Continue For
           If IsBlocked(PermissionBlocks, Permission.UPId, Moment) Then Status = 2 : Continue For
           Left = Remaining(Permission, QuantityType)
-          If Entry AndAlso QuantityType <> "" AndAlso Left <= 0 Then Status = 3 : Continue For
+          If Entry AndAlso QuantityType <> "" AndAlso QuantityType <> "TIMETICKETPERIOD" AndAlso Left <= 0 Then Status = 3 : Continue For
           Chosen = Permission
           Status = 0
           Exit For
@@ -208,6 +211,10 @@ Public Class HS2Server
       Transaction.Venue.FirstDayEntry = Entry AndAlso Not Entries.Exists(Function(t) t.DDate.Value.Date = Moment.Date)
       If QuantityType <> "" Then
         Transaction.UsedValue = If(Not Entry, 0, If(QuantityType = "DAYS", If(Transaction.Venue.FirstDayEntry, 1, 0), 1))
+        Dim Last As GTransaction = Chosen.Transactions.FindLast(Function(t) t.Status = 0)
+        If QuantityType = "TIMETICKETPERIOD" AndAlso Not Entry AndAlso Last IsNot Nothing AndAlso Last.Venue.Entry Then
+          Transaction.UsedValue = Math.Max(0, CInt(Math.Ceiling((Moment - Last.DDate.Value).TotalHours)) - 1)
+        End If
         Transaction.CurrentValue = Left - Transaction.UsedValue
       End If
       Chosen.Transactions.Add(Transaction)

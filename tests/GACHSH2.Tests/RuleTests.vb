@@ -107,7 +107,7 @@ Public Class RuleTests
    End Sub
 
    <Fact>
-   Public Sub An_overused_time_ticket_is_paid_later_after_a_negative_top_up()
+   Public Sub An_overused_time_ticket_is_let_in_and_paid_later()
       Dim Card As GKDLibCS.RFDataCarrier = SellKeycard("HRS1")
       Pass(Card)
       Dim Hours As GSDControl.PermissionView = AC.ReadPermissionKC(Company, Card).Permissions.Single
@@ -118,16 +118,12 @@ Public Class RuleTests
       PriceGroup.Code.Value = "PUB"
       Assert.True(Hours.IsPaylaterAble)
       Assert.Null(Hours.FindPaylaterData(Ticket, PriceGroup))
-      Dim TopUp As GDevice.GRequest = NewRequest(CarrierId(Card), "HRS1")
-      TopUp.RTicketsCodes(0).PermissionUPID = Hours.Id
-      TopUp.RTicketsCodes(0).PermissionType = GData.GDeclaration.ETicketPermissionType.PERIODO
-      TopUp.RTicketsCodes(0).NumberOfUnit = -5
-      Assert.True(AC.EncodeKeycard(New Coder, Card, TopUp, False, False, False).Success)
+      Assert.Equal({0, 0, 0, 0, 0}, {Pass(Card, False), Pass(Card), Pass(Card), Pass(Card), Pass(Card)})
       Hours = AC.ReadPermissionKC(Company, Card).Permissions.Single
-      Assert.Equal(-2, Hours.RemainingCredit)
+      Assert.Equal(-1, Hours.RemainingCredit)
       Assert.False(Hours.IsValid(Now))
       Dim Paylater As GSDControl.PaylaterView = Hours.FindPaylaterData(Ticket, PriceGroup)
-      Assert.Equal({"HPL", "2", "18"}, {Paylater.TicketCodeUsage.Code, Paylater.PermissionNumberOfUnits.ToString, Paylater.Amount.ToString})
+      Assert.Equal({"HPL", "1", "9"}, {Paylater.TicketCodeUsage.Code, Paylater.PermissionNumberOfUnits.ToString, Paylater.Amount.ToString})
    End Sub
 
    <Fact>

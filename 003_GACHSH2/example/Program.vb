@@ -92,15 +92,22 @@ Module Program
     Dim Request As New GDevice.GRequest
     Request.CompanyCode.Value = Company
     Request.CashDeskCode.Value = "3"
-    Request.ControlNumber = CInt(Now.TimeOfDay.TotalSeconds * 10) Mod 10000000
+    Request.ControlNumber = NextControlNumber()
     Request.PriceGroupCode.Value = "PUB"
     Request.TicketCode.Value = Tickets(0)
     Request.SerialNumber.Value = SerialNumber
     For Each Code As String In Tickets
       Request.RTicketsCodes.Add(New GDevice.GRTicketCode With {.TicketCode = Code, .StartValidity = Now, .EndValidity = Today.AddDays(6)})
     Next
-    Threading.Thread.Sleep(100)
     Return Request
+  End Function
+
+  ''' <summary>The cash desk's control numbers run on from the last one given (kept in SUITE_SCRATCH), so no run repeats one.</summary>
+  Private Function NextControlNumber() As Integer
+    Dim File As String = IO.Path.Combine(If(Environment.GetEnvironmentVariable("SUITE_SCRATCH"), IO.Path.GetTempPath), "GACHSH2Example.control")
+    Dim Number As Integer = If(IO.File.Exists(File), CInt(IO.File.ReadAllText(File)) + 1, 1)
+    IO.File.WriteAllText(File, Number.ToString)
+    Return Number
   End Function
 
   Private Sub Show(ByVal Response As GSDControl.PermissionResponseView)

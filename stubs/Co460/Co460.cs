@@ -63,7 +63,9 @@ namespace TorvoZo.Oss.Devices
         private readonly int[] _stack = { 10, 10, 10 };
         private readonly bool[] _doubleFeed = new bool[3];
         private readonly int[] _fanfold = { 100, 100 };
-        private uint _nextSerial = 4600001;
+        /// <summary>Keeps the serial number last given (SUITE_SCRATCH, else the temp folder), so that no run gives one again.</summary>
+        private static readonly string SerialFile = System.IO.Path.Combine(Environment.GetEnvironmentVariable("SUITE_SCRATCH") ?? System.IO.Path.GetTempPath(), "Co460.serial");
+        private static readonly object SerialLock = new object();
         private string _pendingImage;
         private bool _downloading;
         private readonly Bll4 _bll4;
@@ -208,8 +210,19 @@ namespace TorvoZo.Oss.Devices
 
         private Ticket NewTicket(TransportPosition pos)
         {
-            uint serial = _nextSerial++;
+            uint serial = NextSerial();
             return new Ticket { SerialNumber = serial, Position = pos, Barcode = System.Text.Encoding.ASCII.GetBytes(serial.ToString("D10")) };
+        }
+
+        private static uint NextSerial()
+        {
+            lock (SerialLock)
+            {
+                uint serial = System.IO.File.Exists(SerialFile) ? uint.Parse(System.IO.File.ReadAllText(SerialFile)) + 1 : 4600001;
+                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(SerialFile));
+                System.IO.File.WriteAllText(SerialFile, serial.ToString());
+                return serial;
+            }
         }
 
         private static int StackIndex(TransportPosition stacker) => (int)stacker - (int)TransportPosition.Stacker1;

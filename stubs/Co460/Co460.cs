@@ -54,6 +54,8 @@ namespace TorvoZo.Oss.Devices
         {
             public uint SerialNumber;
             public TransportPosition Position;
+            /// <summary>Where the ticket was taken from (a stack, a fanfold, the front).</summary>
+            public TransportPosition Source;
             public byte[] Barcode;
             public string Print;
             public bool Cut = true;
@@ -211,7 +213,7 @@ namespace TorvoZo.Oss.Devices
         private Ticket NewTicket(TransportPosition pos)
         {
             uint serial = NextSerial();
-            return new Ticket { SerialNumber = serial, Position = pos, Barcode = System.Text.Encoding.ASCII.GetBytes(serial.ToString("D10")) };
+            return new Ticket { SerialNumber = serial, Position = pos, Source = pos, Barcode = System.Text.Encoding.ASCII.GetBytes(serial.ToString("D10")) };
         }
 
         private static uint NextSerial()

@@ -190,6 +190,22 @@ Public Class Database
         End Try
     End Function
 
+    Public Function RetrievePermissionSerialNumbers(partner As GDta.GPartner, identification As GDta.GDTAPersist.AbstractIdentification) As List(Of String)
+        Dim sb As New MessageBuilder("Database: Search permissions of identification")
+        Dim sw As Stopwatch = Stopwatch.StartNew
+        Try
+            Dim result = GDta.GDTAPersist.TicketItem.RetrievePermissionSerialNumbers(partner, identification, _mdb)
+            sb.AppendSearchResult(result)
+            Return result
+        Catch ex As Exception
+            sb.AppendFailure()
+            Throw
+        Finally
+            sb.AppendElapsed(sw)
+            _logger?.Trace(LogLevel.Debug, sb)
+        End Try
+    End Function
+
     Public Function RetrieveACPermissionSerialNumber(permissionSerialNumber As String) As String
         Dim sb As New MessageBuilder($"Database: Search access control permission number for permission '{permissionSerialNumber}'")
         Dim sw As Stopwatch = Stopwatch.StartNew

@@ -30,8 +30,12 @@ Public Class ContractorService
             .Status = If(ticket.IsCanceled, PermissionStatusEnum.Invalidated, PermissionStatusEnum.Valid)}
     End Function
 
+    ''' <summary>The permissions of the booked tickets on the identification whose validity starts within the dates given.</summary>
     Protected Overrides Function GetPermissions_Implementation(requestId As String, Identification As Identification, StartDate As Date, StartDateSpecified As Boolean, EndDate As Date, EndDateSpecified As Boolean, OnlyValidOnes As Boolean) As Permission()
-        Return {}
+        Return Session.Database.RetrievePermissionSerialNumbers(Session.Partner, GetPersistIdentification(Identification)) _
+            .Select(Function(number) GetPermission_Implementation(requestId, number)) _
+            .Where(Function(p) (Not StartDateSpecified OrElse p.ValidFrom >= StartDate) AndAlso (Not EndDateSpecified OrElse p.ValidFrom <= EndDate) AndAlso
+                               (Not OnlyValidOnes OrElse p.Status = PermissionStatusEnum.Valid)).ToArray()
     End Function
 
     Protected Overrides Function BlockIdentifications_Implementation(requestId As String, BlockIdentificationCallItems() As BlockIdentificationCallItem) As IdentificationError()

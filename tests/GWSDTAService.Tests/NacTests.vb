@@ -96,14 +96,20 @@ Public Class NacTests
     End Sub
 
     <Fact>
-    Public Sub GetPermission_answers_the_booked_ticket_and_GetPermissions_none()
-        Dim id = ServiceFixture.NewId()
-        Client.BookOrders({ServiceFixture.TicketOrder(id, "BC-" & id)})
-        Dim permission = Client.GetPermission($"PSN-{id}-0")
+    Public Sub GetPermission_and_GetPermissions_answer_the_booked_tickets()
+        Dim first = ServiceFixture.NewId(), second = ServiceFixture.NewId()
+        Dim barcode = New BarcodeIdentification With {.Identificator = "BC-" & first}
+        Dim ticket = DirectCast(Client.BookOrders({ServiceFixture.TicketOrder(first, barcode.Identificator)}).Single().OrderItemConfirmations.Single(), TicketOrderItemConfirmation).TicketItemConfirmations.Single()
+        Client.BookOrders({ServiceFixture.TicketOrder(second, barcode.Identificator)})
+        Dim permission = Client.GetPermission($"PSN-{second}-0")
         Assert.Equal(PermissionStatusEnum.Valid, permission.Status)
         Assert.Equal("DAY", permission.ProductId)
         Assert.Null(Client.GetPermission("PSN-unknown"))
-        Assert.Empty(If(Client.GetPermissions(New BarcodeIdentification With {.Identificator = "BC-" & id}, Nothing, False, Nothing, False, False), {}))
+        Client.CancelTicketItems({New TicketItemIdentifier With {.TicketOrderItemID = first & "-T",
+            .TicketItems = {New TicketIdentifier With {.TicketItemID = ticket.TicketItemID, .ReservationNumber = ticket.ReservationNumber}}}})
+        Assert.Equal({$"PSN-{first}-0 Invalidated", $"PSN-{second}-0 Valid"}, Client.GetPermissions(barcode, Nothing, False, Nothing, False, False).Select(Function(p) $"{p} {p.Status}"))
+        Assert.Equal({$"PSN-{second}-0"}, Client.GetPermissions(barcode, Today, True, Today, True, True).Select(Function(p) p.PermissionSerialNumber))
+        Assert.Empty(If(Client.GetPermissions(barcode, Nothing, False, Today.AddDays(-1), True, False), {}))
     End Sub
 
 End Class

@@ -44,6 +44,16 @@ Namespace GDTAPersist
                            partner.CompanyCode.Value, partner.Code.Value, ticketItemId)
         End Function
 
+        ''' <summary>The permission serial numbers of the partner's booked tickets on this identification, in booking order.</summary>
+        Public Shared Function RetrievePermissionSerialNumbers(partner As GPartner, identification As AbstractIdentification, mdb As GMDB) As List(Of String)
+            Dim dcd = TryCast(identification, DataCarrierDescriptor)
+            Dim bc = TryCast(identification, BarcodeIdentification)
+            Return Query(mdb, "SELECT PermissionSerialNumber FROM TicketItem WHERE PartnerCompanyCode=? AND PartnerCode=? AND OperationType=0 AND IdentType=? AND " &
+                         "COALESCE(ChipId,'')=? AND COALESCE(SerialNumber,'')=? AND COALESCE(LuhnNumber,'')=? AND COALESCE(Identificator,'')=? ORDER BY Position",
+                         partner.CompanyCode.Value, partner.Code.Value, If(dcd IsNot Nothing, "DCD", If(bc IsNot Nothing, "BC", Nothing)),
+                         If(dcd?.ChipId, ""), If(dcd?.SerialNumber, ""), If(dcd?.LuhnNumber, ""), If(bc?.Identificator, "")).Select(Function(row) Text(row, "PermissionSerialNumber")).ToList()
+        End Function
+
         Friend Shared Function LoadAll(mdb As GMDB, partnerCompanyCode As String, partnerCode As String, orderId As String, orderItemId As String) As List(Of TicketItem)
             Dim result As New List(Of TicketItem)
             For Each row In Query(mdb, "SELECT * FROM TicketItem WHERE PartnerCompanyCode=? AND PartnerCode=? AND Order_Id=? AND OrderItem_Id=? ORDER BY Position",

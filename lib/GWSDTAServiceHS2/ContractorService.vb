@@ -113,17 +113,14 @@ Public Class ContractorService
         Return _hs2.UnBlockPermission(CompanyCode, GGlobal.MakeCoding(carrierId), GGlobal.MakeUTID(carrierId), UPId(number))
     End Function
 
-    ''' <summary>The permissions that HS2 holds on the data carrier, with their usage.</summary>
+    ''' <summary>The permissions that HS2 holds on the data carrier, with their usage and the carrier's block.</summary>
     Private Function CarrierPermissions(carrierId As String) As List(Of HS2Permission)
-        Dim result As New List(Of HS2Permission)
         Dim coding = GGlobal.MakeCoding(carrierId), utid = GGlobal.MakeUTID(carrierId)
-        If Not _hs2.GetAllPermissions(CompanyCode, coding, utid).Value Then Return result
-        Dim permission As GPermission = Nothing
-        Dim found = _hs2.GetFirstPermission(permission)
-        While found
-            result.Add(New HS2Permission(permission))
-            found = _hs2.GetNextPermission(permission)
-        End While
+        Dim request As New GSDControl.GHS2Request(CompanyCode)
+        request.AddInquiryPermissions(coding, utid, GGlobal.EACHS2InquiryOption.eioticket Or GGlobal.EACHS2InquiryOption.eiopermissions, Nothing)
+        If Not request.Send() Then Return New List(Of HS2Permission)
+        Dim result = request.GetAnswer().Inquiries.SelectMany(Function(i) i.Tickets) _
+            .SelectMany(Function(t) t.Permissions.Select(Function(p) New HS2Permission(p, t.Blocked))).ToList()
         For Each item In result
             _hs2.GetPermissionUsage(CompanyCode, coding, utid, item.Permission)
         Next
@@ -149,12 +146,14 @@ Public Class ContractorService
         Return If(acNumber, "").Split("/"c).Last()
     End Function
 
-    ''' <summary>An HS2 permission as the DTA service answers it.</summary>
+    ''' <summary>An HS2 permission as the DTA service answers it: blocked when it or its data carrier is.</summary>
     Private Class HS2Permission
         Public ReadOnly Permission As GPermission
+        Public ReadOnly CarrierBlocked As Boolean
 
-        Public Sub New(permission As GPermission)
+        Public Sub New(permission As GPermission, carrierBlocked As Boolean)
             Me.Permission = permission
+            Me.CarrierBlocked = carrierBlocked
         End Sub
 
         Public ReadOnly Property UPId As String
@@ -166,7 +165,7 @@ Public Class ContractorService
         Public Function ToPermission(permissionSerialNumber As String) As Permission
             Dim result As New Permission With {.PermissionSerialNumber = permissionSerialNumber, .ProductId = Permission.GetG7TicketCode()}
             Permission.GetG7Validity(result.ValidFrom, result.ValidTo)
-            result.Status = If(Permission.Blocked, PermissionStatusEnum.Blocked, If(Permission.PermissionUsed, PermissionStatusEnum.Consumed, PermissionStatusEnum.Valid))
+            result.Status = If(Permission.Blocked OrElse CarrierBlocked, PermissionStatusEnum.Blocked, If(Permission.PermissionUsed, PermissionStatusEnum.Consumed, PermissionStatusEnum.Valid))
             Return result
         End Function
     End Class

@@ -61,12 +61,15 @@ Public Class HS2Tests
     End Sub
 
     <Fact>
-    Public Sub BlockIdentifications_stops_the_data_carrier_at_the_gate_until_UnblockIdentifications()
+    Public Sub BlockIdentifications_stops_the_data_carrier_and_blocks_its_permissions_until_UnblockIdentifications()
         Dim id = ServiceFixture.NewId()
         Book(id, "HI" & id)
         Assert.Empty(Client.BlockIdentifications({New BlockIdentificationCallItem With {.Identification = Barcode("HI" & id), .Reason = "lost"}}))
         Assert.Equal(2, Pass("HI" & id))
+        Assert.Equal(PermissionStatusEnum.Blocked, Client.GetPermission($"PSN-{id}-0").Status)
+        Assert.Equal(PermissionStatusEnum.Blocked, Client.GetPermissions(Barcode("HI" & id), Nothing, False, Nothing, False, False).Single().Status)
         Assert.Empty(Client.UnblockIdentifications({Barcode("HI" & id)}))
+        Assert.Equal(PermissionStatusEnum.Valid, Client.GetPermission($"PSN-{id}-0").Status)
         Assert.Equal(0, Pass("HI" & id))
         Assert.Equal(22, Client.BlockIdentifications({New BlockIdentificationCallItem With {.Identification = Barcode("unknown" & id)}}).Single().ErrorCode)
     End Sub

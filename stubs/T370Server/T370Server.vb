@@ -1,5 +1,6 @@
-' Stand-in for the T370 access-control server (stubs/): it keeps in memory, for the life of the process, the
-' permissions it is sent and the blocks it is told, and answers inquiries from them. Not part of the product.
+' Stand-in for the T370 access-control server (stubs/): it keeps the permissions it is sent and the blocks it is
+' told in a file (the service's setting t370File), so that, like the server, it outlives restarts of the service
+' and numbers no permission twice, and it answers inquiries from them. Not part of the product.
 
 ''' <summary>A permission kept by the T370 stand-in.</summary>
 Public Class T370Permission
@@ -12,71 +13,93 @@ Public Class T370Permission
     Public Property IsCancelled As Boolean
 End Class
 
+''' <summary>What the T370 stand-in keeps in its file.</summary>
+Public Class T370Store
+    Public Property Permissions As New List(Of T370Permission)
+    Public Property BlockedIdentifications As New List(Of String)
+End Class
+
 ''' <summary>The T370 server as the DTA service's 370 component reaches it.</summary>
 Public Class T370Server
 
-    Private Shared ReadOnly _permissions As New Dictionary(Of String, T370Permission)
-    Private Shared ReadOnly _blockedIdentifications As New HashSet(Of String)
-    Private Shared _lastNumber As Long
+    ''' <summary>The setting t370File of the service, relative to the folder the service is started in.</summary>
+    Private Shared ReadOnly _file As String = Path.GetFullPath(ConfigurationManager.AppSettings("t370File"))
+    Private Shared ReadOnly _serializer As New XmlSerializer(GetType(T370Store))
+    Private Shared ReadOnly _store As T370Store = Load()
+
+    Private Shared Function Load() As T370Store
+        If Not File.Exists(_file) Then Return New T370Store
+        Using stream = File.OpenRead(_file)
+            Return DirectCast(_serializer.Deserialize(stream), T370Store)
+        End Using
+    End Function
+
+    Private Shared Sub Save()
+        Using stream = File.Create(_file)
+            _serializer.Serialize(stream, _store)
+        End Using
+    End Sub
 
     ''' <summary>Records a permission of the product for the identification and returns its number.</summary>
     Public Shared Function Book(companyCode As String, productCode As String, identification As String, validFrom As Date) As String
-        SyncLock _permissions
-            _lastNumber += 1
-            Dim permission As New T370Permission With {.Number = $"370-{_lastNumber:000000}", .CompanyCode = companyCode,
+        SyncLock _store
+            Dim permission As New T370Permission With {.Number = $"370-{_store.Permissions.Count + 1:000000}", .CompanyCode = companyCode,
                 .ProductCode = productCode, .Identification = identification, .ValidFrom = validFrom}
-            _permissions.Add(permission.Number, permission)
+            _store.Permissions.Add(permission)
+            Save()
             Return permission.Number
         End SyncLock
     End Function
 
     ''' <summary>The permission, or Nothing when the server has none with this number.</summary>
     Public Shared Function Find(number As String) As T370Permission
-        SyncLock _permissions
-            Dim permission As T370Permission = Nothing
-            _permissions.TryGetValue(If(number, ""), permission)
-            Return permission
+        SyncLock _store
+            Return _store.Permissions.Find(Function(p) p.Number = number)
         End SyncLock
     End Function
 
     Public Shared Function FindByIdentification(identification As String) As List(Of T370Permission)
-        SyncLock _permissions
-            Return _permissions.Values.Where(Function(p) p.Identification = identification).ToList()
+        SyncLock _store
+            Return _store.Permissions.FindAll(Function(p) p.Identification = identification)
         End SyncLock
     End Function
 
     ''' <summary>False when the permission is unknown or already cancelled.</summary>
     Public Shared Function Cancel(number As String) As Boolean
-        SyncLock _permissions
+        SyncLock _store
             Dim permission = Find(number)
             If permission Is Nothing OrElse permission.IsCancelled Then Return False
             permission.IsCancelled = True
+            Save()
             Return True
         End SyncLock
     End Function
 
     ''' <summary>False when the permission is unknown.</summary>
     Public Shared Function SetPermissionBlocked(number As String, blocked As Boolean) As Boolean
-        SyncLock _permissions
+        SyncLock _store
             Dim permission = Find(number)
             If permission Is Nothing Then Return False
             permission.IsBlocked = blocked
+            Save()
             Return True
         End SyncLock
     End Function
 
     ''' <summary>False when no permission has this identification.</summary>
     Public Shared Function SetIdentificationBlocked(identification As String, blocked As Boolean) As Boolean
-        SyncLock _permissions
+        SyncLock _store
             If FindByIdentification(identification).Count = 0 Then Return False
-            If blocked Then _blockedIdentifications.Add(identification) Else _blockedIdentifications.Remove(identification)
+            _store.BlockedIdentifications.Remove(identification)
+            If blocked Then _store.BlockedIdentifications.Add(identification)
+            Save()
             Return True
         End SyncLock
     End Function
 
     Public Shared Function IsIdentificationBlocked(identification As String) As Boolean
-        SyncLock _permissions
-            Return _blockedIdentifications.Contains(identification)
+        SyncLock _store
+            Return _store.BlockedIdentifications.Contains(identification)
         End SyncLock
     End Function
 

@@ -15,7 +15,7 @@ Public Class ServiceFixture
     Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".."))
     Public ReadOnly Url As String
     Public ReadOnly HS2 As New HS2Server.HS2Server
-    Private ReadOnly Host As Process
+    Private Host As Process
     Private ReadOnly HS2Port As Object = G7Query("SELECT ServerPort FROM ACHS2Config WHERE CompanyCode='01'").Rows(0)(0)
 
     Private Shared Function FreePort() As Integer
@@ -29,12 +29,16 @@ Public Class ServiceFixture
         Dim hs2Port = FreePort()
         HS2.Start(hs2Port)
         G7Query("UPDATE ACHS2Config SET ServerPort=? WHERE CompanyCode='01'", hs2Port)
-        Dim port = FreePort()
+        Url = $"http://127.0.0.1:{FreePort()}/ContractorService.asmx"
+        StartHost()
+    End Sub
+
+    ''' <summary>Starts AsmxHost on the port of Url and waits until the service answers.</summary>
+    Private Sub StartHost()
         Dim info As New ProcessStartInfo("mono", Path.Combine(Root, "stubs", "AsmxHost", "bin", "Debug", "net48", "AsmxHost.exe")) With {
             .WorkingDirectory = Root, .UseShellExecute = False}
-        info.EnvironmentVariables("SUITE_DTAPORT") = port.ToString()
+        info.EnvironmentVariables("SUITE_DTAPORT") = New Uri(Url).Port.ToString()
         Host = Process.Start(info)
-        Url = $"http://127.0.0.1:{port}/ContractorService.asmx"
         For attempt = 1 To 120
             Try
                 Using web As New WebClient
@@ -45,6 +49,13 @@ Public Class ServiceFixture
             End Try
         Next
         Throw New TimeoutException("The service did not answer at " & Url)
+    End Sub
+
+    ''' <summary>Stops the service and starts it anew, as a restart of the web server does.</summary>
+    Public Sub Restart()
+        Host.Kill()
+        Host.WaitForExit()
+        StartHost()
     End Sub
 
     ''' <summary>A client that logs in as the partner P1 of the catalog of this client id (seed rows of db/GDTA.sql).</summary>

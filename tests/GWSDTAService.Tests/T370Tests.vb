@@ -5,9 +5,11 @@
 <Collection("service")>
 Public Class T370Tests
 
+    Private ReadOnly Service As ServiceFixture
     Private ReadOnly Client As DtaClient
 
     Public Sub New(service As ServiceFixture)
+        Me.Service = service
         Client = service.Client("client-370", "C3")
     End Sub
 
@@ -22,6 +24,18 @@ Public Class T370Tests
         Client.CancelTicketItems({New TicketItemIdentifier With {.TicketOrderItemID = id & "-T",
             .TicketItems = {New TicketIdentifier With {.TicketItemID = ticket.TicketItemID, .ReservationNumber = ticket.ReservationNumber}}}})
         Assert.Equal(PermissionStatusEnum.Invalidated, Client.GetPermission($"PSN-{id}-0").Status)
+    End Sub
+
+    <Fact>
+    Public Sub A_ticket_booked_after_a_restart_of_the_service_gets_a_T370_permission_of_its_own()
+        Dim before = ServiceFixture.NewId(), after = ServiceFixture.NewId()
+        Client.BookOrders({ServiceFixture.TicketOrder(before, "TR" & before)})
+        Service.Restart()
+        Client.BookOrders({ServiceFixture.TicketOrder(after, "TR" & after)})
+        Dim barcode = New BarcodeIdentification With {.Identificator = "TR" & after, .Symbology = BarcodeSymbologyEnum.BarCode}
+        Assert.Equal({$"PSN-{after}-0"}, Client.GetPermissions(barcode, Nothing, False, Nothing, False, False).Select(Function(p) p.PermissionSerialNumber))
+        Assert.Empty(Client.BlockPermissions({New BlockPermissionCallItem With {.PermissionSerialNumber = $"PSN-{after}-0"}}))
+        Assert.Equal(PermissionStatusEnum.Valid, Client.GetPermission($"PSN-{before}-0").Status)
     End Sub
 
 End Class

@@ -63,9 +63,9 @@ Public Class ContractorService
             .Select(Function(x) New ConsumptionItem(x.i.TicketItemId, x.i.ReservationId, Status(x.Permission))).ToArray()
     End Function
 
-    ''' <summary>The T370 server is the one access location; the stand-in always answers.</summary>
+    ''' <summary>The T370 server is the one access location, online when it answers so.</summary>
     Protected Overrides Function CheckOnlineStatus_Implementation(requestId As String) As AccessLocationItem()
-        Return {New AccessLocationItem("T370", True)}
+        Return {New AccessLocationItem("T370", T370Server.T370Server.IsOnline())}
     End Function
 
     Private Function SetPermissionsBlocked(permissionSerialNumbers As IEnumerable(Of String), blocked As Boolean) As PermissionError()

@@ -103,4 +103,16 @@ Public Class T370Server
         End SyncLock
     End Function
 
+    ''' <summary>Whether the server answers: it does while it can keep what it is sent in its file.</summary>
+    Public Shared Function IsOnline() As Boolean
+        SyncLock _store
+            Try
+                Save()
+                Return True
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                Return False
+            End Try
+        End SyncLock
+    End Function
+
 End Class

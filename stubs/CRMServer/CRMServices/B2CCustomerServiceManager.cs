@@ -14,6 +14,8 @@ namespace Torvozo.CRMServices
     {
         public static readonly B2CCustomerServiceManager MyInstance = new B2CCustomerServiceManager();
 
+        private int _lastReference;
+
         protected override string RightPrefix
         {
             get { return "B2CCustomer"; }
@@ -94,7 +96,7 @@ namespace Torvozo.CRMServices
             customer.BirthDate = DateTime.Today;
             customer.BirthDateUnknown = true;
             customer.CardsQuantityAllowed = CardQuantityEnum.Several;
-            customer.InternalReference = (contactType == B2CCustomerContactTypeEnum.B2BOne ? "B" : "C") + (StoredViews.Count() + 1).ToString("00000");
+            customer.InternalReference = (contactType == B2CCustomerContactTypeEnum.B2BOne ? "B" : "C") + (++_lastReference).ToString("00000");
             return CreateNew(customer);
         }
 
@@ -271,7 +273,7 @@ namespace Torvozo.CRMServices
             {
                 foreach (B2CCustomerView member in StoredViews.Cast<B2CCustomerView>().Where(c => c.FamilyId == family.Id))
                 {
-                    Reports.AddRow(report, member.StringRepresentation, member.FamilyHead ? "X" : "", member.FiliationBondId);
+                    Reports.AddRow(report, member.StringRepresentation, member.FamilyHead ? "X" : "", ServerData.List("FiliationBonds").Where(b => b.Id == member.FiliationBondId).Select(b => b.StringRepresentation).FirstOrDefault());
                 }
             }
             return report;

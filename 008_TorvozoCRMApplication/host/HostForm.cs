@@ -25,7 +25,7 @@ namespace Torvozo.CashDeskHost
             ToolStripMenuItem customers = new ToolStripMenuItem("Customers");
             customers.DropDownItems.Add("Customer pad", null, delegate { Open(new B2CCustomerObjectPadWindowManager(_login, false)); });
             customers.DropDownItems.Add("Group pad", null, delegate { Open(new B2CParentsObjectPadWindowManager(_login, null)); });
-            customers.DropDownItems.Add("Customer list", null, delegate { Open(new B2CCustomerListWindowManager(_login)); });
+            customers.DropDownItems.Add("Customer list", null, delegate { Open(CustomerList(_login)); });
             customers.DropDownItems.Add("Fast group wizard", null, delegate { Open(new FastB2CCustomersAdditionalDataWindowManager(_login, null)); });
             customers.DropDownItems.Add("Use a customer's card", null, delegate { UseCard(); });
             ToolStripMenuItem orders = new ToolStripMenuItem("Orders");
@@ -136,6 +136,13 @@ namespace Torvozo.CashDeskHost
                 : e.Parameters.StandardMessageBoxIcon == StandardMessageBoxIcon.Question ? MessageBoxIcon.Question : MessageBoxIcon.Information;
             DialogResult result = MessageBox.Show(e.Parameters.Text, e.Parameters.Caption, buttons, icon);
             e.Result = result == DialogResult.Yes ? StandardMessageBoxButtons.Yes : result == DialogResult.No ? StandardMessageBoxButtons.No : StandardMessageBoxButtons.Ok;
+        }
+
+        /// <summary>The customer list, handed the server's customers (groups apart) as the shell does.</summary>
+        internal static B2CCustomerListWindowManager CustomerList(LoginView login)
+        {
+            B2CCustomerServiceManager service = B2CCustomerServiceManager.MyInstance;
+            return new B2CCustomerListWindowManager(login, Array.ConvertAll(service.GetObjectIds(login, false), id => (object)service.GetShortView(login, id)));
         }
     }
 }

@@ -33,11 +33,22 @@ namespace TorvoZo.Windows.Forms
             StartPosition = FormStartPosition.CenterScreen;
 
             Panel header = new Panel { Dock = DockStyle.Top, Height = 44 };
-            if (manager.DefinitionImage != null)
+            PictureBox image = new PictureBox { Image = manager.DefinitionImage, Location = new Point(6, 6), Size = new Size(32, 32), SizeMode = PictureBoxSizeMode.Zoom };
+            Label definition = new Label { Text = manager.DefinitionText, Location = new Point(44, 4), Size = new Size(Width - 60, 38), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top };
+            header.Controls.Add(image);
+            header.Controls.Add(definition);
+            // The header follows the manager's definition while it is shown (a wizard's step).
+            INotifyPropertyChanged notifying = manager as INotifyPropertyChanged;
+            if (notifying != null)
             {
-                header.Controls.Add(new PictureBox { Image = manager.DefinitionImage, Location = new Point(6, 6), Size = new Size(32, 32), SizeMode = PictureBoxSizeMode.Zoom });
+                PropertyChangedEventHandler changed = delegate
+                {
+                    image.Image = manager.DefinitionImage;
+                    definition.Text = manager.DefinitionText;
+                };
+                notifying.PropertyChanged += changed;
+                FormClosed += delegate { notifying.PropertyChanged -= changed; };
             }
-            header.Controls.Add(new Label { Text = manager.DefinitionText, Location = new Point(44, 4), Size = new Size(Width - 60, 38), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top });
 
             FlowLayoutPanel buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 36, FlowDirection = FlowDirection.RightToLeft };
             _cancelButton.Text = FrameworkTexts.Get(FrameworkText.Cancel);

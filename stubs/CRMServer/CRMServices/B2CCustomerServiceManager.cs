@@ -55,13 +55,21 @@ namespace Torvozo.CRMServices
         protected override ValidationView Validate(BaseView view)
         {
             B2CCustomerView customer = (B2CCustomerView)view;
-            // Generic attribute values named after a customer field (LastName, FirstName, Town...) fill it.
+            // Generic attribute values named after a customer field (LastName, FirstName, Town...) fill it;
+            // each value given is the one that its attribute shows from then on.
             foreach (AttributeView attribute in (customer.GenericAttributes ?? new Dictionary<string, AttributeView>()).Values)
             {
                 System.Reflection.PropertyInfo field = typeof(B2CCustomerView).GetProperty(attribute.AttributeTypeId);
                 if (field != null && field.PropertyType == typeof(string))
                 {
                     field.SetValue(customer, attribute.Value as string, null);
+                }
+                AttributeTypeView type;
+                if (customer.GenericAttributeTypes.TryGetValue(attribute.AttributeTypeId, out type))
+                {
+                    type = (AttributeTypeView)type.Copy();
+                    type.DefaultValue = attribute.Value;
+                    customer.GenericAttributeTypes[attribute.AttributeTypeId] = type;
                 }
             }
             if (!customer.IsGroup)

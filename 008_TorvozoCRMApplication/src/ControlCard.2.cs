@@ -17,8 +17,8 @@ namespace Torvozo.CRMApplication
         }
 
         /// <summary>
-        /// The default entries found by InitializeProperties are selected when the control is
-        /// shown.
+        /// The default entries found by InitializeProperties and the card's dates are shown when
+        /// the control is shown.
         /// </summary>
         protected override void OnLoad(EventArgs e)
         {
@@ -38,6 +38,8 @@ namespace Torvozo.CRMApplication
                 oneToOneBlockReason.SelectedObject = _defaultReasonToSelect;
             }
             panelBlocked.Visible = !String.IsNullOrEmpty(_currentCard.BlockingReasonId);
+            dateTimePickerDeliveryDate.Value = _currentCard.DeliveryDate;
+            dateTimePickerValidityEndDate.Value = _currentCard.ValidityEndDate;
             _isInitialized = initialized;
             // The card takes the type and contract shown (the defaults, for a new card).
             if (_isInitialized && _currentCard.ContractTypeId != GetSelectedId(oneToOneContractType))

@@ -413,9 +413,9 @@ namespace Torvozo.CRMApplication
             _currentCard.Favourite = initialCard.Favourite;
             _currentCard.ValidityEndDate = initialCard.ValidityEndDate;
 
-            // The block date label shows the current local time, formatted with the current
-            // culture, rather than the card's BlockingDate.
-            labelBlockDateValue.Text = DateTime.Now.ToString();
+            // The block date label shows the blocked card's BlockingDate, else the current local
+            // time (the date a block made now takes), formatted with the current culture.
+            labelBlockDateValue.Text = (String.IsNullOrEmpty(initialCard.BlockingReasonId) ? DateTime.Now : initialCard.BlockingDate).ToString();
 
             // If it's a card creation, we have to set some properties
             if (_isCardCreation)

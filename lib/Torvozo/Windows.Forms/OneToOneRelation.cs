@@ -106,7 +106,7 @@ namespace TorvoZo.Windows.Forms
                 }
             }
             _filling = false;
-            SetSelected(selected, false);
+            SetSelected(selected != null && _comboBox.Items.Contains(selected) ? selected : null, false);
         }
 
         /// <summary>The chosen OneToOneRelationStruct, or null.</summary>

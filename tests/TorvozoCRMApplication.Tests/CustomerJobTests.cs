@@ -43,6 +43,18 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
+        public void CustomerList_FromTheHost_ShowsTheServersCustomers()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Listed");
+            Type hostForm = System.Reflection.Assembly.Load("CashDeskHost").GetType("Torvozo.CashDeskHost.HostForm");
+            using (B2CCustomerListWindowManager list = (B2CCustomerListWindowManager)hostForm.GetMethod("CustomerList", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).Invoke(null, new object[] { _admin }))
+            using (ListBox shown = (ListBox)list.GetContentControl())
+            {
+                Assert.Contains(shown.Items.Cast<object>(), i => i.ToString() == customer.StringRepresentation);
+            }
+        }
+
+        [Fact]
         public void CustomerSheet_ShowsTheOrderHistoryAndTheFamilyReports()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "History");
@@ -184,17 +196,59 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
-        public void CardEditor_CreatesACardWithItsContract_AndBlocksIt()
+        public void FastGroupWizard_GroupAndMembersKeepTheirDataWhenOpenedAfterwards()
         {
-            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Cardholder");
+            string groupId;
             using (TestHost host = new TestHost())
-            using (B2CCustomerPropertySheetWindowManager window = OpenCustomer(customer.Id))
+            using (FastB2CCustomersAdditionalDataWindowManager wizard = new FastB2CCustomersAdditionalDataWindowManager(_admin, null))
+            {
+                Assert.True(wizard.ShowTheWindow());
+                Torvozo.PresentationLayer.ControlGenericDisplayer groupStep = (Torvozo.PresentationLayer.ControlGenericDisplayer)wizard.AdditionalDataControl;
+                groupStep.Manager.SetValue("LastName", "Dupont");
+                groupStep.Manager.SetValue("Town", "Lyon");
+                wizard.GoToNext(false);
+                ((Torvozo.PresentationLayer.ControlGenericSelector)wizard.AdditionalDataControl).Manager.ControlManagers[0].SetValue("FirstName", "Jean");
+                Assert.True(wizard.FinishProcess(false));
+                groupId = wizard.SelectedFamilyId;
+            }
+            string memberId = B2CCustomerLinkServiceManager.MyInstance.GetChildren(_admin, new ShortView(groupId, null, null)).Single().Id;
+            foreach (string id in new[] { groupId, memberId })
+            {
+                // Opened and accepted without an edit, as the user does from the pads.
+                using (TestHost host = new TestHost())
+                using (B2CCustomerPropertySheetWindowManager window = OpenCustomer(id))
+                {
+                    Assert.True(window.FinishProcess());
+                }
+            }
+            B2CCustomerView group = (B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(_admin, groupId);
+            Assert.Equal("Dupont", group.StringRepresentation);
+            Assert.Equal("Lyon", group.Town);
+            Assert.Equal("Dupont Jean", B2CCustomerServiceManager.MyInstance.GetShortView(_admin, memberId).StringRepresentation);
+        }
+
+        /// <summary>Does the job on the cards of the customer's sheet, shown on its cards tab.</summary>
+        private void WithCards(string customerId, Action<TestHost, OneToNRelationCards> job)
+        {
+            using (TestHost host = new TestHost())
+            using (B2CCustomerPropertySheetWindowManager window = OpenCustomer(customerId))
             {
                 PropertySheetB2CCustomer sheet = (PropertySheetB2CCustomer)window.PropertySheetControl;
                 Form shown = TestHost.Show(sheet);
                 TestHost.Field<TabControl>(sheet, "tabControl").SelectedTab = TestHost.Field<TabPage>(sheet, "tabPageCards");
                 System.Windows.Forms.Application.DoEvents();
-                OneToNRelationCards cards = TestHost.Field<OneToNRelationCards>(sheet, "oneToNRelationCards");
+                job(host, TestHost.Field<OneToNRelationCards>(sheet, "oneToNRelationCards"));
+                shown.Controls.Remove(sheet);
+                shown.Dispose();
+            }
+        }
+
+        [Fact]
+        public void CardEditor_CreatesACardWithItsContract_AndBlocksIt()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Cardholder");
+            WithCards(customer.Id, (host, cards) =>
+            {
                 host.Then(e =>
                 {
                     ControlCard editor = (ControlCard)e.Control;
@@ -217,11 +271,38 @@ namespace Torvozo.CRMApplication.Tests
                 TestHost.Field<ListView>(cards, "listViewSelection").Items[0].Selected = true;
                 cards.PerformAction(OneToNRelationCustomization.Open);
                 Assert.Equal(2, host.WindowTitles.Count);
-                shown.Controls.Remove(sheet);
-                shown.Dispose();
-            }
+            });
             CardView blocked = CardServiceManager.MyInstance.GetCards(_admin, customer.Id).Single();
             Assert.Equal("LOST", blocked.BlockingReasonId);
+        }
+
+        [Fact]
+        public void CardEditor_OffersTheContractsOfTheChosenType_AndShowsTheCardsDates()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Cardtypes");
+            CardView card = CardServiceManager.MyInstance.CreateNewCard(_admin, customer.Id);
+            card.ContractTypeId = "SEASON";
+            card.ContractId = "SEASON/S1";
+            card.DeliveryDate = new DateTime(2026, 3, 2);
+            card.ValidityEndDate = new DateTime(2027, 3, 1);
+            CardServiceManager.MyInstance.UpdateObject(_admin, card);
+            WithCards(customer.Id, (host, cards) =>
+            {
+                host.Then(e =>
+                {
+                    ControlCard editor = (ControlCard)e.Control;
+                    TestHost.Call(editor, "OnLoad", EventArgs.Empty);
+                    Assert.Equal(card.DeliveryDate, TestHost.Field<DateTimePicker>(editor, "dateTimePickerDeliveryDate").Value);
+                    Assert.Equal(card.ValidityEndDate, TestHost.Field<DateTimePicker>(editor, "dateTimePickerValidityEndDate").Value);
+                    TestHost.Field<OneToOneRelation>(editor, "oneToOneContractType").SelectedObject = new OneToOneRelationStruct(new ShortView("DAY", null, null), null);
+                    ComboBox contracts = TestHost.Field<ComboBox>(TestHost.Field<OneToOneRelation>(editor, "oneToOneContract"), "_comboBox");
+                    Assert.Equal(new[] { "DAY/D1" }, contracts.Items.Cast<OneToOneRelationStruct>().Select(c => ((ShortView)c.RelatedObject).Id));
+                    return DialogResult.OK;
+                });
+                TestHost.Field<ListView>(cards, "listViewSelection").Items[0].Selected = true;
+                cards.PerformAction(OneToNRelationCustomization.Open);
+            });
+            Assert.Equal("DAY/D1", CardServiceManager.MyInstance.GetCards(_admin, customer.Id).Single().ContractId);
         }
 
         [Fact]

@@ -374,8 +374,11 @@ namespace Torvozo.CRMServices
             return (stored != null && stored.Status != OrderStatusEnum.Pending) ? all & ~AvailableProperties4OrderWindow.Comment : AvailableProperties4OrderWindow.None;
         }
 
-        /// <summary>Writes one document per order (and kind) into runtime/out; mails are written
-        /// as .eml files there.</summary>
+        /// <summary>Produces the kind of document for the orders as the letter configuration says: a
+        /// kind that it does not produce is refused; each order's document is the kind's template
+        /// filled in. The documents go into runtime/out, the stand-in's printers and outbox: one file
+        /// named after the kind and its printer, or, for a mail, an .eml file from the mail sender to
+        /// the customer with the configured subject.</summary>
         public ValidationView ProduceLettersAndLabels(LoginView login, OrderLetterAndLabelEnum kind, string[] orderIds, bool showResult)
         {
             ValidationView right = login.CheckRight(RightPrefix + ".Reporting");
@@ -387,9 +390,31 @@ namespace Torvozo.CRMServices
             {
                 return new ValidationView(false, kind + ": no order to produce.");
             }
+            LetterConfigurationView configuration = LetterServiceManager.MyInstance.GetLetterConfiguration();
+            bool mail = kind == OrderLetterAndLabelEnum.EMailDelivery || kind == OrderLetterAndLabelEnum.EMailNoConformity;
+            bool produced = kind == OrderLetterAndLabelEnum.DeliveryLetter ? configuration.ProduceReservationLetter
+                : kind == OrderLetterAndLabelEnum.NoConformityLetter ? configuration.ProduceNonconformityLetter
+                : kind == OrderLetterAndLabelEnum.ReservationLabel ? configuration.ProduceLabel
+                : kind == OrderLetterAndLabelEnum.EMailDelivery ? configuration.ProduceReservationMail
+                : kind == OrderLetterAndLabelEnum.EMailNoConformity && configuration.ProduceNonConformityMail;
+            string template = kind == OrderLetterAndLabelEnum.DeliveryLetter ? configuration.ReservationLetterTemplate
+                : kind == OrderLetterAndLabelEnum.NoConformityLetter ? configuration.NonconformityLetterTemplate
+                : kind == OrderLetterAndLabelEnum.ReservationLabel ? configuration.LabelTemplate
+                : kind == OrderLetterAndLabelEnum.EMailDelivery ? configuration.ReservationMailTemplate : configuration.NonConformityMailTemplate;
+            string printer = kind == OrderLetterAndLabelEnum.ReservationLabel ? configuration.LabelPrinter : configuration.LetterPrinter;
+            string subject = kind == OrderLetterAndLabelEnum.EMailDelivery ? configuration.ReservationMailSubject : configuration.NonConformityMailSubject;
+            if (!produced)
+            {
+                return new ValidationView(false, kind + ": the letter configuration does not produce it.");
+            }
+            if (!File.Exists(template ?? ""))
+            {
+                return new ValidationView(false, kind + ": no template " + template);
+            }
+            string text = File.ReadAllText(template);
             string folder = Path.Combine(ServerData.RuntimeFolder, "out");
             Directory.CreateDirectory(folder);
-            string file = Path.Combine(folder, kind + "-" + DateTime.Now.ToString("yyyyMMdd-HHmmss-fff") + (kind == OrderLetterAndLabelEnum.EMailDelivery || kind == OrderLetterAndLabelEnum.EMailNoConformity ? ".eml" : ".txt"));
+            string file = Path.Combine(folder, kind + (mail ? "" : "-" + printer) + "-" + DateTime.Now.ToString("yyyyMMdd-HHmmss-fff") + (mail ? ".eml" : ".txt"));
             using (StreamWriter writer = new StreamWriter(file))
             {
                 foreach (string id in orderIds)
@@ -400,19 +425,39 @@ namespace Torvozo.CRMServices
                         continue;
                     }
                     B2CCustomerView customer = B2CCustomerServiceManager.MyInstance.Stored<B2CCustomerView>(order.B2CCustomerId);
-                    writer.WriteLine(kind + " " + order.InternalReference);
-                    if (customer != null)
+                    if (mail)
                     {
-                        writer.WriteLine(customer.FirstName + " " + customer.LastName);
-                        writer.WriteLine(order.Address1 ?? customer.Address1);
-                        writer.WriteLine((order.ZipCode ?? customer.ZipCode) + " " + (order.Town ?? customer.Town));
-                        writer.WriteLine(customer.EMail);
+                        writer.WriteLine("From: " + EMailServiceManager.MyInstance.GetEMailConfiguration().Sender);
+                        writer.WriteLine("To: " + (customer == null ? "" : customer.EMail));
+                        writer.WriteLine("Subject: " + Fill(subject ?? "", order, customer));
+                        writer.WriteLine();
                     }
-                    writer.WriteLine("Conformity: " + order.ConformityStatus + ", total " + order.TotalAmount);
-                    writer.WriteLine();
+                    writer.WriteLine(Fill(text, order, customer));
                 }
             }
             return new ValidationView(true, showResult ? kind + ": " + orderIds.Length + " order(s) written to " + file : null);
+        }
+
+        /// <summary>The text with {Order}, {Customer} and {field} filled in: the order's reference,
+        /// the customer's name, the field of that name of the order, else of its customer.</summary>
+        private static string Fill(string text, OrderView order, B2CCustomerView customer)
+        {
+            return System.Text.RegularExpressions.Regex.Replace(text, @"\{(\w+)\}", m =>
+            {
+                string name = m.Groups[1].Value;
+                if (name == "Order" || name == "Customer")
+                {
+                    return name == "Order" ? order.InternalReference : customer == null ? "" : customer.StringRepresentation;
+                }
+                System.Reflection.PropertyInfo field = typeof(OrderView).GetProperty(name);
+                object value = field == null ? null : field.GetValue(order, null);
+                field = typeof(B2CCustomerView).GetProperty(name);
+                if ((value == null || value as string == "") && field != null && customer != null)
+                {
+                    value = field.GetValue(customer, null);
+                }
+                return Convert.ToString(value);
+            });
         }
     }
 }

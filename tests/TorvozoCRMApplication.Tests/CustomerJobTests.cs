@@ -305,11 +305,19 @@ namespace Torvozo.CRMApplication.Tests
             Assert.Equal("DAY/D1", CardServiceManager.MyInstance.GetCards(_admin, customer.Id).Single().ContractId);
         }
 
-        [Fact]
-        public void LabelsPad_ProducesTheChosenLettersAndLabelsOfTheSelectedOrders()
+        /// <summary>Accepts the cash desk's letter configuration with the settings given, as its window does.</summary>
+        private static void Configure(Action<LetterConfigurationWindowManager> settings)
         {
-            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Labelled");
-            OrderView order = TestHost.NewOrderWithOperations(_admin, customer.Id, 4m);
+            using (LetterConfigurationWindowManager window = new LetterConfigurationWindowManager(LetterServiceManager.MyInstance.GetLetterConfiguration()))
+            {
+                settings(window);
+                Assert.Equal(LetterConfigurationValidityEnum.LetterConfigurationIsValid, window.IsLetterConfigurationValid());
+            }
+        }
+
+        /// <summary>Produces the chosen document of the order from the letters and labels pad; the one file written.</summary>
+        private string Produce(OrderView order, LetterLabelProducible chosen)
+        {
             string output = Path.Combine(TestHost.RuntimeFolder, "out");
             int before = Directory.Exists(output) ? Directory.GetFiles(output).Length : 0;
             using (TestHost host = new TestHost())
@@ -319,17 +327,56 @@ namespace Torvozo.CRMApplication.Tests
                 host.Then(e =>
                 {
                     Torvozo.Application.CheckListWindowManager choice = (Torvozo.Application.CheckListWindowManager)e.WindowManager;
-                    choice.SelectedItems = choice.AvailableItems.Where(i => i.RelatedObject.Equals(LetterLabelProducible.Labels)).ToArray();
+                    choice.SelectedItems = choice.AvailableItems.Where(i => i.RelatedObject.Equals(chosen)).ToArray();
                     return DialogResult.OK;
                 });
                 pad.SelectedIds = new object[] { order.Id };
                 pad.DialogResult = DialogResult.OK;
                 pad.FinishProcess();
             }
-            string label = Directory.GetFiles(output).OrderBy(f => File.GetLastWriteTime(f)).Last();
             Assert.Equal(before + 1, Directory.GetFiles(output).Length);
+            return Directory.GetFiles(output).OrderBy(f => File.GetLastWriteTime(f)).Last();
+        }
+
+        [Fact]
+        public void LabelsPad_ProducesTheChosenLettersAndLabelsOfTheSelectedOrders()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Labelled");
+            OrderView order = TestHost.NewOrderWithOperations(_admin, customer.Id, 4m);
+            Configure(window =>
+            {
+                window.ProduceLabel = true;
+                window.LabelPrinter = "LabelPrinter";
+                window.LabelTemplate = window.GetLabelDefaultTemplate();
+            });
+            string label = Produce(order, LetterLabelProducible.Labels);
             Assert.StartsWith("ReservationLabel", Path.GetFileName(label));
             Assert.Contains(order.InternalReference, File.ReadAllText(label));
+        }
+
+        [Fact]
+        public void LabelsPad_ProducesALetterFromTheConfiguredTemplateOnItsPrinter()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Lettered");
+            customer.Town = "Annecy";
+            B2CCustomerServiceManager.MyInstance.UpdateObject(_admin, customer);
+            OrderView order = TestHost.NewOrderWithOperations(_admin, customer.Id, 4m);
+            order.Status = OrderStatusEnum.Produced;
+            order.DeliveryMode = OrderDeliveryModeEnum.ByPostal;
+            OrderServiceManager.MyInstance.UpdateObject(_admin, order);
+            string template = Path.GetTempFileName();
+            File.WriteAllText(template, "{Order} to {LastName} in {Town}");
+            Configure(window =>
+            {
+                window.ProduceReservationLetter = true;
+                window.LetterPrinter = "LetterPrinter";
+                window.ReservationLetterTemplate = template;
+            });
+            string letter = Produce(order, LetterLabelProducible.DeliveryLetter);
+            Configure(window => window.ProduceReservationLetter = false);
+            File.Delete(template);
+            Assert.StartsWith("DeliveryLetter-LetterPrinter-", Path.GetFileName(letter));
+            Assert.Equal(order.InternalReference + " to Lettered in Annecy", File.ReadAllText(letter).TrimEnd());
         }
 
         [Fact]

@@ -14,6 +14,8 @@ namespace Torvozo.CRMServices
     {
         public static readonly B2CCustomerServiceManager MyInstance = new B2CCustomerServiceManager();
 
+        private int _lastReference;
+
         protected override string RightPrefix
         {
             get { return "B2CCustomer"; }
@@ -53,13 +55,21 @@ namespace Torvozo.CRMServices
         protected override ValidationView Validate(BaseView view)
         {
             B2CCustomerView customer = (B2CCustomerView)view;
-            // Generic attribute values named after a customer field (LastName, FirstName, Town...) fill it.
+            // Generic attribute values named after a customer field (LastName, FirstName, Town...) fill it;
+            // each value given is the one that its attribute shows from then on.
             foreach (AttributeView attribute in (customer.GenericAttributes ?? new Dictionary<string, AttributeView>()).Values)
             {
                 System.Reflection.PropertyInfo field = typeof(B2CCustomerView).GetProperty(attribute.AttributeTypeId);
                 if (field != null && field.PropertyType == typeof(string))
                 {
                     field.SetValue(customer, attribute.Value as string, null);
+                }
+                AttributeTypeView type;
+                if (customer.GenericAttributeTypes.TryGetValue(attribute.AttributeTypeId, out type))
+                {
+                    type = (AttributeTypeView)type.Copy();
+                    type.DefaultValue = attribute.Value;
+                    customer.GenericAttributeTypes[attribute.AttributeTypeId] = type;
                 }
             }
             if (!customer.IsGroup)
@@ -94,7 +104,7 @@ namespace Torvozo.CRMServices
             customer.BirthDate = DateTime.Today;
             customer.BirthDateUnknown = true;
             customer.CardsQuantityAllowed = CardQuantityEnum.Several;
-            customer.InternalReference = (contactType == B2CCustomerContactTypeEnum.B2BOne ? "B" : "C") + (StoredViews.Count() + 1).ToString("00000");
+            customer.InternalReference = (contactType == B2CCustomerContactTypeEnum.B2BOne ? "B" : "C") + (++_lastReference).ToString("00000");
             return CreateNew(customer);
         }
 
@@ -271,7 +281,7 @@ namespace Torvozo.CRMServices
             {
                 foreach (B2CCustomerView member in StoredViews.Cast<B2CCustomerView>().Where(c => c.FamilyId == family.Id))
                 {
-                    Reports.AddRow(report, member.StringRepresentation, member.FamilyHead ? "X" : "", member.FiliationBondId);
+                    Reports.AddRow(report, member.StringRepresentation, member.FamilyHead ? "X" : "", ServerData.List("FiliationBonds").Where(b => b.Id == member.FiliationBondId).Select(b => b.StringRepresentation).FirstOrDefault());
                 }
             }
             return report;

@@ -372,8 +372,8 @@ Public Class GDeclaration
         EBITFamilyCode = 9
         EBITPaymentOrderCode = 10
         EBITConst = EBITConstValue
-        EBITField = EBITFieldLinked
-        EBITFirstLetter = EBITFieldX
+        EBITField = EBITFieldX
+        EBITFirstLetter = EBITFieldLinked
         EBITBKVariable = EBITFilePrefix
         EBITPages = EBITNow
         EBITSCACode = EBITClientCode

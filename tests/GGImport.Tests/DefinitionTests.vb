@@ -170,4 +170,36 @@ Public Class DefinitionTests
       Assert.Equal(EBuilderItemType.EBITCounter, Found.ItemList.Item(2).ItemType)
       Assert.Equal(41, Found.ItemList.Item(2).CounterValue)
    End Sub
+
+   ''' <summary>
+   ''' The item form's types as it saves them: "Field part" (EBITField) with the field number it shows, in CounterValue,
+   ''' and "Field linked" (EBITFirstLetter), which takes part of the built field's own value; GMBuilder builds from both.
+   ''' </summary>
+   <Fact>
+   Public Sub BuilderFieldItemsOfTheItemFormBuildFromTheirFields()
+      Dim Builder As New GBuilder, Found As New GBuilder, Line As New GLine, Field As GColImp
+      Builder.CompanyCode.Value = "01"
+      Builder.Code.Value = "TU2"
+      For Each Type As EBuilderItemType In New EBuilderItemType() {EBuilderItemType.EBITField, EBuilderItemType.EBITFirstLetter}
+         Dim Item As New GBuilderItem
+         Item.CompanyCode.Value = "01"
+         Item.NumOrder = CByte(Builder.ItemList.Count + 1)
+         Item.ItemType = Type
+         Item.CounterValue = If(Type = EBuilderItemType.EBITField, 1, 0)
+         Item.FirstPartial = 2
+         Item.NbPartial = 3
+         Builder.ItemList.Add(Item)
+      Next
+      Assert.True(GGlobal.MDB.BeginTransaction() AndAlso Builder.AddNew(False) AndAlso Builder.SaveAllItem(False))
+      GGlobal.MDB.EndTransaction(True)
+      Line.ColImpList.Add(Column(ERefInfoCode.ERI_CLI_Code, 1, "", 9))
+      Line.ColImpList.Add(Column(ERefInfoCode.ERI_CLI_Name, 2, "", 0))
+      Line.ColImpList.Item(1).ExtractedValue.Value = "123456789"
+      Field = Line.ColImpList.Item(2)
+      Field.ExtractedValue.Value = "Dupont"
+
+      Assert.True(Found.Find(Company, New GBString("TU2")) AndAlso Found.GetAllItem())
+      Assert.True(GGlobal.MBuilder.BuildValue(Found, Line, Field))
+      Assert.Equal("234upo", Field.Value.Value)
+   End Sub
 End Class

@@ -723,7 +723,7 @@ L0:
         Dim ic As System.Globalization.CultureInfo
         cmbCulture.Items.Clear()
         cmbCulture.Items.Add("")
-        For Each ic In System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.InstalledWin32Cultures)
+        For Each ic In System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.AllCultures)
             cmbCulture.Items.Add(ic)
         Next
     End Sub

@@ -202,7 +202,7 @@ Partial Friend Class frmBuilderList
         ' Deletion stops at the first failed Find or Delete, and rows deleted before it stay
         ' deleted.
         LResult = True
-        If GUI.GMessageBox.Display(0) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMBDelete) = MsgBoxResult.Yes Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             For Each bm In MyList.SelBookmarks
                 LCode.Value = TL.Columns(CCODE).CellText(CInt(bm))

@@ -76,7 +76,7 @@ Public Class GDeclaration
 
    ''' <summary>The questions GMessageBox asks, as ids of group 2 of GUI.msg; names of one question share its id.</summary>
    Public Enum ETypeMessageBox
-      QUESTION = 0
+      QUESTION = 3
       EMBYesNo = 0
       EGGBDRMYesNo = 0
       ETMBQuestion = 0
@@ -84,7 +84,7 @@ Public Class GDeclaration
       ETBQDelete = 1
       ETMDelete = 1
       ETBModifyCancel = 2
-      OKCancel = 3
+      OKCancel = 0
       YesNoCancel = 4
    End Enum
 End Class

@@ -5,7 +5,6 @@ Public Class GMessageBox
    Public Shared Function Display(ByVal Type As GDeclaration.ETypeMessageBox) As MsgBoxResult
       Dim style As MsgBoxStyle
       Select Case Type
-         Case GDeclaration.ETypeMessageBox.OKCancel : style = MsgBoxStyle.OkCancel
          Case GDeclaration.ETypeMessageBox.YesNoCancel : style = MsgBoxStyle.YesNoCancel
          Case Else : style = MsgBoxStyle.YesNo
       End Select

@@ -8,6 +8,7 @@ Partial Class frmTranslationList
     Public WithEvents cmdClose As System.Windows.Forms.Button
     Public WithEvents cmdNew As System.Windows.Forms.Button
     Public WithEvents cmdDelete As System.Windows.Forms.Button
+    Public WithEvents cmdPrint As System.Windows.Forms.Button
     Public WithEvents TDBGrid1 As C1.Win.C1TrueDBGrid.C1TrueDBGrid
 
     Private Sub InitializeComponent()
@@ -15,13 +16,15 @@ Partial Class frmTranslationList
         Me.cmdClose = New System.Windows.Forms.Button()
         Me.cmdNew = New System.Windows.Forms.Button()
         Me.cmdDelete = New System.Windows.Forms.Button()
+        Me.cmdPrint = New System.Windows.Forms.Button()
         Me.TDBGrid1 = New C1.Win.C1TrueDBGrid.C1TrueDBGrid()
         Dim bottomRight As System.Windows.Forms.AnchorStyles = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
         Me.cmdOpen.SetBounds(8, 344, 95, 27)
         Me.cmdNew.SetBounds(109, 344, 107, 27)
+        Me.cmdPrint.SetBounds(259, 344, 95, 27)
         Me.cmdDelete.SetBounds(360, 344, 95, 27)
         Me.cmdClose.SetBounds(462, 344, 95, 27)
-        For Each b As System.Windows.Forms.Button In New System.Windows.Forms.Button() {cmdOpen, cmdNew, cmdDelete, cmdClose}
+        For Each b As System.Windows.Forms.Button In New System.Windows.Forms.Button() {cmdOpen, cmdNew, cmdPrint, cmdDelete, cmdClose}
             b.Anchor = bottomRight
         Next
         Me.cmdClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -31,7 +34,7 @@ Partial Class frmTranslationList
         Me.AcceptButton = Me.cmdOpen
         Me.CancelButton = Me.cmdClose
         Me.ClientSize = New System.Drawing.Size(562, 391)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {cmdOpen, cmdClose, cmdNew, cmdDelete, TDBGrid1})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {cmdOpen, cmdClose, cmdNew, cmdPrint, cmdDelete, TDBGrid1})
         Me.Font = New System.Drawing.Font("Tahoma", 9.75!)
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 ''' <summary>
-''' The list of the translations (modelled on frmBuilderList): open, new, delete, sort by a column heading.
+''' The list of the translations (modelled on frmBuilderList): open, new, print, delete, sort by a column heading.
 ''' With GSelect the Open button selects the current row's code into CodeSelected; FilterRefInfo, when set,
 ''' lists only the translations of that RefInfo and gives it to a new one.
 ''' </summary>
@@ -26,24 +26,33 @@ Partial Friend Class frmTranslationList
 
     Private Sub cmdOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpen.Click
         Dim LTranslation As GTranslation = New GTranslation
-        Dim LCode As GBasic.GBString = New GBasic.GBString
 
         If GSelect Then
             If TL.VisibleRows > 0 Then
                 CodeSelected.Value = TL.Columns(CCODE).Text
                 Close()
             End If
-        Else
-            LCode.Value = TL.Columns(CCODE).Text
-            If LTranslation.Find(GGlobal.GGIMPI.Cashier.CompanyCode, LCode) Then
-                LTranslation.Show(Me)
-                RefreshList()
-                UpdateContext()
-            Else
-                GUI.GErrorMessage.Display(GGlobal.GGIMPI.Error, True, "", "", Nothing)
-            End If
+        ElseIf FindCurrent(LTranslation) Then
+            LTranslation.Show(Me)
+            RefreshList()
+            UpdateContext()
         End If
     End Sub
+
+    Private Sub cmdPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPrint.Click
+        Dim LTranslation As GTranslation = New GTranslation
+
+        If FindCurrent(LTranslation) Then GGlobal.MTranslation.PrintReport(LTranslation)
+    End Sub
+
+    ''' <summary>Finds the translation of the current row; shows the error when it is not found.</summary>
+    Private Function FindCurrent(ByVal LTranslation As GTranslation) As Boolean
+        Dim LCode As GBasic.GBString = New GBasic.GBString
+
+        LCode.Value = TL.Columns(CCODE).Text
+        FindCurrent = LTranslation.Find(GGlobal.GGIMPI.Cashier.CompanyCode, LCode)
+        If Not FindCurrent Then GUI.GErrorMessage.Display(GGlobal.GGIMPI.Error, True, "", "", Nothing)
+    End Function
 
     Private Sub frmTranslationList_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         AllowUpd = GGlobal.GGIMPI.Cashier.Allow("SIUpdate")
@@ -60,6 +69,7 @@ Partial Friend Class frmTranslationList
         Me.Text = GGlobal.MMsg.GetListTitle(GDeclaration.EObjectName.EONTranslation)
         Me.cmdOpen.Text = IIf(GSelect, GGlobal.MMsg.GetGlobalMessage(GDeclaration.EGlobalMessage.EGMSelect, False), UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen))
         Me.cmdNew.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        Me.cmdPrint.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGPrint)
         Me.cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
         Me.cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
         TDBGrid1.Columns(CCODE).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GGlobal.MMsg.GetGlobalMessage(GDeclaration.EGlobalMessage.EGMCode, False))
@@ -95,6 +105,7 @@ Partial Friend Class frmTranslationList
         Me.cmdDelete.Enabled = CBool(TL.VisibleRows > 0 And AllowUpd And Not GSelect)
         Me.cmdNew.Enabled = AllowUpd
         Me.cmdOpen.Enabled = CBool(TL.VisibleRows > 0 And MyList.SelBookmarks.Count < 2)
+        Me.cmdPrint.Enabled = Me.cmdOpen.Enabled
     End Sub
 
     Private Sub RefreshList()

@@ -85,6 +85,6 @@ Public Class GDeclaration
       ETMDelete = 1
       ETBModifyCancel = 2
       OKCancel = 0
-      YesNoCancel = 4
+      YesNoCancel = 0
    End Enum
 End Class

@@ -1,4 +1,4 @@
-''' <summary>A more-info line of an order's sale (table SMIOrder).</summary>
+''' <summary>A more-info line of an order's sale, one per unit of the sale (NumOrder) (table SMIOrder).</summary>
 Public Class GSMIOrder
    Inherits GData.GDataObject
 
@@ -20,7 +20,7 @@ Public Class GSMIOrder
 
    Protected Overrides ReadOnly Property KeyFields() As String()
       Get
-         Return New String() {"Companycode", "InternalRef"}
+         Return New String() {"Companycode", "InternalRef", "NumOrder"}
       End Get
    End Property
 End Class

@@ -1,4 +1,4 @@
-''' <summary>A more-info line of a sale operation (table SSaleMoreInfo).</summary>
+''' <summary>A more-info line of a sale operation, one per unit of the sale (NumOrder) (table SSaleMoreInfo).</summary>
 Public Class GSSaleMoreInfo
    Inherits GData.GDataObject
 
@@ -20,7 +20,7 @@ Public Class GSSaleMoreInfo
 
    Protected Overrides ReadOnly Property KeyFields() As String()
       Get
-         Return New String() {"CompanyCode", "InternalRef"}
+         Return New String() {"CompanyCode", "InternalRef", "NumOrder"}
       End Get
    End Property
 End Class

@@ -242,7 +242,7 @@ Public Class RunTests
       Assert.True(GGCLient.GGCGlobal.GGC.FindBadgeHistoFromClientAndSerialNumber(Company, New GBString("TBADGE1"), New GBString("900000012"), True, Badge))
    End Sub
 
-   ''' <summary>An order, its sale line (whose amount makes the order's total), the line's more-info and a payment.</summary>
+   ''' <summary>An order, its sale line of 2 units (whose amount makes the order's total), the line's more-info (one per unit) and a payment.</summary>
    <Fact>
    Public Sub OrdersTheirLinesMoreInfosAndPaymentsAreInserted()
       Dim Order As New GGCLient.GOrder
@@ -254,20 +254,20 @@ Public Class RunTests
          DefineImport(5, EImportType.EITPaymentOrder, EDataOperation.EDOInsert, "99999999999902;CASH;104;2026-12-15;TPAY1;TEXT1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_PORD_Code, ERefInfoCode.ERI_PORD_PaymentTypeCode, ERefInfoCode.ERI_PORD_Amount, ERefInfoCode.ERI_PORD_PaymentDate, ERefInfoCode.ERI_PORD_ExternalRef, ERefInfoCode.ERI_Order_ExternalRef))))
       Assert.True(Order.Find(GGCLient.GDeclaration.EOrderWorkTable.EOWTOrder, Company, New GBString("99999999999901")))
       Assert.Equal(104.0, Order.TotalAmount.Value)
-      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SMIOrder WHERE Order_Code=? AND Info=?", "99999999999901", "Lebrun"))
+      Assert.Equal(2, Count("SELECT COUNT(*) AS n FROM SMIOrder WHERE Order_Code=? AND Info=?", "99999999999901", "Lebrun"))
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM PaymentOrder WHERE Code=? AND Amount=104", "99999999999902"))
    End Sub
 
-   ''' <summary>A cash state with a sale and its payment, each with a more-info; the balance holds, so the run closes it.</summary>
+   ''' <summary>A cash state with a sale of 2 units and its payment, each with a more-info (the sale's one per unit); the balance holds, so the run closes it.</summary>
    <Fact>
    Public Sub ACashStateTakesSalesPaymentsAndTheirMoreInfos()
       Assert.True(RunImports(False, "",
          DefineImport(1, EImportType.EITSCashState, EDataOperation.EDOInsert, "C1;M1;2026-12-15" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SCS_UserCode, ERefInfoCode.ERI_SCS_CashDeskModelCode, ERefInfoCode.ERI_SCS_AccountingDate)),
-         DefineImport(2, EImportType.EITSOperation, EDataOperation.EDOInsert, "2;SKD1;1;52;PUB;TOP1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef)),
+         DefineImport(2, EImportType.EITSOperation, EDataOperation.EDOInsert, "2;SKD1;2;52;PUB;TOP1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef)),
          DefineImport(3, EImportType.EITSSaleMoreInfo, EDataOperation.EDOInsert, "TOP1;NM;TMartin" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info)),
          DefineImport(4, EImportType.EITSOperation, EDataOperation.EDOInsert, "10;52;CASH;TOP2" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PaymentTypeCode, ERefInfoCode.ERI_SO_ExternalRef)),
          DefineImport(5, EImportType.EITSPaymentMoreInfo, EDataOperation.EDOInsert, "TOP2;NM;TReceipt 7" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info))))
-      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SSaleMoreInfo WHERE Info=?", "TMartin"))
+      Assert.Equal(2, Count("SELECT COUNT(*) AS n FROM SSaleMoreInfo WHERE Info=?", "TMartin"))
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE Info=?", "TReceipt 7"))
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SOperation o JOIN SCashState s ON s.InternalRef = o.SCashState_InternalRef WHERE o.ExternalRef=? AND s.Signature IS NOT NULL", "TOP2"))
    End Sub

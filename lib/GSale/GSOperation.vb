@@ -58,6 +58,7 @@ Public Class GSOperation
    ''' <summary>Saves a more-info line of this payment operation.</summary>
    Public Function AddNewSPaymentMoreInfo(ByVal Info As GSPaymentMoreInfo, ByVal GCommit As Boolean) As Boolean
       Info.SOperation_InternalRef = InternalRef
+      Info.CompanyCode.Value = CompanyCode.Value
       Info.SCashState_InternalRef.Value = SCashState_InternalRef.Value
       Return Info.AddNew(GCommit)
    End Function

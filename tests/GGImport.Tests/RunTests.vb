@@ -268,7 +268,7 @@ Public Class RunTests
          DefineImport(4, EImportType.EITSOperation, EDataOperation.EDOInsert, "10;52;CASH;TOP2" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PaymentTypeCode, ERefInfoCode.ERI_SO_ExternalRef)),
          DefineImport(5, EImportType.EITSPaymentMoreInfo, EDataOperation.EDOInsert, "TOP2;NM;TReceipt 7" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info))))
       Assert.Equal(2, Count("SELECT COUNT(*) AS n FROM SSaleMoreInfo WHERE Info=?", "TMartin"))
-      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE Info=?", "TReceipt 7"))
+      Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE CompanyCode=? AND Info=?", "01", "TReceipt 7"))
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SOperation o JOIN SCashState s ON s.InternalRef = o.SCashState_InternalRef WHERE o.ExternalRef=? AND s.Signature IS NOT NULL", "TOP2"))
    End Sub
    ''' <summary>A program runs before the import reads its file, and the file is deleted after.</summary>

@@ -9,6 +9,8 @@ Public Class GMDB
 
    Private Connection As OdbcConnection
    Private Transaction As OdbcTransaction
+   ''' <summary>How many users of the connection (the libraries that share it) have begun the open transaction and not ended it.</summary>
+   Private TransactionUsers As Integer
    Private _BaseType As EBaseType = EBaseType.SQLServer
 
    Public ReadOnly Property BaseType As EBaseType
@@ -77,23 +79,29 @@ Public Class GMDB
       Return True
    End Function
 
+   ''' <summary>Begins the connection's transaction, or joins the one that another user of the connection has begun.</summary>
    Public Function BeginTransaction() As Boolean
       Try
-         Transaction = Connection.BeginTransaction()
+         If Transaction Is Nothing Then Transaction = Connection.BeginTransaction()
       Catch ex As Exception
          Return Fail(ex)
       End Try
+      TransactionUsers += 1
       Return True
    End Function
 
+   ''' <summary>Rolls the transaction back at once; commits it when the last of its users ends it.</summary>
    Public Function EndTransaction(ByVal bCommit As Boolean) As Boolean
       If Transaction Is Nothing Then Return True
+      TransactionUsers -= 1
+      If bCommit AndAlso TransactionUsers > 0 Then Return True
       Try
          If bCommit Then Transaction.Commit() Else Transaction.Rollback()
       Catch ex As Exception
          Return Fail(ex)
       Finally
          Transaction = Nothing
+         TransactionUsers = 0
       End Try
       Return True
    End Function

@@ -229,6 +229,17 @@ Public Class RunTests
       Assert.Equal("Italy", Item.Label.Value)
    End Sub
 
+   ''' <summary>Clients and contract customers, written by two libraries on one connection, commit as one batch.</summary>
+   <Fact>
+   Public Sub ClientsAndContractCustomersCommitAsOneBatch()
+      Dim Customer As New GData.GContractCustomer
+      Assert.True(RunImports(False, "",
+         DefineImport(1, EImportType.EITClient, EDataOperation.EDOInsert, "900000017;Weber" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_CLI_Name)),
+         DefineImport(2, EImportType.EITContractCustomer, EDataOperation.EDOInsert, "TCC02;Alpina" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CC_Code, ERefInfoCode.ERI_CC_Name))))
+      Assert.Equal("Weber", ClientName("900000017"))
+      Assert.True(GData.GDGlobal.GD.FindContractCustomer(Company, New GBString("TCC02"), Customer))
+   End Sub
+
    <Fact>
    Public Sub FamiliesMembersAndBadgesAreInserted()
       Dim Member As New GGCLient.GMember, Badge As New GGCLient.GBadgeHisto

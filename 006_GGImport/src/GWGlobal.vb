@@ -888,7 +888,7 @@ Trap:
           ' A batch transaction ends only after the last import, or at once on failure.
           If Import.NumOrder = ImportList.Count Or Not commit Then
             For Each tmp In TransWorkerList
-              i = Worker.EndTransaction(commit And Not Batch.Simulation.Value)
+              i = tmp.EndTransaction(commit And Not Batch.Simulation.Value)
               If Not i Then Exit For
             Next tmp
           End If

@@ -3,7 +3,9 @@ Imports GSale.GDeclaration
 ''' <summary>
 ''' The sale side of the business database (the connection of GData): the connected cash state, its operations
 ''' and their kinds. The connected cash state also writes its operations into a journal file
-''' (GB.GLocalPath\SCashState\CS<InternalRef>.txt).
+''' (GB.GLocalPath\SCashState\CS<InternalRef>.txt). Its rows take part in the connection's transaction (the
+''' caller's, when one is open) from its creation until it is disconnected: its end commits them once the cash
+''' state is signed, else rolls them back.
 ''' </summary>
 Public Class GGSale
    Public SCashState As GSCashState
@@ -23,6 +25,7 @@ Public Class GGSale
    End Function
 
    Public Sub DisconnectSCashState()
+      If SCashState IsNot Nothing Then MDB.EndTransaction(SCashState.Signature.Value <> "")
       SCashState = Nothing
    End Sub
 
@@ -36,9 +39,11 @@ Public Class GGSale
       cs.AccountingDate.Value = AccountingDate.Value
       cs.Stopped.Value = True
       cs.InternalRef.Value = GBasic.GBGlobal.GB.InternalRef()
-      If Not cs.AddNew(True) Then Return False
+      If SCashState Is Nothing AndAlso Not MDB.BeginTransaction() Then Return False
       SCashState = cs
-      Return True
+      If cs.AddNew(True) Then Return True
+      DisconnectSCashState()
+      Return False
    End Function
 
    ''' <summary>The journal file of the connected cash state.</summary>

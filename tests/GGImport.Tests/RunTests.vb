@@ -273,8 +273,7 @@ Public Class RunTests
    <Fact>
    Public Sub ACashStateTakesSalesPaymentsAndTheirMoreInfos()
       Assert.True(RunImports(False, "",
-         DefineImport(1, EImportType.EITSCashState, EDataOperation.EDOInsert, "C1;M1;2026-12-15" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SCS_UserCode, ERefInfoCode.ERI_SCS_CashDeskModelCode, ERefInfoCode.ERI_SCS_AccountingDate)),
-         DefineImport(2, EImportType.EITSOperation, EDataOperation.EDOInsert, "2;SKD1;2;52;PUB;TOP1" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef)),
+         CashStateImport(), SaleImport("2;SKD1;2;52;PUB;TOP1" & vbCrLf),
          DefineImport(3, EImportType.EITSSaleMoreInfo, EDataOperation.EDOInsert, "TOP1;NM;TMartin" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info)),
          DefineImport(4, EImportType.EITSOperation, EDataOperation.EDOInsert, "10;52;CASH;TOP2" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PaymentTypeCode, ERefInfoCode.ERI_SO_ExternalRef)),
          DefineImport(5, EImportType.EITSPaymentMoreInfo, EDataOperation.EDOInsert, "TOP2;NM;TReceipt 7" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SO_ExternalRef, ERefInfoCode.ERI_SMI_Code, ERefInfoCode.ERI_SMI_Info))))
@@ -282,6 +281,39 @@ Public Class RunTests
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SPaymentMoreInfo WHERE CompanyCode=? AND Info=?", "01", "TReceipt 7"))
       Assert.Equal(1, Count("SELECT COUNT(*) AS n FROM SOperation o JOIN SCashState s ON s.InternalRef = o.SCashState_InternalRef WHERE o.ExternalRef=? AND s.Signature IS NOT NULL", "TOP2"))
    End Sub
+
+   ''' <summary>Import 1: a cash state of cashier C1 on desk model M1.</summary>
+   Private Shared Function CashStateImport() As GImport
+      Return DefineImport(1, EImportType.EITSCashState, EDataOperation.EDOInsert, "C1;M1;2026-12-15" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_SCS_UserCode, ERefInfoCode.ERI_SCS_CashDeskModelCode, ERefInfoCode.ERI_SCS_AccountingDate))
+   End Function
+
+   ''' <summary>Import 2: sales of the connected cash state (type;ticket;quantity;amount;price group;reference).</summary>
+   Private Shared Function SaleImport(ByVal Lines As String) As GImport
+      Return DefineImport(2, EImportType.EITSOperation, EDataOperation.EDOInsert, Lines, True, 1, 0, Fields(ERefInfoCode.ERI_SO_OperationType, ERefInfoCode.ERI_Ticket_UsageCode, ERefInfoCode.ERI_SO_Quantity, ERefInfoCode.ERI_SO_Amount, ERefInfoCode.ERI_SO_PriceGroupCode, ERefInfoCode.ERI_SO_ExternalRef))
+   End Function
+
+   Private Shared Function CashStateRows() As Integer
+      Return Count("SELECT (SELECT COUNT(*) FROM SCashState) + (SELECT COUNT(*) FROM SOperation) AS n")
+   End Function
+
+   ''' <summary>A simulation of a cash state, its sale and clients writes none of them.</summary>
+   <Fact>
+   Public Sub ASimulatedCashStateWritesNothing()
+      Dim Rows As Integer = CashStateRows()
+      Assert.True(RunImports(True, "", CashStateImport(), SaleImport("2;SKD1;1;52;PUB;TOP3" & vbCrLf),
+         DefineImport(3, EImportType.EITClient, EDataOperation.EDOInsert, "900000018;Simon" & vbCrLf, True, 1, 0, Fields(ERefInfoCode.ERI_CLI_Code, ERefInfoCode.ERI_CLI_Name))))
+      Assert.Equal(Rows, CashStateRows())
+      Assert.Null(ClientName("900000018"))
+   End Sub
+
+   ''' <summary>A refused sale line (a price group that does not exist) rolls back the cash state and the sale before it.</summary>
+   <Fact>
+   Public Sub ARefusedSaleRollsTheCashStateBack()
+      Dim Rows As Integer = CashStateRows()
+      Assert.False(RunImports(False, "", CashStateImport(), SaleImport("2;SKD1;1;52;PUB;TOP4" & vbCrLf & "2;SKD1;1;52;NOPG;TOP5" & vbCrLf)))
+      Assert.Equal(Rows, CashStateRows())
+   End Sub
+
    ''' <summary>A program runs before the import reads its file, and the file is deleted after.</summary>
    <Fact>
    Public Sub TasksRunBeforeAndAfterTheImport()

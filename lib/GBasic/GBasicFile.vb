@@ -10,8 +10,15 @@ Public Class GBasicFile
       Return IO.Path.GetFileNameWithoutExtension(Path.Replace("\"c, "/"c))
    End Function
 
+   ''' <summary>True when the file can be read; otherwise the error tells why.</summary>
    Public Function IsAccessible() As Boolean
-      Return File.Exists(GGBasic.LocalPath(Path))
+      Try
+         File.OpenRead(GGBasic.LocalPath(Path)).Dispose()
+      Catch ex As Exception
+         GBGlobal.GB.Error.SetError(ErrEnumeration.gDEFile, ex.Message)
+         Return False
+      End Try
+      Return True
    End Function
 
    Public Function Copy(ByVal Destination As String, ByVal Overwrite As Boolean) As Boolean

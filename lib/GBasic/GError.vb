@@ -3,9 +3,9 @@ Public Class GError
    Public ErrNumber As Integer
    Public System As String = ""
 
+   ''' <summary>Replaces the error by a new one: its number and the system's text, which is its message too.</summary>
    Public Sub SetError(ByVal number As Integer, ByVal text As String)
-      ErrNumber = number
-      System = text
+      InitWithString(text, ErrNumber:=number)
    End Sub
 
    Public Sub Clear()

@@ -39,11 +39,15 @@ Public Class GGSale
       cs.AccountingDate.Value = AccountingDate.Value
       cs.Stopped.Value = True
       cs.InternalRef.Value = GBasic.GBGlobal.GB.InternalRef()
-      If SCashState Is Nothing AndAlso Not MDB.BeginTransaction() Then Return False
+      Dim Begun As Boolean = SCashState Is Nothing
+      If Begun AndAlso Not MDB.BeginTransaction() Then Return False
+      If Not cs.AddNew(True) Then
+         ' Nothing of the cash state was written: it leaves the transaction to whoever else uses it.
+         If Begun Then MDB.EndTransaction(True)
+         Return False
+      End If
       SCashState = cs
-      If cs.AddNew(True) Then Return True
-      DisconnectSCashState()
-      Return False
+      Return True
    End Function
 
    ''' <summary>The journal file of the connected cash state.</summary>

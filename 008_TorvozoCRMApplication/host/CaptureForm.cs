@@ -43,9 +43,9 @@ namespace Torvozo.CashDeskHost
             OrderOperationView operation = new OrderOperationView();
             operation.StringRepresentation = _product.Text;
             operation.ProductType = (OrderOperationProductTypeEnum)_type.SelectedItem;
-            operation.Quantity = _quantity.Value;
-            operation.UnitPrice = _price.Value;
-            operation.TaxRate = _taxRate.Value;
+            operation.Quantity = Typed(_quantity);
+            operation.UnitPrice = Typed(_price);
+            operation.TaxRate = Typed(_taxRate);
             operation.CurrencyId = CurrencyServiceManager.MyInstance.GetMainCurrency().Id;
             ValidationView result = OrderServiceManager.MyInstance.AddCapturedOperation(_login, operation, (int)_quantity.Value);
             if (result.Value)
@@ -56,6 +56,18 @@ namespace Torvozo.CashDeskHost
             {
                 MessageBox.Show(result.Message, Text);
             }
+        }
+
+        /// <summary>The number typed in the field: its Value takes the text typed only once the field
+        /// validates it, so the text is taken here, within the field's bounds.</summary>
+        private static decimal Typed(NumericUpDown field)
+        {
+            decimal typed;
+            if (decimal.TryParse(field.Text, out typed))
+            {
+                field.Value = Math.Max(field.Minimum, Math.Min(field.Maximum, typed));
+            }
+            return field.Value;
         }
     }
 }

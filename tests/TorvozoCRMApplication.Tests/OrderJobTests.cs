@@ -184,6 +184,28 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
+        public void Capture_AddsWhatWasTyped()
+        {
+            OrderView order = TestHost.NewOrderWithOperations(_admin, TestHost.NewCustomer(_admin, "Typed").Id);
+            OrderServiceManager.MyInstance.SetCapturedOrder(_admin, order);
+            using (Torvozo.CashDeskHost.CaptureForm capture = new Torvozo.CashDeskHost.CaptureForm(_admin))
+            {
+                capture.Show();
+                System.Windows.Forms.Application.DoEvents();
+                Button add = capture.Controls.OfType<Button>().First(b => b.Text == "Add");
+                foreach (string[] line in new[] { new[] { "Cap", "3", "5" }, new[] { "Pin", "2", "7" } })
+                {
+                    // The keys typed reach the fields' text boxes.
+                    TestHost.Field<TextBox>(capture, "_product").Text = line[0];
+                    TestHost.Field<NumericUpDown>(capture, "_quantity").Controls.OfType<TextBox>().First().Text = line[1];
+                    TestHost.Field<NumericUpDown>(capture, "_price").Controls.OfType<TextBox>().First().Text = line[2];
+                    add.PerformClick();
+                }
+            }
+            Assert.Equal(29m, ((OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, order.Id)).TotalAmount);
+        }
+
+        [Fact]
         public void PaymentSheet_SavesThePaymentOnceItsCustomerAndAmountAreGiven()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "Payer");

@@ -252,11 +252,16 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
-        public void MassOrder_CopiesTheOrderToTheChosenCustomers_AndReportsTheRefusedOnes()
+        public void MassOrder_CopiesTheOrderAndItsTicketsToTheChosenCustomers_AndReportsTheRefusedOnes()
         {
             B2CCustomerView owner = TestHost.NewCustomer(_admin, "Massowner");
             B2CCustomerView second = TestHost.NewCustomer(_admin, "Masssecond");
             OrderView stored = TestHost.NewOrderWithOperations(_admin, owner.Id, 7m);
+            OrderOperationView[] checkedTickets = OrderServiceManager.MyInstance.GetOrderOperations(_admin, stored);
+            checkedTickets[0].Items[0].ConformityStatus = OrderConformityStatusEnum.Checked;
+            OrderServiceManager.MyInstance.UpdateOrderOperations(_admin, stored, checkedTickets);
+            stored.ConformityStatus = OrderConformityStatusEnum.Checked;
+            OrderServiceManager.MyInstance.UpdateObject(_admin, stored);
             using (TestHost host = new TestHost())
             using (OrderObjectPadWindowManager pad = new OrderObjectPadWindowManager(_admin))
             {
@@ -288,6 +293,10 @@ namespace Torvozo.CRMApplication.Tests
                 OrderView copy = (OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, (string)pad.MassOrderIds[0]);
                 Assert.Equal(second.Id, copy.B2CCustomerId);
                 Assert.Equal(7m, copy.TotalAmount);
+                Assert.Equal(OrderConformityStatusEnum.Unchecked, copy.ConformityStatus);
+                OrderOperationItemView ticket = OrderServiceManager.MyInstance.GetOrderOperations(_admin, copy)[0].Items[0];
+                Assert.Equal(second.Id, ticket.B2CCustomerId);
+                Assert.Equal(OrderConformityStatusEnum.Unchecked, ticket.ConformityStatus);
                 Assert.Equal("Mass order errors", reportTitle);
             }
         }

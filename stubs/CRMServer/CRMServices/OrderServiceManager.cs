@@ -136,8 +136,16 @@ namespace Torvozo.CRMServices
                 OrderView stored = Stored<OrderView>(order.Id);
                 stored.InternalReference = (order.IsQuote ? "Q" : "O") + order.Id.Substring(RightPrefix.Length + 1);
                 stored.Status = OrderStatusEnum.Pending;
+                stored.ConformityStatus = OrderConformityStatusEnum.Unchecked;
+                stored.RejectionReasonId = null;
                 stored.StringRepresentation = Represent(stored);
-                SetOperations(stored, CopyOperations(view.Id));
+                OrderOperationView[] operations = CopyOperations(view.Id);
+                foreach (OrderOperationItemView item in operations.SelectMany(o => o.Items ?? new OrderOperationItemView[0]))
+                {
+                    item.ConformityStatus = OrderConformityStatusEnum.Unchecked;
+                    item.RejectionReasonId = null;
+                }
+                SetOperations(stored, operations);
                 return stored.Copy();
             }
             return copy;
@@ -289,6 +297,10 @@ namespace Torvozo.CRMServices
                 foreach (OrderOperationView operation in _operations[stored.Id])
                 {
                     operation.B2CCustomerId = customer.Id;
+                    foreach (OrderOperationItemView item in operation.Items ?? new OrderOperationItemView[0])
+                    {
+                        item.B2CCustomerId = customer.Id;
+                    }
                 }
                 stored.StringRepresentation = Represent(stored);
                 created.Add((OrderView)stored.Copy());

@@ -48,6 +48,19 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
+        public void OrderPad_ACashiersCancelOfANewOrderLeavesNothing()
+        {
+            using (TestHost host = new TestHost())
+            using (OrderObjectPadWindowManager pad = new OrderObjectPadWindowManager(TestHost.Login("cashier")))
+            {
+                int orders = pad.GetObjects().Length;
+                Assert.Null(pad.CreateObject(typeof(Order)));
+                Assert.Empty(host.Messages);
+                Assert.Equal(orders, pad.GetObjects().Length);
+            }
+        }
+
+        [Fact]
         public void OrderPads_ShowTheirOwnOrders()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "Pads");

@@ -118,8 +118,8 @@ namespace Torvozo.Application
             return storable != null && ShowPropertySheet(storable, id);
         }
 
-        /// <summary>Creates an object of the type and shows its sheet; an object whose sheet is
-        /// cancelled is deleted again. Returns the new object's id, or null.</summary>
+        /// <summary>Creates an object of the type and shows its sheet; the service drops an object
+        /// whose sheet is cancelled before it was saved. Returns the new object's id, or null.</summary>
         public object CreateObject(Type objectType)
         {
             IStorableObject storable = AddNewObject(objectType);
@@ -129,7 +129,7 @@ namespace Torvozo.Application
             }
             if (!ShowPropertySheet(storable, storable.UniqueId))
             {
-                storable.Delete();
+                Service.DropNewObject(Login, storable.UniqueId.ToString());
                 return null;
             }
             return storable.UniqueId;
@@ -159,7 +159,8 @@ namespace Torvozo.Application
                 if (display != null)
                 {
                     window.TitleIcon = display.Icon;
-                    window.TitleText = display.SingularText + " " + storable;
+                    string text = storable.ToString();
+                    window.TitleText = text.StartsWith(display.SingularText + " ") ? text : display.SingularText + " " + text;
                     window.DefinitionImage = display.Image;
                     window.DefinitionText = display.GlossaryDefinition;
                 }

@@ -93,7 +93,7 @@ namespace Torvozo.CRMServices
             order.ExpiryDate = DateTime.Today.AddMonths(1);
             order.DeliveryMode = OrderDeliveryModeEnum.Undefined;
             order.StringRepresentation = Represent(order);
-            Store(order);
+            StoreNew(order);
             return (OrderView)order.Copy();
         }
 
@@ -123,7 +123,7 @@ namespace Torvozo.CRMServices
             payment.ValidityEndDate = DateTime.Today.AddYears(1);
             payment.CurrencyId = CurrencyServiceManager.MyInstance.GetMainCurrency().Id;
             payment.StringRepresentation = Represent(payment);
-            Store(payment);
+            StoreNew(payment);
             return (OrderPaymentView)payment.Copy();
         }
 
@@ -175,6 +175,15 @@ namespace Torvozo.CRMServices
                 _operations.Remove(view.Id);
             }
             return result;
+        }
+
+        public override void DropNewObject(LoginView login, string id)
+        {
+            base.DropNewObject(login, id);
+            if (Stored<BaseView>(id) == null)
+            {
+                _operations.Remove(id);
+            }
         }
 
         /// <summary>The rights of the login on an order: the login's right "Order.<function>", and
@@ -367,10 +376,11 @@ namespace Torvozo.CRMServices
             return ServerData.List(list.ToString());
         }
 
-        /// <summary>Nothing is hidden from the order sheet.</summary>
+        /// <summary>The order's conformity is no field of the sheet: it is set with the conformity
+        /// buttons, which offer it on the order node while the field is hidden.</summary>
         public AvailableProperties4OrderWindow GetHiddenProperties(LoginView login, OrderView order)
         {
-            return AvailableProperties4OrderWindow.None;
+            return AvailableProperties4OrderWindow.ConformityStatus;
         }
 
         /// <summary>Everything but the comment is locked once an order is no longer pending, and

@@ -10,6 +10,7 @@ namespace Torvozo.Services
     public abstract class ObjectPadServiceManager
     {
         private readonly Dictionary<string, BaseView> _store = new Dictionary<string, BaseView>();
+        private readonly HashSet<string> _new = new HashSet<string>();
         private int _lastId;
 
         /// <summary>Prefix of the right names of this service ("Order" gives "Order.Create").</summary>
@@ -34,6 +35,13 @@ namespace Torvozo.Services
         protected internal void Store(BaseView view)
         {
             _store[view.Id] = view;
+        }
+
+        /// <summary>Stores a view just created: it stays new until UpdateObject stores it.</summary>
+        protected internal void StoreNew(BaseView view)
+        {
+            Store(view);
+            _new.Add(view.Id);
         }
 
         public virtual BaseView GetFullView(LoginView login, string id)
@@ -92,6 +100,7 @@ namespace Torvozo.Services
                 BaseView stored = view.Copy();
                 stored.StringRepresentation = Represent(stored);
                 _store[view.Id] = stored;
+                _new.Remove(view.Id);
             }
             return valid;
         }
@@ -121,6 +130,16 @@ namespace Torvozo.Services
             return new ValidationView(true);
         }
 
+        /// <summary>Drops an object that was created and never stored by UpdateObject (its sheet was
+        /// cancelled): nothing saved is lost, so no right is asked.</summary>
+        public virtual void DropNewObject(LoginView login, string id)
+        {
+            if (id != null && _new.Remove(id))
+            {
+                _store.Remove(id);
+            }
+        }
+
         /// <summary>Stores a copy of the view under a new id and returns it.</summary>
         public virtual BaseView DuplicateObject(LoginView login, BaseView view)
         {
@@ -140,7 +159,7 @@ namespace Torvozo.Services
         {
             view.Id = NewId();
             view.StringRepresentation = Represent(view);
-            Store(view);
+            StoreNew(view);
             return (T)view.Copy();
         }
     }

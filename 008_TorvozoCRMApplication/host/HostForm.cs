@@ -2,6 +2,7 @@
 // message box that they ask of their host.
 using System;
 using System.Windows.Forms;
+using Torvozo.Application;
 using Torvozo.CRMApplication;
 using Torvozo.CRMServices;
 using Torvozo.Services;
@@ -33,8 +34,8 @@ namespace Torvozo.CashDeskHost
             orders.DropDownItems.Add("Orders of a customer", null, delegate { OpenCustomerOrders(); });
             orders.DropDownItems.Add("Pending orders", null, delegate { OpenOrderPad(new PendingOrderObjectPadWindowManager(_login)); });
             orders.DropDownItems.Add("Pending orders due within 7 days", null, delegate { OpenOrderPad(new PendingOrderObjectPadWindowManager(_login, TimeSpan.FromDays(7))); });
-            orders.DropDownItems.Add("Produced orders", null, delegate { Open(new ProducedOrderObjectPadWindowManager(_login)); });
-            orders.DropDownItems.Add("Letters and labels", null, delegate { Open(new LabelsOrderObjectPadWindowManager(_login)); });
+            orders.DropDownItems.Add("Produced orders", null, delegate { OpenOrderPad(new ProducedOrderObjectPadWindowManager(_login)); });
+            orders.DropDownItems.Add("Letters and labels", null, delegate { OpenOrderPad(new LabelsOrderObjectPadWindowManager(_login)); });
             orders.DropDownItems.Add("Letter configuration", null, delegate { OpenLetterConfiguration(); });
             menu.Items.Add(customers);
             menu.Items.Add(orders);
@@ -51,18 +52,63 @@ namespace Torvozo.CashDeskHost
             }
         }
 
-        /// <summary>Opens an order pad; an order handed over for capture is captured when it closes.</summary>
-        private void OpenOrderPad(OrderObjectPadWindowManager pad)
+        /// <summary>Opens an order pad, then does the cash desk's part for what was done in it.</summary>
+        private void OpenOrderPad(BasicOrderObjectPadWindowManager pad)
         {
             using (pad)
             {
                 ShowWindow(new SecondaryWindowEventArgs(pad, null));
-                if (pad.CapturingOrderId != null)
+                TakeOver(this, _login, pad);
+            }
+        }
+
+        /// <summary>
+        /// The cash desk's part once an order pad is closed: an order that its sheet handed over is
+        /// captured (one added in the produced orders is produced once captured: sold at the desk).
+        /// Else what the user accepted: "Deliver" delivers the selected produced orders, "Edit this
+        /// order" takes the order into the capture (then produces it when the pad's acceptance was
+        /// "Produce reservations"), and "Produce reservations" on several orders produces them.
+        /// Orders copied to several customers are left as they are.
+        /// </summary>
+        internal static void TakeOver(IWin32Window owner, LoginView login, BasicOrderObjectPadWindowManager pad)
+        {
+            OrderServiceManager orders = OrderServiceManager.MyInstance;
+            OrderObjectPadWindowManager orderPad = pad as OrderObjectPadWindowManager;
+            OrderView captured = orders.GetCapturedOrder(login);
+            bool produce = captured != null && pad is ProducedOrderObjectPadWindowManager;
+            if (captured == null && pad.DialogResult == DialogResult.OK && pad.SelectedIds.Length > 0 && (orderPad == null || orderPad.MassOrderIds == null))
+            {
+                OrderView chosen = orders.GetFullView(login, (string)pad.SelectedIds[0]) as OrderView;
+                if (pad is ProducedOrderObjectPadWindowManager)
                 {
-                    using (CaptureForm capture = new CaptureForm(_login))
+                    foreach (object id in pad.SelectedIds)
                     {
-                        capture.ShowDialog(this);
+                        HelperClass.ShowValidationViewMessage(pad, orders.DeliverOrder(login, (string)id));
                     }
+                }
+                else if (orderPad != null && pad.SelectedIds.Length == 1 && chosen != null)
+                {
+                    HelperClass.ShowValidationViewMessage(pad, orders.SetCapturedOrder(login, chosen));
+                    captured = orders.GetCapturedOrder(login);
+                    produce = pad is PendingOrderObjectPadWindowManager;
+                }
+                else if (pad is PendingOrderObjectPadWindowManager)
+                {
+                    foreach (object id in pad.SelectedIds)
+                    {
+                        HelperClass.ShowValidationViewMessage(pad, orders.ProduceOrder(login, (string)id));
+                    }
+                }
+            }
+            if (captured != null)
+            {
+                using (CaptureForm capture = new CaptureForm(login))
+                {
+                    capture.ShowDialog(owner);
+                }
+                if (produce)
+                {
+                    HelperClass.ShowValidationViewMessage(pad, orders.ProduceOrder(login, captured.Id));
                 }
             }
         }

@@ -91,6 +91,37 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
+        public void CashDesk_ProducesTheAcceptedPendingOrders_ListedAsProduced_ThenDeliversThem()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Producer");
+            OrderView first = TestHost.NewOrderWithOperations(_admin, customer.Id, 4m);
+            OrderView second = TestHost.NewOrderWithOperations(_admin, customer.Id, 6m);
+            ShortView buyer = B2CCustomerServiceManager.MyInstance.GetShortView(_admin, customer.Id);
+            using (TestHost host = new TestHost())
+            {
+                using (PendingOrderObjectPadWindowManager pending = new PendingOrderObjectPadWindowManager(_admin))
+                {
+                    pending.SelectedIds = new object[] { first.Id, second.Id };
+                    pending.DialogResult = DialogResult.OK;
+                    Assert.True(pending.FinishProcess());
+                    Torvozo.CashDeskHost.HostForm.TakeOver(null, _admin, pending);
+                }
+                using (ProducedOrderObjectPadWindowManager produced = new ProducedOrderObjectPadWindowManager(_admin))
+                {
+                    Assert.Equal(new object[] { first.Id, second.Id }, produced.GetObjects().Select(o => o.Key).Where(id => id.Equals(first.Id) || id.Equals(second.Id)).ToArray());
+                    Assert.Equal(2, B2CCustomerServiceManager.MyInstance.GetSaleHistoryReport(_admin, buyer).Data.Rows.Count);
+                    produced.SelectedIds = new object[] { first.Id };
+                    produced.DialogResult = DialogResult.OK;
+                    Assert.True(produced.FinishProcess());
+                    Torvozo.CashDeskHost.HostForm.TakeOver(null, _admin, produced);
+                }
+                Assert.Empty(host.Messages);
+            }
+            Assert.Equal(OrderStatusEnum.Delivered, ((OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, first.Id)).Status);
+            Assert.Equal(1, B2CCustomerServiceManager.MyInstance.GetMilesHistoryReport(_admin, buyer).Data.Rows.Count);
+        }
+
+        [Fact]
         public void OrderPad_OpensTheSheetOfTheChosenOrder_AndSavesItsEdits()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "Open");

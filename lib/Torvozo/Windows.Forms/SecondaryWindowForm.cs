@@ -118,14 +118,25 @@ namespace TorvoZo.Windows.Forms
             }
         }
 
-        /// <summary>A window that its content closes with OK finishes its manager's process too.</summary>
+        private bool _jobDoneInOwnedWindow;
+
+        /// <summary>A window that its content closes with OK finishes its manager's process too; not
+        /// its owner when that content closes it as well, as the job was done in the window.</summary>
         protected override void OnFormClosing(FormClosingEventArgs e)
         {
             if (DialogResult == DialogResult.OK && !_finished)
             {
                 _finished = true;
                 Manager.DialogResult = DialogResult.OK;
-                Manager.FinishProcess();
+                SecondaryWindowForm owner = Owner as SecondaryWindowForm;
+                if (owner != null)
+                {
+                    owner._jobDoneInOwnedWindow = true;
+                }
+                if (!_jobDoneInOwnedWindow)
+                {
+                    Manager.FinishProcess();
+                }
             }
             base.OnFormClosing(e);
         }

@@ -272,6 +272,39 @@ namespace Torvozo.CRMServices
             _capturedOrderIds.Remove(login.UserName);
         }
 
+        /// <summary>The cash desk has produced the order's reservations: its tickets are issued and
+        /// the sale is recorded, so the pending order becomes produced.</summary>
+        public ValidationView ProduceOrder(LoginView login, string orderId)
+        {
+            return ChangeStatus(login, orderId, OrderStatusEnum.Pending, OrderStatusEnum.Produced);
+        }
+
+        /// <summary>The cash desk has handed the produced order over: it becomes delivered.</summary>
+        public ValidationView DeliverOrder(LoginView login, string orderId)
+        {
+            return ChangeStatus(login, orderId, OrderStatusEnum.Produced, OrderStatusEnum.Delivered);
+        }
+
+        private ValidationView ChangeStatus(LoginView login, string orderId, OrderStatusEnum from, OrderStatusEnum to)
+        {
+            ValidationView right = GetObjectRight(login, null, ObjectFunctionEnum.Update);
+            if (!right.Value)
+            {
+                return right;
+            }
+            OrderView stored = Stored<OrderView>(orderId);
+            if (stored == null || stored.IsQuote || stored.Status != from)
+            {
+                return new ValidationView(false, (stored == null ? orderId : stored.InternalReference) + " is no " + from.ToString().ToLowerInvariant() + " order.");
+            }
+            stored.Status = to;
+            if (to == OrderStatusEnum.Produced)
+            {
+                stored.IssuingDate = DateTime.Now;
+            }
+            return right;
+        }
+
         /// <summary>A mass order copies an order with operations to several customers.</summary>
         public ValidationView ValidateMassOrder(LoginView login, OrderView order)
         {

@@ -48,6 +48,19 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
+        public void OrderPad_ACashiersCancelOfANewOrderLeavesNothing()
+        {
+            using (TestHost host = new TestHost())
+            using (OrderObjectPadWindowManager pad = new OrderObjectPadWindowManager(TestHost.Login("cashier")))
+            {
+                int orders = pad.GetObjects().Length;
+                Assert.Null(pad.CreateObject(typeof(Order)));
+                Assert.Empty(host.Messages);
+                Assert.Equal(orders, pad.GetObjects().Length);
+            }
+        }
+
+        [Fact]
         public void OrderPads_ShowTheirOwnOrders()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "Pads");
@@ -75,6 +88,37 @@ namespace Torvozo.CRMApplication.Tests
                 Assert.Contains(produced.Id, producedOrders);
                 Assert.DoesNotContain(pending.Id, producedOrders);
             }
+        }
+
+        [Fact]
+        public void CashDesk_ProducesTheAcceptedPendingOrders_ListedAsProduced_ThenDeliversThem()
+        {
+            B2CCustomerView customer = TestHost.NewCustomer(_admin, "Producer");
+            OrderView first = TestHost.NewOrderWithOperations(_admin, customer.Id, 4m);
+            OrderView second = TestHost.NewOrderWithOperations(_admin, customer.Id, 6m);
+            ShortView buyer = B2CCustomerServiceManager.MyInstance.GetShortView(_admin, customer.Id);
+            using (TestHost host = new TestHost())
+            {
+                using (PendingOrderObjectPadWindowManager pending = new PendingOrderObjectPadWindowManager(_admin))
+                {
+                    pending.SelectedIds = new object[] { first.Id, second.Id };
+                    pending.DialogResult = DialogResult.OK;
+                    Assert.True(pending.FinishProcess());
+                    Torvozo.CashDeskHost.HostForm.TakeOver(null, _admin, pending);
+                }
+                using (ProducedOrderObjectPadWindowManager produced = new ProducedOrderObjectPadWindowManager(_admin))
+                {
+                    Assert.Equal(new object[] { first.Id, second.Id }, produced.GetObjects().Select(o => o.Key).Where(id => id.Equals(first.Id) || id.Equals(second.Id)).ToArray());
+                    Assert.Equal(2, B2CCustomerServiceManager.MyInstance.GetSaleHistoryReport(_admin, buyer).Data.Rows.Count);
+                    produced.SelectedIds = new object[] { first.Id };
+                    produced.DialogResult = DialogResult.OK;
+                    Assert.True(produced.FinishProcess());
+                    Torvozo.CashDeskHost.HostForm.TakeOver(null, _admin, produced);
+                }
+                Assert.Empty(host.Messages);
+            }
+            Assert.Equal(OrderStatusEnum.Delivered, ((OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, first.Id)).Status);
+            Assert.Equal(1, B2CCustomerServiceManager.MyInstance.GetMilesHistoryReport(_admin, buyer).Data.Rows.Count);
         }
 
         [Fact]
@@ -184,6 +228,28 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
+        public void Capture_AddsWhatWasTyped()
+        {
+            OrderView order = TestHost.NewOrderWithOperations(_admin, TestHost.NewCustomer(_admin, "Typed").Id);
+            OrderServiceManager.MyInstance.SetCapturedOrder(_admin, order);
+            using (Torvozo.CashDeskHost.CaptureForm capture = new Torvozo.CashDeskHost.CaptureForm(_admin))
+            {
+                capture.Show();
+                System.Windows.Forms.Application.DoEvents();
+                Button add = capture.Controls.OfType<Button>().First(b => b.Text == "Add");
+                foreach (string[] line in new[] { new[] { "Cap", "3", "5" }, new[] { "Pin", "2", "7" } })
+                {
+                    // The keys typed reach the fields' text boxes.
+                    TestHost.Field<TextBox>(capture, "_product").Text = line[0];
+                    TestHost.Field<NumericUpDown>(capture, "_quantity").Controls.OfType<TextBox>().First().Text = line[1];
+                    TestHost.Field<NumericUpDown>(capture, "_price").Controls.OfType<TextBox>().First().Text = line[2];
+                    add.PerformClick();
+                }
+            }
+            Assert.Equal(29m, ((OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, order.Id)).TotalAmount);
+        }
+
+        [Fact]
         public void PaymentSheet_SavesThePaymentOnceItsCustomerAndAmountAreGiven()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "Payer");
@@ -230,11 +296,16 @@ namespace Torvozo.CRMApplication.Tests
         }
 
         [Fact]
-        public void MassOrder_CopiesTheOrderToTheChosenCustomers_AndReportsTheRefusedOnes()
+        public void MassOrder_CopiesTheOrderAndItsTicketsToTheChosenCustomers_AndReportsTheRefusedOnes()
         {
             B2CCustomerView owner = TestHost.NewCustomer(_admin, "Massowner");
             B2CCustomerView second = TestHost.NewCustomer(_admin, "Masssecond");
             OrderView stored = TestHost.NewOrderWithOperations(_admin, owner.Id, 7m);
+            OrderOperationView[] checkedTickets = OrderServiceManager.MyInstance.GetOrderOperations(_admin, stored);
+            checkedTickets[0].Items[0].ConformityStatus = OrderConformityStatusEnum.Checked;
+            OrderServiceManager.MyInstance.UpdateOrderOperations(_admin, stored, checkedTickets);
+            stored.ConformityStatus = OrderConformityStatusEnum.Checked;
+            OrderServiceManager.MyInstance.UpdateObject(_admin, stored);
             using (TestHost host = new TestHost())
             using (OrderObjectPadWindowManager pad = new OrderObjectPadWindowManager(_admin))
             {
@@ -266,6 +337,10 @@ namespace Torvozo.CRMApplication.Tests
                 OrderView copy = (OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, (string)pad.MassOrderIds[0]);
                 Assert.Equal(second.Id, copy.B2CCustomerId);
                 Assert.Equal(7m, copy.TotalAmount);
+                Assert.Equal(OrderConformityStatusEnum.Unchecked, copy.ConformityStatus);
+                OrderOperationItemView ticket = OrderServiceManager.MyInstance.GetOrderOperations(_admin, copy)[0].Items[0];
+                Assert.Equal(second.Id, ticket.B2CCustomerId);
+                Assert.Equal(OrderConformityStatusEnum.Unchecked, ticket.ConformityStatus);
                 Assert.Equal("Mass order errors", reportTitle);
             }
         }

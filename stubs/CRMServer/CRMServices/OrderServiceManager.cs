@@ -93,7 +93,7 @@ namespace Torvozo.CRMServices
             order.ExpiryDate = DateTime.Today.AddMonths(1);
             order.DeliveryMode = OrderDeliveryModeEnum.Undefined;
             order.StringRepresentation = Represent(order);
-            Store(order);
+            StoreNew(order);
             return (OrderView)order.Copy();
         }
 
@@ -123,7 +123,7 @@ namespace Torvozo.CRMServices
             payment.ValidityEndDate = DateTime.Today.AddYears(1);
             payment.CurrencyId = CurrencyServiceManager.MyInstance.GetMainCurrency().Id;
             payment.StringRepresentation = Represent(payment);
-            Store(payment);
+            StoreNew(payment);
             return (OrderPaymentView)payment.Copy();
         }
 
@@ -136,8 +136,16 @@ namespace Torvozo.CRMServices
                 OrderView stored = Stored<OrderView>(order.Id);
                 stored.InternalReference = (order.IsQuote ? "Q" : "O") + order.Id.Substring(RightPrefix.Length + 1);
                 stored.Status = OrderStatusEnum.Pending;
+                stored.ConformityStatus = OrderConformityStatusEnum.Unchecked;
+                stored.RejectionReasonId = null;
                 stored.StringRepresentation = Represent(stored);
-                SetOperations(stored, CopyOperations(view.Id));
+                OrderOperationView[] operations = CopyOperations(view.Id);
+                foreach (OrderOperationItemView item in operations.SelectMany(o => o.Items ?? new OrderOperationItemView[0]))
+                {
+                    item.ConformityStatus = OrderConformityStatusEnum.Unchecked;
+                    item.RejectionReasonId = null;
+                }
+                SetOperations(stored, operations);
                 return stored.Copy();
             }
             return copy;
@@ -167,6 +175,15 @@ namespace Torvozo.CRMServices
                 _operations.Remove(view.Id);
             }
             return result;
+        }
+
+        public override void DropNewObject(LoginView login, string id)
+        {
+            base.DropNewObject(login, id);
+            if (Stored<BaseView>(id) == null)
+            {
+                _operations.Remove(id);
+            }
         }
 
         /// <summary>The rights of the login on an order: the login's right "Order.<function>", and
@@ -255,6 +272,39 @@ namespace Torvozo.CRMServices
             _capturedOrderIds.Remove(login.UserName);
         }
 
+        /// <summary>The cash desk has produced the order's reservations: its tickets are issued and
+        /// the sale is recorded, so the pending order becomes produced.</summary>
+        public ValidationView ProduceOrder(LoginView login, string orderId)
+        {
+            return ChangeStatus(login, orderId, OrderStatusEnum.Pending, OrderStatusEnum.Produced);
+        }
+
+        /// <summary>The cash desk has handed the produced order over: it becomes delivered.</summary>
+        public ValidationView DeliverOrder(LoginView login, string orderId)
+        {
+            return ChangeStatus(login, orderId, OrderStatusEnum.Produced, OrderStatusEnum.Delivered);
+        }
+
+        private ValidationView ChangeStatus(LoginView login, string orderId, OrderStatusEnum from, OrderStatusEnum to)
+        {
+            ValidationView right = GetObjectRight(login, null, ObjectFunctionEnum.Update);
+            if (!right.Value)
+            {
+                return right;
+            }
+            OrderView stored = Stored<OrderView>(orderId);
+            if (stored == null || stored.IsQuote || stored.Status != from)
+            {
+                return new ValidationView(false, (stored == null ? orderId : stored.InternalReference) + " is no " + from.ToString().ToLowerInvariant() + " order.");
+            }
+            stored.Status = to;
+            if (to == OrderStatusEnum.Produced)
+            {
+                stored.IssuingDate = DateTime.Now;
+            }
+            return right;
+        }
+
         /// <summary>A mass order copies an order with operations to several customers.</summary>
         public ValidationView ValidateMassOrder(LoginView login, OrderView order)
         {
@@ -289,6 +339,10 @@ namespace Torvozo.CRMServices
                 foreach (OrderOperationView operation in _operations[stored.Id])
                 {
                     operation.B2CCustomerId = customer.Id;
+                    foreach (OrderOperationItemView item in operation.Items ?? new OrderOperationItemView[0])
+                    {
+                        item.B2CCustomerId = customer.Id;
+                    }
                 }
                 stored.StringRepresentation = Represent(stored);
                 created.Add((OrderView)stored.Copy());
@@ -355,10 +409,11 @@ namespace Torvozo.CRMServices
             return ServerData.List(list.ToString());
         }
 
-        /// <summary>Nothing is hidden from the order sheet.</summary>
+        /// <summary>The order's conformity is no field of the sheet: it is set with the conformity
+        /// buttons, which offer it on the order node while the field is hidden.</summary>
         public AvailableProperties4OrderWindow GetHiddenProperties(LoginView login, OrderView order)
         {
-            return AvailableProperties4OrderWindow.None;
+            return AvailableProperties4OrderWindow.ConformityStatus;
         }
 
         /// <summary>Everything but the comment is locked once an order is no longer pending, and

@@ -46,8 +46,7 @@ namespace Torvozo.CRMApplication.Tests
         public void CustomerList_FromTheHost_ShowsTheServersCustomers()
         {
             B2CCustomerView customer = TestHost.NewCustomer(_admin, "Listed");
-            Type hostForm = System.Reflection.Assembly.Load("CashDeskHost").GetType("Torvozo.CashDeskHost.HostForm");
-            using (B2CCustomerListWindowManager list = (B2CCustomerListWindowManager)hostForm.GetMethod("CustomerList", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).Invoke(null, new object[] { _admin }))
+            using (B2CCustomerListWindowManager list = Torvozo.CashDeskHost.HostForm.CustomerList(_admin))
             using (ListBox shown = (ListBox)list.GetContentControl())
             {
                 Assert.Contains(shown.Items.Cast<object>(), i => i.ToString() == customer.StringRepresentation);

@@ -158,6 +158,8 @@ Module GWGlobal
       Next Worker
     End If
     If Not fMakeDir Then
+      ' A cash state that the failed run left connected (line atomicity ends no transaction) is rolled back.
+      GSaleGSLGlobal_definst.GSL.DisconnectSCashState()
       Batch.TraceError(0)
     End If
 

@@ -69,13 +69,16 @@ Public Class RunTests
    End Function
 
    ''' <summary>Batch TRB running the imports in order, with the batch's atomicity.</summary>
+   ''' <summary>The atomicity of the batches that RunImports runs.</summary>
+   Private Shared Atomicity As EAtomicity = EAtomicity.EABatch
+
    Private Shared Function RunImports(ByVal Simulation As Boolean, ByVal Culture As String, ByVal ParamArray ImportList() As GImport) As Boolean
       Dim Batch As New GBatch
       GGlobal.MDB.ExecuteQuery("DELETE FROM Batch WHERE Code='TRB'")
       GGlobal.MDB.ExecuteQuery("DELETE FROM BatchImport WHERE Batch_Code='TRB'")
       Batch.CompanyCode.Value = "01"
       Batch.Code.Value = "TRB"
-      Batch.Atomicity = EAtomicity.EABatch
+      Batch.Atomicity = Atomicity
       Batch.AllowAutomatic.Value = True
       Batch.Simulation.Value = Simulation
       Batch.CultureName.Value = Culture
@@ -306,11 +309,20 @@ Public Class RunTests
       Assert.Null(ClientName("900000018"))
    End Sub
 
-   ''' <summary>A refused sale line (a price group that does not exist) rolls back the cash state and the sale before it.</summary>
+   ''' <summary>A refused sale line (a price group that does not exist) rolls back the cash state and the sale before it,
+   ''' under batch atomicity and under line atomicity (where the failed run ends no worker's transaction).</summary>
    <Fact>
    Public Sub ARefusedSaleRollsTheCashStateBack()
       Dim Rows As Integer = CashStateRows()
       Assert.False(RunImports(False, "", CashStateImport(), SaleImport("2;SKD1;1;52;PUB;TOP4" & vbCrLf & "2;SKD1;1;52;NOPG;TOP5" & vbCrLf)))
+      Assert.Equal(Rows, CashStateRows())
+      Atomicity = EAtomicity.EALine
+      Try
+         Assert.False(RunImports(False, "", CashStateImport(), SaleImport("2;SKD1;1;52;PUB;TOP6" & vbCrLf & "2;SKD1;1;52;NOPG;TOP7" & vbCrLf)))
+      Finally
+         Atomicity = EAtomicity.EABatch
+      End Try
+      Assert.False(GSale.GSLGlobal.GSL.IsSCashStateConnected())
       Assert.Equal(Rows, CashStateRows())
    End Sub
 

@@ -379,7 +379,7 @@ namespace Torvozo.CRMApplication
                                 {
                                     familyFounded = true;
                                     SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
-                                    SelectedB2CCustomerId = familyMembers[0].Id;
+                                    SelectedB2CCustomerId = currentMember.Id;
                                     break;
                                 }
                             }
@@ -396,7 +396,7 @@ namespace Torvozo.CRMApplication
                                     if (currentMember.ContactType == B2CCustomerContactTypeEnum.Client)
                                     {
                                         SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
-                                        SelectedB2CCustomerId = familyMembers[0].Id;
+                                        SelectedB2CCustomerId = currentMember.Id;
                                         break;
                                     }
                                 }

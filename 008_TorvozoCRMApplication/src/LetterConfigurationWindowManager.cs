@@ -262,6 +262,7 @@ namespace Torvozo.CRMApplication
 			_letterConfiguration.ProduceNonconformityLetter = ProduceNonconformityLetter;
 			_letterConfiguration.NonconformityLetterTemplate = NonconformityLetterTemplate;
 			_letterConfiguration.ProduceNonconformityLabel = ProduceNonconformityLabel;
+			_letterConfiguration.ProduceNonConformityMail = ProduceNonconformityMail;
 			_letterConfiguration.NonConformityMailTemplate = NonconformityMailTemplate;
 			_letterConfiguration.NonConformityMailSubject = NonconformityMailSubject;
 			_letterConfiguration.LabelPrinter = LabelPrinter;

@@ -395,8 +395,10 @@ namespace Torvozo.CRMApplication.Tests
                 Assert.Contains(host.Messages, m => m.Contains("Nowhere"));
 
                 window.LetterPrinter = "LetterPrinter";
+                window.ProduceNonconformityMail = true;
                 Assert.Equal(LetterConfigurationValidityEnum.LetterConfigurationIsValid, window.IsLetterConfigurationValid());
                 Assert.Equal("LetterPrinter", configuration.LetterPrinter);
+                Assert.True(configuration.ProduceNonConformityMail);
             }
         }
     }

@@ -696,6 +696,7 @@ namespace Torvozo.CRMApplication
             orderView.StringRepresentation = order.ToString();
             orderView.Town = order.Town;
             orderView.TotalAmount = order.TotalAmount;
+            orderView.ExpiryDate = order.ExpiryDate;
             orderView.Voucher = order.Voucher;
             orderView.ZipCode = order.ZipCode;            
             orderView.DeliveryContactId = order.DeliveryContactId;

@@ -510,10 +510,13 @@ namespace Torvozo.CRMApplication
             // Base disposal runs after all of the sheet's own cleanup.
             base.Dispose(disposing);
            
-            // A full collection is forced and pending finalizers are waited for, so objects
+            // On an explicit Dispose, a full collection is forced and pending finalizers are waited for, so objects
             // released above are finalized before Dispose returns. This blocks the calling thread.
-            System.GC.Collect();
-            System.GC.WaitForPendingFinalizers();
+            if (disposing)
+            {
+                System.GC.Collect();
+                System.GC.WaitForPendingFinalizers();
+            }
 
             #endregion
         }

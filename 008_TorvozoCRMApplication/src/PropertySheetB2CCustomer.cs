@@ -392,11 +392,12 @@ namespace Torvozo.CRMApplication
                     radioButtonSeveralCards.Checked = (radioButtonOneCard.Checked == false);
 
                     // A change in the allowed card quantity changes which properties and card
-                    // actions apply. Both are refreshed, and the filiation bond selection is
-                    // cleared.
+                    // actions apply. Both are refreshed, and on a card quantity change alone the
+                    // filiation bond selection is cleared.
                     UpdatePropertyContext();
                     oneToNRelationCards.UpdateActions();
-                    oneToOneRelationFiliationBond.SelectedObject = null;
+                    if (e.PropertyName == "CardsQuantityAllowed")
+                        oneToOneRelationFiliationBond.SelectedObject = null;
                 }
             }
         }

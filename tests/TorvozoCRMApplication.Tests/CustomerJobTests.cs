@@ -63,12 +63,14 @@ namespace Torvozo.CRMApplication.Tests
             foreach (B2CCustomerView member in new[] { customer, relative })
             {
                 member.FamilyId = family.Id;
+                member.FiliationBondId = "CHILD";
                 B2CCustomerServiceManager.MyInstance.UpdateObject(_admin, member);
             }
             using (TestHost host = new TestHost())
             using (B2CCustomerPropertySheetWindowManager window = OpenCustomer(customer.Id))
             {
                 PropertySheetB2CCustomer sheet = (PropertySheetB2CCustomer)window.PropertySheetControl;
+                Assert.Equal("CHILD", sheet.B2CCustomer.FiliationBondId);
                 TabControl tabs = TestHost.Field<TabControl>(sheet, "tabControl");
                 TestHost.Call(sheet, "tabControl_Selecting", tabs, new TabControlCancelEventArgs(TestHost.Field<TabPage>(sheet, "tabPageOrderHistory"), 0, false, TabControlAction.Selecting));
 

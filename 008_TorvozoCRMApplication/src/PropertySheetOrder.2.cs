@@ -476,6 +476,10 @@ namespace Torvozo.CRMApplication
 						{
 							order.Address3 = Order.Address3;
 						}
+						if (textBoxAddress4.Enabled)
+						{
+							order.Address4 = Order.Address4;
+						}
 						if (oneToOneRelationB2BCustomer.Enabled)
 						{
 							order.B2BCustomerId = Order.B2BCustomerId;

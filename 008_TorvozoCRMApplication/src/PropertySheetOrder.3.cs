@@ -615,6 +615,15 @@ namespace Torvozo.CRMApplication
             Order.Address3 = textBoxAddress3.Text;
         }
 
+        private void textBoxAddress4_TextChanged(object sender, EventArgs e)
+        {
+            if (Order == null)
+            {
+                return;
+            }
+            Order.Address4 = textBoxAddress4.Text;
+        }
+
         private void textBoxZipCode_TextChanged(object sender, EventArgs e)
         {
             if (Order == null)

@@ -133,11 +133,14 @@ namespace Torvozo.CRMApplication.Tests
                 {
                     TextBox comment = TestHost.Field<TextBox>(e.Control, "textBoxComment");
                     comment.Text = "Call before delivery";
+                    TestHost.Field<TextBox>(e.Control, "textBoxAddress4").Text = "Building B";
                     return DialogResult.OK;
                 });
                 Assert.True(pad.OpenObject(stored.Id));
             }
-            Assert.Equal("Call before delivery", ((OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, stored.Id)).Comment);
+            OrderView saved = (OrderView)OrderServiceManager.MyInstance.GetFullView(_admin, stored.Id);
+            Assert.Equal("Call before delivery", saved.Comment);
+            Assert.Equal("Building B", saved.Address4);
         }
 
         [Fact]

@@ -652,7 +652,7 @@ namespace Torvozo.CRMApplication
             // Bound values are saved first so the captured order reflects what is on screen.
             SaveBoundObjects();
             ValidationView validResult = OrderServiceManager.MyInstance.SetCapturedOrder(_login, Order.OrderToOrderView(Order));
-            // A failed validation only shows the message, and the dialogs still close below. The
+            // A failed validation shows the message and leaves the dialogs open. The
             // message is owned by the hosting secondary window when there is one.
             if (validResult != null && !validResult.Value)
             {
@@ -664,6 +664,7 @@ namespace Torvozo.CRMApplication
                 }
 
                 HelperClass.ShowValidationViewMessage(owner, validResult);
+                return;
             }
             // Both this dialog and its owner are closed with OK, handing the captured order on for
             // item editing; this assumes an owner form exists.

@@ -744,7 +744,7 @@ Public Class GMEncodeCancel
         Dim tsp As New GHandShake.GTSProperty
         tsp.TType = vtype
 
-        'According to TF_6056: increment or decrement the permission quantity depending on ticket.NumberOfUnit sign.
+        'Increment or decrement the permission quantity depending on ticket.NumberOfUnit sign.
         tsp.Id = Ticket.NumberOfUnit.ToString("+0;-0")
 
         Permission.AddTSProperty(tsp)

@@ -217,7 +217,6 @@ namespace Torvozo.CRMApplication
 
 			#region Enabled / disabled controls
 
-			// Bugfix: R_ALL.1.A_ALL.CSHD.3.S_RMCECD.TC_CHKM.16
 			// Handling the "ProduceDataExport" property correctly
 			if (e.PropertyName == "ProduceDataExport")
 			{
@@ -274,8 +273,6 @@ namespace Torvozo.CRMApplication
 			// The view is validated while it already holds the edited values; on success they stay
 			// in it, which is how the edit is committed.
 			LetterConfigurationValidationView validation = LetterServiceManager.MyInstance.ValidateLetterConfiguration(_letterConfiguration);
-
-			// BugFix: R_ALL.2.A_ALL.CSHD.3.S_RMCECD.TC_CHMK.016
 
 			if (validation != null && validation.Value != LetterConfigurationValidationValueEnum.OK)
 			{
@@ -342,8 +339,6 @@ namespace Torvozo.CRMApplication
 						return LetterConfigurationValidityEnum.LetterConfigurationIsValid;
 				}
 			}
-
-			// BugFix : R_ALL.2.A_ALL.CSHD.3.S_RMCECD.TC_CHMK.016
 
 			Cursor = myCurrentCursor;
 

@@ -7,8 +7,6 @@ using TransportOptions = TorvoZo.Oss.Devices.Co460.TransportOptions;
 using CodingOptions = TorvoZo.Oss.Devices.Co460.CodingOptions;
 using CardPositions = TorvoZo.Oss.Devices.Co460.CardPositions;
 
-using TP = TorvoZo.Oss.Devices.Co460.TransportPosition;
-
 namespace GDrvCoUnlimited
 {
     class PaperSourceMgr
@@ -18,7 +16,7 @@ namespace GDrvCoUnlimited
         /// One entry per stacker, indexed 0 to 2 by GetStacker; true means the last feed attempt
         /// found it empty.
         /// </summary>
-        private Boolean[] _iSStackerEmpty;
+        private Boolean[] _isStackerEmpty;
         private GGDrvCoUnlimited _driver;
         private Boolean _batchCut;
 
@@ -37,37 +35,37 @@ namespace GDrvCoUnlimited
 
         private void ResetStackerEmpty()
         {
-            Array.Clear(_iSStackerEmpty, 0, _iSStackerEmpty.Length);
+            Array.Clear(_isStackerEmpty, 0, _isStackerEmpty.Length);
         }
 
         /// <summary>
         /// Returns -1 for any position that is not a stacker, and IsStackerEmpty and
         /// SetStackerEmpty would then index out of range.
         /// </summary>
-        static int GetStacker(TP tpos)
+        static int GetStacker(TransportPosition tpos)
         {
             switch (tpos)
             {
-                case TP.Stacker1: return 0;
-                case TP.Stacker2: return 1;
-                case TP.Stacker3: return 2;
+                case TransportPosition.Stacker1: return 0;
+                case TransportPosition.Stacker2: return 1;
+                case TransportPosition.Stacker3: return 2;
                 default: return -1;
             }
         }
 
-        Boolean IsStackerEmpty(TP tpos)
+        Boolean IsStackerEmpty(TransportPosition tpos)
         {
-            return (_iSStackerEmpty[GetStacker(tpos)]);
+            return (_isStackerEmpty[GetStacker(tpos)]);
         }
-        void SetStackerEmpty(TP tpos, Boolean state)
+        void SetStackerEmpty(TransportPosition tpos, Boolean state)
         {
-            _iSStackerEmpty[GetStacker(tpos)] = state;
+            _isStackerEmpty[GetStacker(tpos)] = state;
         }
 
         public PaperSourceMgr(GGDrvCoUnlimited driver, Boolean batchCut)
         {
             _driver = driver;
-            _iSStackerEmpty = new Boolean[3];
+            _isStackerEmpty = new Boolean[3];
             _batchCut = batchCut;
 
         }
@@ -133,13 +131,13 @@ namespace GDrvCoUnlimited
             if (CardPositions.IsTicketInReadPosition(co460.GetCardPositions()))
                 return;
 
-            TransportPosition[] tpos;
-            if ((tpos = GetChainedStacks(paperSource)) != null)
-                GetTicketChainedStacks(tpos, destPos, TransportOptions.NoOptions);
+            TransportPosition[] chainedStacks;
+            if ((chainedStacks = GetChainedStacks(paperSource)) != null)
+                GetTicketChainedStacks(chainedStacks, destPos, TransportOptions.NoOptions);
             else
             {
-                TransportPosition pos0 = SimplePaperSourceToCoder(paperSource);
-                co460.Transport(pos0, destPos, TransportOptions.NoOptions);
+                TransportPosition sourcePos = SimplePaperSourceToCoder(paperSource);
+                co460.Transport(sourcePos, destPos, TransportOptions.NoOptions);
             }
         }
 
@@ -149,39 +147,39 @@ namespace GDrvCoUnlimited
             // Card positions are read once here and reused for both the source choice and the
             // fallback branch.
             CardPositions pos = co460.GetCardPositions();
-            Boolean anteTicket = CardPositions.IsTicketInLeporello1Position(pos);
-            Boolean postTicket = CardPositions.IsTicketInLeporello2Position(pos);
+            Boolean ticketInLeporello1 = CardPositions.IsTicketInLeporello1Position(pos);
+            Boolean ticketInLeporello2 = CardPositions.IsTicketInLeporello2Position(pos);
 
             // With a zero-based order this counts the current ticket, e.g. quantity 5 and order 3
             // give 2 left.
-            int tnum = batchQuantity - batchNumOrder; // how many ticket remain to distribute  ( >= 1)
+            int ticketsRemaining = batchQuantity - batchNumOrder; // how many ticket remain to distribute  ( >= 1)
 
-            TransportPosition pos0;
+            TransportPosition sourcePos;
 
             if (paperSource == GDeclaration.EPaperSource.LeporelloAB)
             {
                 // For the combined A/B feed, a ticket already waiting in position 2 is used only
                 // when position 1 has none.
-                if (anteTicket) pos0 = TransportPosition.Leporello1;
-                else if (postTicket) pos0 = TransportPosition.Leporello2;
-                else pos0 = TransportPosition.Leporello1;
+                if (ticketInLeporello1) sourcePos = TransportPosition.Leporello1;
+                else if (ticketInLeporello2) sourcePos = TransportPosition.Leporello2;
+                else sourcePos = TransportPosition.Leporello1;
             }
             else
-                pos0 = SimplePaperSourceToCoder(paperSource);
+                sourcePos = SimplePaperSourceToCoder(paperSource);
 
             Boolean isSourcePaper = PrinterSource.IsPrinterSourcePaper(paperSource);
             // In optimized mode nothing is moved here; the caller gets the source position and
             // options and does the transport.
             if (optimizeLeporelloBatch && isSourcePaper)
             {
-                _sourcePosition = pos0;
+                _sourcePosition = sourcePos;
 
                 // Without a batch cutter, or for a single ticket, every ticket is cut.
                 if (!_batchCut || batchQuantity == 1)
                     _codingOptions = CodingOptions.ForceCutting;
-                else if (tnum >= 2)
+                else if (ticketsRemaining >= 2)
                     _codingOptions = CodingOptions.None;
-                else if (tnum == 1)
+                else if (ticketsRemaining == 1)
                     _codingOptions = CodingOptions.ForceEject;
                 else
                 {
@@ -195,26 +193,26 @@ namespace GDrvCoUnlimited
 
             }
             else
-                co460.Transport(pos0, destPos, TransportOptions.NoCut);
+                co460.Transport(sourcePos, destPos, TransportOptions.NoCut);
 
 
 
 
         }
 
-        private void GetTicketChainedStacks(TransportPosition[] chaintpos,
+        private void GetTicketChainedStacks(TransportPosition[] chainedStacks,
                                             TransportPosition destPos,
                                             TransportOptions optTransport)
         {
 
             // Starts at the first stacker not marked empty, or at index 0 when all are marked.
-            int firstStacker = FindFirstNonEmptyStacker(chaintpos);
+            int firstStacker = FindFirstNonEmptyStacker(chainedStacks);
 
             int idxStack = firstStacker;
 
             while (true)
             {
-                TransportPosition pos = chaintpos[idxStack];
+                TransportPosition pos = chainedStacks[idxStack];
                 try
                 {
                     co460.Transport(pos, destPos, optTransport);
@@ -227,7 +225,7 @@ namespace GDrvCoUnlimited
                         de.Error == DeviceErrorCode.StackDoubleFeed)
                     {
                         SetStackerEmpty(pos, true);
-                        idxStack = (idxStack + 1) % chaintpos.Length;
+                        idxStack = (idxStack + 1) % chainedStacks.Length;
                         // After a full cycle with no success, the marks are cleared so the next
                         // request tries every stacker again, and the error is passed on.
                         if (idxStack == firstStacker)
@@ -244,11 +242,11 @@ namespace GDrvCoUnlimited
 
         }
 
-        private int FindFirstNonEmptyStacker(TransportPosition[] chaintpos)
+        private int FindFirstNonEmptyStacker(TransportPosition[] chainedStacks)
         {
-            for (int i = 0; i < chaintpos.Length; ++i)
+            for (int i = 0; i < chainedStacks.Length; ++i)
             {
-                TransportPosition pos = chaintpos[i];
+                TransportPosition pos = chainedStacks[i];
                 if (!IsStackerEmpty(pos))
                     return i;
             }

@@ -66,7 +66,7 @@ namespace GBasic
 		}
 		public int CompareTo(GItem other)
 		{
-			return this.Compare(this, (GItem)other);
+			return this.Compare(this, other);
 		}
 
 	}
@@ -92,25 +92,22 @@ namespace GBasic
 
 		public int SearchItem(string Code, string Suffix)
 		{
-			GItem Item;
 			if (m_IsSortedByCodeAndCompanyCode)
 			{
-				Item = new GItem(Code, Suffix, null);
 				// This is only correct when the list is already ordered by Compare. When the item
 				// is not found, the result is the negative bitwise complement of the insertion
 				// point, not -1.
-				return BinarySearch(Item);
+				return BinarySearch(new GItem(Code, Suffix, null));
 			}
 			else
 			{
 				// Without sorting, return the first exact match on both Code and Suffix. A null
 				// Suffix matches only a null Suffix.
-				foreach(GItem Item2 in this)
+				foreach(GItem candidate in this)
 				{
-					if ((Item2.Code == Code) & (Item2.Suffix == Suffix))
+					if ((candidate.Code == Code) & (candidate.Suffix == Suffix))
 					{
-						Item = Item2;
-						return IndexOf(Item2);
+						return IndexOf(candidate);
 					}
 				}
 				return -1;
@@ -180,29 +177,29 @@ namespace GBasicCS
 			bool[] stopCode = new bool[] { true, false, false };             // wnn	
 
 			// Convert each set of two characters to barcode data
-			int datalength = data.Length / 2;
+			int pairCount = data.Length / 2;
 			// Each digit pair takes ten elements, plus 4 for start and 3 for stop. For example,
 			// "1234" gives 4 + 3 + 2*10 = 27 elements.
-			bool[] encoding = new bool[startCode.Length + stopCode.Length + (datalength * 5 * 2)];
+			bool[] encoding = new bool[startCode.Length + stopCode.Length + (pairCount * 5 * 2)];
 			startCode.CopyTo(encoding, 0);
 			stopCode.CopyTo(encoding, encoding.Length - stopCode.Length);
 
 			int j = 0;
 			int dataIndex = 0;
 			int encodingIndex = startCode.Length;
-			int char1, char2;
-			while (j < datalength)
+			int firstDigit, secondDigit;
+			while (j < pairCount)
 			{
 				// Subtracting 48 turns '0'..'9' into 0..9. Any other character gives an index
 				// outside the table and throws IndexOutOfRangeException.
-				char1 = data[dataIndex++] - 48;	// Convert to int
-				char2 = data[dataIndex++] - 48;
+				firstDigit = data[dataIndex++] - 48;	// Convert to int
+				secondDigit = data[dataIndex++] - 48;
 				// Interleave the pair: the first digit sets the bar widths and the second sets the
 				// space widths.
 				for (int i = 0; i < 5; i++)
 				{
-					encoding[encodingIndex++] = charToBarWidths[char1, i];
-					encoding[encodingIndex++] = charToBarWidths[char2, i];
+					encoding[encodingIndex++] = charToBarWidths[firstDigit, i];
+					encoding[encodingIndex++] = charToBarWidths[secondDigit, i];
 				}
 				j += 1;
 			}

@@ -1336,18 +1336,17 @@ namespace GDrvCoUnlimited
             GKDLibCS.Directory directory;
             // The device wrapper is disposed before display, and only the directory already read
             // is used afterwards.
-            using (BLLCo460 bLLCo460 = new BLLCo460(_printerDriver.co460))
+            using (BLLCo460 bllCo460 = new BLLCo460(_printerDriver.co460))
             {
                 try
                 {
-                    directory = ((BLLDevice)bLLCo460).ReadDirectory(BLLDevice.MakeReadingUnit(isExternal: bExternal), GSDControl.GAccessControl.GetBllReadFlags());
+                    directory = bllCo460.ReadDirectory(BLLDevice.MakeReadingUnit(isExternal: bExternal), GSDControl.GAccessControl.GetBllReadFlags());
                 }
                 catch (Exception inner)
                 {
                     // A read failure is displayed and false returned, but callers ignore the
                     // result and still move or eject the ticket.
-                    var devStatus = new DevStatusAndInfo(inner);
-                    Display(devStatus.ToString());
+                    Display(new DevStatusAndInfo(inner).ToString());
                     return false;
                 }
             }
@@ -1560,7 +1559,7 @@ namespace GDrvCoUnlimited
 
             // The text before the bar is what the dialog shows, and the part after it is the match
             // pattern.
-            saveFileDialog.Filter = @"(*.cfg)|*.cfg";
+            saveFileDialog.Filter = GParam.SAVE_LOAD_FILTER;
             saveFileDialog.FilterIndex = 1;
 
             // affiche la boite de dialogue pour enregistrer le fichier
@@ -1579,7 +1578,7 @@ namespace GDrvCoUnlimited
         {
             OpenFileDialog openFileDialog = new OpenFileDialog();
 
-            openFileDialog.Filter = @"(*.cfg)|*.cfg";
+            openFileDialog.Filter = GParam.SAVE_LOAD_FILTER;
             openFileDialog.FilterIndex = 1;
 
             // affiche la boite de dialogue pour ouvrir le fichier
@@ -1599,8 +1598,7 @@ namespace GDrvCoUnlimited
         {
             // The defaults are whatever a fresh GParam holds. They are shown but not saved until
             // OK.
-            GParam ParamCfg = new GParam();
-            ApplyValues(ParamCfg);
+            ApplyValues(new GParam());
         }
 
         #endregion
@@ -1648,8 +1646,7 @@ namespace GDrvCoUnlimited
 
         private void HandleException(Exception ex)
         {
-            var devStatus = new DevStatusAndInfo(ex);
-            Display(devStatus.ToString());
+            Display(new DevStatusAndInfo(ex).ToString());
         }
 
         private bool CheckStatus()

@@ -67,8 +67,8 @@ namespace Torvozo.Internationalization
                     }
                     else if (domain != null && line.Contains("="))
                     {
-                        int eq = line.IndexOf('=');
-                        texts[domain + "/" + line.Substring(0, eq).Trim()] = line.Substring(eq + 1).Trim().Replace("\\n", "\n");
+                        int separatorIndex = line.IndexOf('=');
+                        texts[domain + "/" + line.Substring(0, separatorIndex).Trim()] = line.Substring(separatorIndex + 1).Trim().Replace("\\n", "\n");
                     }
                 }
             }

@@ -1,7 +1,6 @@
 using System.Drawing;
 using System.Windows.Forms;
 using ADB = Torvozo.Application;
-using Mvc = Torvozo.PresentationLayer;
 using PLH = Torvozo.PresentationLayer.PresentationLayerHelper;
 using SD = TorvoZo;
 using Cds = Torvozo.CRMServices;

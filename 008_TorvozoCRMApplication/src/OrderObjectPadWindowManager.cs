@@ -4,7 +4,6 @@ using System.Drawing;
 using Cds = Torvozo.CRMServices;
 using Torvozo.Application;
 using Torvozo.Internationalization;
-using Mvc = Torvozo.PresentationLayer;
 using SD = TorvoZo;
 using SDControl = TorvoZo.Windows.Forms;
 using TorvoZo.Resources;
@@ -158,7 +157,7 @@ namespace Torvozo.CRMApplication
 
 			Cds.OrderView realOrder = (Cds.OrderView)order;
 			// A null validation counts as allowed. Only an explicit false stops the flow.
-			Services.ValidationView validation = Cds.OrderServiceManager.MyInstance.GetOrderRight(_login, (Cds.OrderView)order, Cds.OrderFunctionEnum.Edit);
+			Services.ValidationView validation = Cds.OrderServiceManager.MyInstance.GetOrderRight(_login, realOrder, Cds.OrderFunctionEnum.Edit);
 			if((validation != null) && (!validation.Value))
 			{
 				return commonContinue;
@@ -166,7 +165,7 @@ namespace Torvozo.CRMApplication
 
 			// This is set only when the mass item is chosen, and when true the mass-order branch
 			// below runs.
-			bool simpleOrderWished = false;
+			bool massOrderWished = false;
 			this.Cursor = System.Windows.Forms.Cursors.WaitCursor;
 			using (SecondaryWindowManager simpleOrderChoice = new SecondaryWindowManager())
 			{
@@ -174,7 +173,7 @@ namespace Torvozo.CRMApplication
 				simpleOrderChoice.DefinitionImage = ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.Order", 32, 32);
 				simpleOrderChoice.DefinitionText = FindMessage(LocalizationEnum.GlossaryDefinitionForActionChoice);
 				simpleOrderChoice.TitleText = FindMessage(LocalizationEnum.SingularTextForActionChoice);
-				simpleOrderChoice.Size = Mvc.PresentationLayerHelper.cSecondaryWindowBigSize;
+				simpleOrderChoice.Size = PresentationLayer.PresentationLayerHelper.cSecondaryWindowBigSize;
 
 				Services.ListItemView massItem = new Services.ListItemView("MassOrder", FindMessage(LocalizationEnum.MassOrderEdition));
 				Services.ListItemView simpleItem = new Services.ListItemView("SimpleOrder", FindMessage(LocalizationEnum.SimpleOrderEdition));
@@ -182,10 +181,10 @@ namespace Torvozo.CRMApplication
 				Guid myListId = Guid.NewGuid();
 				// The list is identified by a new GUID each time. simpleItem is the preselected
 				// value, and only the two listed items can be picked.
-				using (Mvc.IListDataControlManager listManager = Torvozo.Application.HelperClass.GetListAttributeTypeViewControlManager(
+				using (PresentationLayer.IListDataControlManager listManager = Torvozo.Application.HelperClass.GetListAttributeTypeViewControlManager(
 					new Services.ListAttributeTypeView(myListId.ToString(), null, simpleItem, Services.AttributeValueRestrictionsEnum.OnlyAvailableListValuesPossible, allItems)))
 				{
-					using (Mvc.ControlListData selectionControl = new Mvc.ControlListData(listManager))
+					using (PresentationLayer.ControlListData selectionControl = new PresentationLayer.ControlListData(listManager))
 					{
 						OnSecondaryWindowRequired(
 							new SecondaryWindowEventArgs(simpleOrderChoice, selectionControl));
@@ -193,16 +192,16 @@ namespace Torvozo.CRMApplication
 						// Cancelling, or ending up with no list item, returns false and not
 						// commonContinue, so the process does not continue.
 						if ((simpleOrderChoice.DialogResult != DialogResult.OK) ||
-							!(listManager.Value is Mvc.ListItem))
+							!(listManager.Value is PresentationLayer.ListItem))
 						{
 							this.Cursor = System.Windows.Forms.Cursors.Default;
 							return false;
 						}
 
-						Mvc.ListItem resultItem = (Mvc.ListItem)listManager.Value;
+						PresentationLayer.ListItem resultItem = (PresentationLayer.ListItem)listManager.Value;
 						if (resultItem.Id == massItem.Id)
 						{
-							simpleOrderWished = true;
+							massOrderWished = true;
 						}
 					}
 				}
@@ -213,7 +212,7 @@ namespace Torvozo.CRMApplication
 			} // end simpleOrderChoice
 			this.Cursor = System.Windows.Forms.Cursors.Default;
 
-			if (simpleOrderWished)
+			if (massOrderWished)
 			{
 				validation = Cds.OrderServiceManager.MyInstance.ValidateMassOrder(_login, realOrder);
 				// realOrder is not null here, because it was cast from a non-null order above.
@@ -274,7 +273,7 @@ namespace Torvozo.CRMApplication
 											massErrorReporterWindow.DefinitionImage = ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.Order", 32, 32);
 											massErrorReporterWindow.DefinitionText = FindMessage(LocalizationEnum.MassOrderErrorReportDefinitionText);
 											massErrorReporterWindow.TitleText = massOrdersErrors.SummaryInfo.ReportTitle;
-											massErrorReporterWindow.Size = Mvc.PresentationLayerHelper.cStandardWindowSize;
+											massErrorReporterWindow.Size = PresentationLayer.PresentationLayerHelper.cStandardWindowSize;
 											massErrorReporterWindow.ValidationLayout = SecondaryWindowForm.ValidationLayoutEnum.BottomBar;
 											using (ReportViewerControl reportViewer = new ReportViewerControl())
 											{
@@ -309,7 +308,7 @@ namespace Torvozo.CRMApplication
 					// Resets the cursor even when no customer was chosen or nothing was created.
 					this.Cursor = System.Windows.Forms.Cursors.Default;
 				} // end validation OK?
-			} // end simple order wished
+			} // end mass order wished
 
 			return commonContinue;
 		}

@@ -2,7 +2,6 @@ using Torvozo.Application;
 using Services = Torvozo.Services;
 using Cds = Torvozo.CRMServices;
 using Torvozo.Internationalization;
-using Mvc = Torvozo.PresentationLayer;
 using SD = TorvoZo;
 using SDControl = TorvoZo.Windows.Forms;
 

@@ -89,12 +89,12 @@ namespace Torvozo.CRMApplication
                 Cursor = Cursors.WaitCursor;
                 // The choice dialog is shown through the secondary-window event and disposed at
                 // the end of the using block.
-                using (LabelsOrderCheckListWindowManager newOrderWindowManager = new LabelsOrderCheckListWindowManager())
+                using (LabelsOrderCheckListWindowManager letterLabelChoice = new LabelsOrderCheckListWindowManager())
                 {
-                    OnSecondaryWindowRequired(new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(newOrderWindowManager, null));
-                    if (newOrderWindowManager.DialogResult == DialogResult.OK)
+                    OnSecondaryWindowRequired(new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(letterLabelChoice, null));
+                    if (letterLabelChoice.DialogResult == DialogResult.OK)
                     {
-                        if ((newOrderWindowManager.SelectedItems != null) && (newOrderWindowManager.SelectedItems.Length > 0))
+                        if ((letterLabelChoice.SelectedItems != null) && (letterLabelChoice.SelectedItems.Length > 0))
                         { 
                             //Fill the list of orders to be treated
                             List<string> orderDeliveryLetter = new List<string>();
@@ -128,8 +128,8 @@ namespace Torvozo.CRMApplication
                             // but letters and labels are still produced.
                             bool emailConfNotValid = false;
                             bool checkEmailConfiguration = true;
-                            ValidationView returnViewEmailConfig = null;
-                            foreach (OneToNRelationStruct letterLabelRelation in newOrderWindowManager.SelectedItems)
+                            ValidationView validation = null;
+                            foreach (OneToNRelationStruct letterLabelRelation in letterLabelChoice.SelectedItems)
                             {
                                 if (letterLabelRelation.RelatedObject is LetterLabelProducible)
                                 {
@@ -142,13 +142,13 @@ namespace Torvozo.CRMApplication
                                             || letterLabelProducible == LetterLabelProducible.NoConformityMail)
                                         {
                                             EMailConfigurationView emailConfig = EMailServiceManager.MyInstance.GetEMailConfiguration();
-                                            returnViewEmailConfig = Torvozo.Application.HelperClass.ValidateEMailConfiguration(emailConfig);
+                                            validation = Torvozo.Application.HelperClass.ValidateEMailConfiguration(emailConfig);
                                             // A null validation result counts as a valid
                                             // configuration.
-                                            if (returnViewEmailConfig != null && returnViewEmailConfig.Value == false)
+                                            if (validation != null && validation.Value == false)
                                             {
                                                 emailConfNotValid = true;
-                                                Torvozo.Application.HelperClass.ShowValidationViewMessage(this, returnViewEmailConfig);
+                                                Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                                             }
                                             //It's enough to check this once.
                                             checkEmailConfiguration = false;
@@ -160,8 +160,8 @@ namespace Torvozo.CRMApplication
                                     // can fail while the others still run.
                                     if (letterLabelProducible == LetterLabelProducible.DeliveryLetter)
                                     {
-                                        returnViewEmailConfig = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.DeliveryLetter, orderDeliveryLetter.ToArray(), true);
-                                        Torvozo.Application.HelperClass.ShowValidationViewMessage(this, returnViewEmailConfig);
+                                        validation = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.DeliveryLetter, orderDeliveryLetter.ToArray(), true);
+                                        Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                                     }
 
                                     if (!emailConfNotValid && letterLabelProducible == LetterLabelProducible.DeliveryMail)
@@ -174,16 +174,16 @@ namespace Torvozo.CRMApplication
                                         {
                                             //Perform single mail jobs.
                                             tempListOrderId.Add(orderId);
-                                            returnViewEmailConfig = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.EMailDelivery, tempListOrderId.ToArray(), true);
-                                            Torvozo.Application.HelperClass.ShowValidationViewMessage(this, returnViewEmailConfig);
+                                            validation = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.EMailDelivery, tempListOrderId.ToArray(), true);
+                                            Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                                             tempListOrderId.Clear();
                                         }
                                     }
 
                                     if (letterLabelProducible == LetterLabelProducible.NoConformityLetter)
                                     {
-                                        returnViewEmailConfig = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.NoConformityLetter, orderNoConformityLetter.ToArray(), true);
-                                        Torvozo.Application.HelperClass.ShowValidationViewMessage(this, returnViewEmailConfig);
+                                        validation = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.NoConformityLetter, orderNoConformityLetter.ToArray(), true);
+                                        Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                                     }
 
                                     if (!emailConfNotValid && letterLabelProducible == LetterLabelProducible.NoConformityMail)
@@ -194,16 +194,16 @@ namespace Torvozo.CRMApplication
                                         {
                                             //Perform single mail jobs.
                                             tempListOrderId.Add(orderId);
-                                            returnViewEmailConfig = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.EMailNoConformity, tempListOrderId.ToArray(), true);
-                                            Torvozo.Application.HelperClass.ShowValidationViewMessage(this, returnViewEmailConfig);
+                                            validation = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.EMailNoConformity, tempListOrderId.ToArray(), true);
+                                            Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                                             tempListOrderId.Clear();
                                         }
                                     }
 
                                     if (letterLabelProducible == LetterLabelProducible.Labels)
                                     {
-                                        returnViewEmailConfig = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.ReservationLabel, orderLabel.ToArray(), true);
-                                        Torvozo.Application.HelperClass.ShowValidationViewMessage(this, returnViewEmailConfig);
+                                        validation = OrderServiceManager.MyInstance.ProduceLettersAndLabels(_login, OrderLetterAndLabelEnum.ReservationLabel, orderLabel.ToArray(), true);
+                                        Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                                     }
                                 }
                             }

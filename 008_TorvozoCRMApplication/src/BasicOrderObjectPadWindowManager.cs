@@ -78,27 +78,27 @@ namespace Torvozo.CRMApplication
             {
                 return null;
             }
-                var fullView = ((ObjectPadServiceManager)OrderServiceManager.MyInstance).GetFullView(_login, id.ToString());
+                var fullView = OrderServiceManager.MyInstance.GetFullView(_login, id.ToString());
                 if (fullView != null && fullView is OrderView && !((OrderView)fullView).IsQuote)
                 {
-                    var wo = new Order(this, _login, (OrderView)fullView);
-                    _lastLoadedShortView = Order.OrderToShortView(wo);
+                    var order = new Order(this, _login, (OrderView)fullView);
+                    _lastLoadedShortView = Order.OrderToShortView(order);
                     _lastLoadedShortViewType = typeof(Order);
-                    return wo;
+                    return order;
                 }
                 else if (fullView != null && fullView is OrderView && ((OrderView)fullView).IsQuote)
                 {
-                    var wq = new Quote(this, _login, (OrderView)fullView);
-                    _lastLoadedShortView = Order.OrderToShortView(wq);
+                    var quote = new Quote(this, _login, (OrderView)fullView);
+                    _lastLoadedShortView = Order.OrderToShortView(quote);
                     _lastLoadedShortViewType = typeof(Quote);
-                    return wq;
+                    return quote;
                 }
                 else if (fullView != null && fullView is OrderPaymentView)
                 {
-                    var wp = new OrderPayment(this, _login, (OrderPaymentView)fullView);
-                    _lastLoadedShortView = OrderPayment.OrderPaymentToShortView(wp);
+                    var orderPayment = new OrderPayment(this, _login, (OrderPaymentView)fullView);
+                    _lastLoadedShortView = OrderPayment.OrderPaymentToShortView(orderPayment);
                     _lastLoadedShortViewType = typeof(OrderPayment);
-                    return wp;
+                    return orderPayment;
                 }
                 else
                 {
@@ -111,50 +111,50 @@ namespace Torvozo.CRMApplication
             _lastLoadedShortViewType = null;
             if (objectType == typeof(Quote))
             {
-                var validation = ((ObjectPadServiceManager)OrderServiceManager.MyInstance).GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
+                var validation = OrderServiceManager.MyInstance.GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
                 if (validation != null && !validation.Value)
                 {
                     Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                 }
                 else
                 {
-                    var wq = OrderServiceManager.MyInstance.CreateNewQuote(_login);
-                    var wo = new Quote(this, _login, wq);
-                    _lastLoadedShortView = Quote.QuoteToShortView(wo);
+                    var quoteView = OrderServiceManager.MyInstance.CreateNewQuote(_login);
+                    var quote = new Quote(this, _login, quoteView);
+                    _lastLoadedShortView = Quote.QuoteToShortView(quote);
                     _lastLoadedShortViewType = typeof(Quote);
-                    return wo;
+                    return quote;
                 }
             }
             else if (objectType == typeof(Order))
             {
-                var validation = ((ObjectPadServiceManager)OrderServiceManager.MyInstance).GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
+                var validation = OrderServiceManager.MyInstance.GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
                 if (validation != null && !validation.Value)
                 {
                     Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                 }
                 else
                 {
-                    var wo = OrderServiceManager.MyInstance.CreateNewOrder(_login);
-                    var wobo = new Order(this, _login, wo);
-                    _lastLoadedShortView = Order.OrderToShortView(wobo);
+                    var orderView = OrderServiceManager.MyInstance.CreateNewOrder(_login);
+                    var order = new Order(this, _login, orderView);
+                    _lastLoadedShortView = Order.OrderToShortView(order);
                     _lastLoadedShortViewType = typeof(Order);
-                    return wobo;
+                    return order;
                 }
             }
             else if (objectType == typeof(OrderPayment))
             {
-                var validation = ((ObjectPadServiceManager)OrderServiceManager.MyInstance).GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
+                var validation = OrderServiceManager.MyInstance.GetObjectPadRight(_login, ObjectPadFunctionEnum.Create);
                 if (validation != null && !validation.Value)
                 {
                     Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validation);
                 }
                 else
                 {
-                    var wo = OrderServiceManager.MyInstance.CreateNewOrderPayment(_login);
-                    var wpo = new OrderPayment(this, _login, wo);
-                    _lastLoadedShortView = OrderPayment.OrderPaymentToShortView(wpo);
+                    var orderPaymentView = OrderServiceManager.MyInstance.CreateNewOrderPayment(_login);
+                    var orderPayment = new OrderPayment(this, _login, orderPaymentView);
+                    _lastLoadedShortView = OrderPayment.OrderPaymentToShortView(orderPayment);
                     _lastLoadedShortViewType = typeof(OrderPayment);
-                    return wpo;
+                    return orderPayment;
                 }
             }
             return null;
@@ -167,53 +167,53 @@ namespace Torvozo.CRMApplication
                 return null;
             }
 
-            ShortView sv = null;
-            Type svType = null;
+            ShortView shortView = null;
+            Type shortViewType = null;
             if (_lastLoadedShortView != null && _lastLoadedShortView.Id == id.ToString())
             {
-                sv = _lastLoadedShortView;
-                svType = _lastLoadedShortViewType;
+                shortView = _lastLoadedShortView;
+                shortViewType = _lastLoadedShortViewType;
             }
             else
             {
-                sv = ((ObjectPadServiceManager)OrderServiceManager.MyInstance).GetShortView(_login, id.ToString());
-                var fullView = ((ObjectPadServiceManager)OrderServiceManager.MyInstance).GetFullView(_login, id.ToString());
+                shortView = OrderServiceManager.MyInstance.GetShortView(_login, id.ToString());
+                var fullView = OrderServiceManager.MyInstance.GetFullView(_login, id.ToString());
                 if (fullView != null)
                 {
                     if (fullView is OrderView)
                     {
-                        svType = typeof(Order);
+                        shortViewType = typeof(Order);
                     }
                     else if (fullView is OrderPaymentView)
                     {
-                        svType = typeof(OrderPayment);
+                        shortViewType = typeof(OrderPayment);
                     }
                 }
             }
          
             //It seems that all is ok for this id, well create the propertySheet
-            if (sv != null && svType != null)
+            if (shortView != null && shortViewType != null)
             {
 
                 var isMultipleSelection = FilteredObjectsNumber > 1;
-                PropertySheetControl ps = null;
-                if (svType == typeof(Order) || svType == typeof(Quote))
+                PropertySheetControl propertySheet = null;
+                if (shortViewType == typeof(Order) || shortViewType == typeof(Quote))
                 {
-                    ps = HelperClass.CreatePropertySheetOrder(this, _login, sv, false, isMultipleSelection);
+                    propertySheet = HelperClass.CreatePropertySheetOrder(this, _login, shortView, false, isMultipleSelection);
                 }
-                else if (svType == typeof(OrderPayment))
+                else if (shortViewType == typeof(OrderPayment))
                 {
-                    ps = HelperClass.CreatePropertySheetOrderPayment(this, _login, sv, false, isMultipleSelection);
+                    propertySheet = HelperClass.CreatePropertySheetOrderPayment(this, _login, shortView, false, isMultipleSelection);
                 }
-                if (ps != null)
+                if (propertySheet != null)
                 {
                     if (_createdPropertySheets == null)
                     {
                         _createdPropertySheets = new List<PropertySheetControl>();
                     }
-                    _createdPropertySheets.Add(ps);
+                    _createdPropertySheets.Add(propertySheet);
                 }
-                return ps;
+                return propertySheet;
             }
             return null;
         }
@@ -221,16 +221,16 @@ namespace Torvozo.CRMApplication
         {
             if (objectPadAttribute != null)
             {
-                var res = HelperClass.CreateObjectPadWindowManagerFromAttribute(_login, objectPadAttribute);
-                if (res != null)
+                var objectPad = HelperClass.CreateObjectPadWindowManagerFromAttribute(_login, objectPadAttribute);
+                if (objectPad != null)
                 {
                     if (_createdObjectPadWM == null)
                     {
                         _createdObjectPadWM = new List<ObjectPadWindowManager>();
                     }
-                    _createdObjectPadWM.Add(res);
+                    _createdObjectPadWM.Add(objectPad);
                 }
-                return res;
+                return objectPad;
             }
             return null;
         }
@@ -248,9 +248,9 @@ namespace Torvozo.CRMApplication
                 }
                 if (_createdPropertySheets != null && _createdPropertySheets.Count > 0)
                 {
-                    foreach (var ps in _createdPropertySheets)
+                    foreach (var propertySheet in _createdPropertySheets)
                     {
-                        ps.Dispose();
+                        propertySheet.Dispose();
                     }
                 }
             }

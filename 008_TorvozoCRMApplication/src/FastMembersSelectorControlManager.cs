@@ -297,35 +297,34 @@ namespace Torvozo.CRMApplication
                                 // linked as its own member.
                                 if ((_ownerGroup == null) || (_ownerGroup.Id != (String)selectedId))
                                 {
-                                    B2CCustomerView createdB2CCustomer = B2CCustomerServiceManager.MyInstance.GetFastB2CCustomer(_login, (String)selectedId);
-                                    if (createdB2CCustomer != null)
+                                    B2CCustomerView selectedB2CCustomer = B2CCustomerServiceManager.MyInstance.GetFastB2CCustomer(_login, (String)selectedId);
+                                    if (selectedB2CCustomer != null)
                                     {
                                         // If the selected record is already shown, its old
                                         // displayer is queued for removal and a new one is built
                                         // from the freshly loaded record. The count check below
                                         // still sees the addition because the old displayer is
                                         // removed only afterwards.
-                                        B2CCustomerDisplayerControlManager dCMToClear = (B2CCustomerDisplayerControlManager)(Object)this.GetSpecificSubControlManager(createdB2CCustomer.Id);
+                                        B2CCustomerDisplayerControlManager dCMToClear = (B2CCustomerDisplayerControlManager)this.GetSpecificSubControlManager(selectedB2CCustomer.Id);
                                         if (dCMToClear != null)
                                         {
                                             sameRecordsCMToClear.Add(dCMToClear);
                                         }
 
-                                        _existingB2cCustomers[createdB2CCustomer.Id] = createdB2CCustomer;
-                                        _b2cCustomersToLink[createdB2CCustomer.Id] = createdB2CCustomer;
+                                        _existingB2cCustomers[selectedB2CCustomer.Id] = selectedB2CCustomer;
+                                        _b2cCustomersToLink[selectedB2CCustomer.Id] = selectedB2CCustomer;
                                         // Picking a record again cancels any earlier pending
                                         // delete or unlink of it in this session.
-                                        if (_b2cCustomersToDelete.ContainsKey(createdB2CCustomer.Id))
+                                        if (_b2cCustomersToDelete.ContainsKey(selectedB2CCustomer.Id))
                                         {
-                                            _b2cCustomersToDelete.Remove(createdB2CCustomer.Id);
+                                            _b2cCustomersToDelete.Remove(selectedB2CCustomer.Id);
                                         }
-                                        if (_b2cCustomersToUnlink.ContainsKey(createdB2CCustomer.Id))
+                                        if (_b2cCustomersToUnlink.ContainsKey(selectedB2CCustomer.Id))
                                         {
-                                            _b2cCustomersToUnlink.Remove(createdB2CCustomer.Id);
+                                            _b2cCustomersToUnlink.Remove(selectedB2CCustomer.Id);
                                         }
 
-                                        B2CCustomerDisplayerControlManager b2cCustomerCM = new B2CCustomerDisplayerControlManager(_windowManagerOwner, _login, createdB2CCustomer);
-                                        _createdDisplayerControlManagers.Add(b2cCustomerCM);
+                                        _createdDisplayerControlManagers.Add(new B2CCustomerDisplayerControlManager(_windowManagerOwner, _login, selectedB2CCustomer));
                                     }
                                 }
                             }
@@ -350,8 +349,7 @@ namespace Torvozo.CRMApplication
                         _b2cCustomersToUnlink.Remove(createdB2CCustomers[0].Id);
                     }
 
-                    B2CCustomerDisplayerControlManager b2cCustomerCM = new B2CCustomerDisplayerControlManager(_windowManagerOwner, _login, createdB2CCustomers[0]);
-                    _createdDisplayerControlManagers.Add(b2cCustomerCM);
+                    _createdDisplayerControlManagers.Add(new B2CCustomerDisplayerControlManager(_windowManagerOwner, _login, createdB2CCustomers[0]));
                 }
             }
             // The list is rebuilt only when something was added, so a cancelled search or a failed
@@ -407,7 +405,7 @@ namespace Torvozo.CRMApplication
             // in place.
             if (_existingB2cCustomers.ContainsKey(controlManager.SourceId))
             {
-                StandardMessageBoxButtons res = HelperClass.ShowQuestionMessageBox(_windowManagerOwner, FindMessage(LocalizationEnum.DeleteLinkAndConfirmDeleteB2CCustomer), String.Empty);
+                StandardMessageBoxButtons answer = HelperClass.ShowQuestionMessageBox(_windowManagerOwner, FindMessage(LocalizationEnum.DeleteLinkAndConfirmDeleteB2CCustomer), String.Empty);
                 String removedKey = controlManager.SourceId;
                 B2CCustomerView removedRecord = _b2cCustomersToLink[removedKey];
                 // The link entry is removed whatever the answer is. An answer other than Yes or No
@@ -417,11 +415,11 @@ namespace Torvozo.CRMApplication
 
                 // Yes deletes the member entirely, whether it was previously linked or picked in
                 // this session.
-                if (res == StandardMessageBoxButtons.Yes)
+                if (answer == StandardMessageBoxButtons.Yes)
                 {
                     _b2cCustomersToDelete[removedKey] = removedRecord;
                 }
-                else if ((res == StandardMessageBoxButtons.No) && (_previousLinkedB2cCustomers.ContainsKey(removedKey)))
+                else if ((answer == StandardMessageBoxButtons.No) && (_previousLinkedB2cCustomers.ContainsKey(removedKey)))
                 {
                     _b2cCustomersToUnlink[removedKey] = removedRecord;
                 }
@@ -445,7 +443,7 @@ namespace Torvozo.CRMApplication
                 genericControlManagersCollection.Add(dCM);
             }
             ControlManagers = new List<IGenericDisplayerControlManager>(genericControlManagersCollection);
-            ((IDisposable)controlManager).Dispose();
+            controlManager.Dispose();
 
             OnOneValueChanged(ValueChangedEventArgs.Empty);
 
@@ -491,20 +489,20 @@ namespace Torvozo.CRMApplication
                                 // The split uses each displayer's B2CCustomerToSave, not the
                                 // stored views. A displayer giving null contributes to neither
                                 // list.
-                                B2CCustomerView createdB2CCustomer = dCM.B2CCustomerToSave;
-                                if (createdB2CCustomer != null)
+                                B2CCustomerView b2cCustomerToSave = dCM.B2CCustomerToSave;
+                                if (b2cCustomerToSave != null)
                                 {
                                     // For example, a member loaded as existing goes to
                                     // PreviousLinked, while a member picked by search or
                                     // quick-created goes to NewLinked, even if it was already
                                     // stored on the server.
-                                    if (_previousLinkedB2cCustomers.ContainsKey(createdB2CCustomer.Id))
+                                    if (_previousLinkedB2cCustomers.ContainsKey(b2cCustomerToSave.Id))
                                     {
-                                        previousLinkedFastB2cCustomers.Add(createdB2CCustomer);
+                                        previousLinkedFastB2cCustomers.Add(b2cCustomerToSave);
                                     }
                                     else
                                     {
-                                        newLinkedFastB2CCustomers.Add(createdB2CCustomer);
+                                        newLinkedFastB2CCustomers.Add(b2cCustomerToSave);
                                     }
                                 }
                             }

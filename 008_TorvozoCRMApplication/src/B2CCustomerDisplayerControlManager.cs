@@ -32,7 +32,7 @@ namespace Torvozo.CRMApplication
         private readonly AttributeTypeView _additionalAttributeToDisplay;
         private readonly bool _isFastGroupWizardUsing;
         private bool _isInitialized;
-        private bool _validateValues;
+        private bool _valuesValidated;
         private B2CCustomerView _finalB2cCustomerToSave;
         private AttributeView _finalAdditionalAttributeToSave;
         private SecondaryWindowManager _currentDisplayedWindowManagerForSelection;
@@ -72,7 +72,7 @@ namespace Torvozo.CRMApplication
             CustomSelectionToolTipText = _isFastGroupWizardUsing ? FindMessage(LocalizationEnum.CustomSelectionToolTipText) : null;
 
             _isInitialized = true;
-            _validateValues = false;
+            _valuesValidated = false;
         }        
         #endregion
 
@@ -126,7 +126,7 @@ namespace Torvozo.CRMApplication
             {
                 return;
             }
-            _validateValues = false;
+            _valuesValidated = false;
             base.OnOneValueChanged(e);
         }
 
@@ -136,7 +136,7 @@ namespace Torvozo.CRMApplication
         /// <returns></returns>
         public override bool ValidateValues()
         {
-            if (!_validateValues)
+            if (!_valuesValidated)
             {
                 if (_finalB2cCustomerToSave != null)
                 {
@@ -145,8 +145,8 @@ namespace Torvozo.CRMApplication
                 _finalAdditionalAttributeToSave = null;
                 if (IsMandatoryDataFilled)
                 {
-                    _validateValues = base.ValidateValues();
-                    if (_validateValues && _finalB2cCustomerToSave != null)
+                    _valuesValidated = base.ValidateValues();
+                    if (_valuesValidated && _finalB2cCustomerToSave != null)
                     {
                         var toSave = GetAttributeViews();
                         if (_additionalAttributeToDisplay != null && !string.IsNullOrEmpty(_additionalAttributeToDisplay.Id) && toSave != null && toSave.ContainsKey(_additionalAttributeToDisplay.Id))
@@ -159,7 +159,7 @@ namespace Torvozo.CRMApplication
                     }
                 }
             }
-            return _validateValues;
+            return _valuesValidated;
         }
 
         public override void Select()

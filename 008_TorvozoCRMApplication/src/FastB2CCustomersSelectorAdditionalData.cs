@@ -39,7 +39,7 @@ namespace Torvozo.CRMApplication
         /// This is a cached result. It is reset by CreateControl and by any value change in the
         /// control manager, and set again only by ValidateValues.
         /// </summary>
-        private bool _validateValues = false;
+        private bool _valuesValidated = false;
         private List<B2CCustomerView> _b2CCustomersToUnlink = null;
         private List<B2CCustomerView> _b2CCustomersToDelete = null;
         private TypeDisplay _typeDisplay = null;
@@ -296,13 +296,13 @@ namespace Torvozo.CRMApplication
                 _createdControl = new ControlGenericSelector(_createdControlManager);
                 Control = _createdControl;
                 // A new control manager makes any cached validation result stale.
-                _validateValues = false;
+                _valuesValidated = false;
             }
         }
 
         public bool ValidateValues()
         {
-            if (!_validateValues)
+            if (!_valuesValidated)
             {
                 // The lists are cleared before revalidating, so lists from an earlier pass never
                 // survive a failed validation.
@@ -315,8 +315,8 @@ namespace Torvozo.CRMApplication
                 // filled. Otherwise the result stays false.
                 if ((_createdControlManager != null) && _createdControlManager.IsMandatoryDataFilled)
                 {
-                    _validateValues = _createdControlManager.ValidateValues();
-                    if (_validateValues)
+                    _valuesValidated = _createdControlManager.ValidateValues();
+                    if (_valuesValidated)
                     {
                         PreviousLinkedFastB2CCustomers = _createdControlManager.PreviousLinkedFastB2CCustomers;
                         NewLinkedFastB2CCustomers = _createdControlManager.NewLinkedFastB2CCustomers;
@@ -327,7 +327,7 @@ namespace Torvozo.CRMApplication
             }
             // Once validation succeeds, later calls return the cached result until a value
             // changes.
-            return _validateValues;
+            return _valuesValidated;
         }
 
         public event ValueChangedEventHandler ValueChanged;
@@ -421,7 +421,7 @@ namespace Torvozo.CRMApplication
             }
 
             //Set the validate values as false
-            _validateValues = false;
+            _valuesValidated = false;
 
             //Set that the user have changed something
             Modified = true;

@@ -40,7 +40,7 @@ namespace Torvozo.CRMApplication
         private readonly TypeDisplay _typeDisplay = HelperClass.B2CCustomerGroupTypeDisplay;
         private B2CCustomerDisplayerControlManager _controlManager;
         private B2CCustomerView _group;
-        private bool _validateValues;
+        private bool _valuesValidated;
 
         public FastGroupDisplayerAdditionalData(LoginView login, IWindowManager windowManagerOwner)
         {
@@ -110,7 +110,7 @@ namespace Torvozo.CRMApplication
         /// prepares the members step with the number of new members asked for.</summary>
         public bool ValidateValues()
         {
-            if (!_validateValues && _controlManager != null && _controlManager.ValidateValues())
+            if (!_valuesValidated && _controlManager != null && _controlManager.ValidateValues())
             {
                 int membersQuantity = 0;
                 AttributeView quantity = _controlManager.AdditionalAttributeToSave;
@@ -144,9 +144,9 @@ namespace Torvozo.CRMApplication
                 }
                 NextAdditionalData = new FastB2CCustomersSelectorAdditionalData(_login, _windowManagerOwner, group, membersQuantity, isNewCreatedGroup);
                 NextAdditionalData.CreateControl();
-                _validateValues = true;
+                _valuesValidated = true;
             }
-            return _validateValues;
+            return _valuesValidated;
         }
 
         /// <summary>Stores the members' attributes, then lets the members step delete and unlink.</summary>
@@ -178,7 +178,7 @@ namespace Torvozo.CRMApplication
 
         private void ControlManager_OneValueChanged(object sender, ValueChangedEventArgs e)
         {
-            _validateValues = false;
+            _valuesValidated = false;
             Modified = true;
             if (ValueChanged != null)
             {

@@ -45,7 +45,7 @@ namespace Torvozo.CRMApplication
         /// Cached result of ValidateValues. It is reset to false on every value change, so the
         /// result lists are rebuilt only after something has changed.
         /// </summary>
-        private Boolean _validateValues = false;
+        private Boolean _valuesValidated = false;
 
         private Dictionary<String, B2CCustomerView> _b2cCustomersToLink;
         private Dictionary<String, B2CCustomerView> _b2cCustomersToUnlink;
@@ -140,7 +140,7 @@ namespace Torvozo.CRMApplication
             CustomDeleteToolTipText = FindMessage(LocalizationEnum.CustomDeleteToolTipText);
 
             _isInitialized = true;
-            _validateValues = false;
+            _valuesValidated = false;
         }
         #endregion Constructors
         #region Properties
@@ -452,19 +452,19 @@ namespace Torvozo.CRMApplication
 
         protected override void OnOneValueChanged(ValueChangedEventArgs e)
         {
-            // Events raised during base construction are dropped here. _validateValues is still
+            // Events raised during base construction are dropped here. _valuesValidated is still
             // false at that point anyway.
             if (!_isInitialized)
             {
                 return;
             }
-            _validateValues = false;
+            _valuesValidated = false;
             base.OnOneValueChanged(e);
         }
 
         public override Boolean ValidateValues()
         {
-            if (!_validateValues)
+            if (!_valuesValidated)
             {
                 // Clear stale results first, so a failed validation leaves every result property
                 // null.
@@ -477,8 +477,8 @@ namespace Torvozo.CRMApplication
                 // cached flag stays false and the next call tries again.
                 if (IsMandatoryDataFilled)
                 {
-                    _validateValues = base.ValidateValues();
-                    if (_validateValues)
+                    _valuesValidated = base.ValidateValues();
+                    if (_valuesValidated)
                     {
                         if ((_createdDisplayerControlManagers != null) && (_createdDisplayerControlManagers.Count > 0))
                         {
@@ -523,7 +523,7 @@ namespace Torvozo.CRMApplication
                     }
                 }
             }
-            return _validateValues;
+            return _valuesValidated;
         }
 
         protected override void Dispose(Boolean disposing)

@@ -276,12 +276,12 @@ namespace Torvozo.CRMApplication
 
             if (linkedB2CCustomers != null && linkedB2CCustomers.Length > 0)
             {
-                foreach (ShortView tmpLinkedB2CCustomers in linkedB2CCustomers)
+                foreach (ShortView linkedB2CCustomer in linkedB2CCustomers)
                 {
-                    ListViewItem newItem = new ListViewItem(new String[] { tmpLinkedB2CCustomers.StringRepresentation });
-                    newItem.Tag = tmpLinkedB2CCustomers;
+                    ListViewItem newItem = new ListViewItem(new String[] { linkedB2CCustomer.StringRepresentation });
+                    newItem.Tag = linkedB2CCustomer;
                     // Gestion de l'item dont il faudra remettre le focus à la fin de la méthode...
-                    if (_selectedLinkedB2CCustomers.Count > 0 && _selectedLinkedB2CCustomers[0].Id == tmpLinkedB2CCustomers.Id)
+                    if (_selectedLinkedB2CCustomers.Count > 0 && _selectedLinkedB2CCustomers[0].Id == linkedB2CCustomer.Id)
                     {
                         rememberedItem = newItem;
                     }
@@ -290,7 +290,7 @@ namespace Torvozo.CRMApplication
                     // label; SortedList.Add throws on a duplicate key. Example: two "Martin Paul"
                     // entries with Ids A1 and B2 become keys "Martin PaulA1" and "Martin PaulB2",
                     // still sorted by label first.
-                    sortedItems.Add(tmpLinkedB2CCustomers.StringRepresentation + tmpLinkedB2CCustomers.Id, newItem);
+                    sortedItems.Add(linkedB2CCustomer.StringRepresentation + linkedB2CCustomer.Id, newItem);
                 }
             }
 
@@ -300,9 +300,9 @@ namespace Torvozo.CRMApplication
             _selectedLinkedB2CCustomers.Clear();
             if (sortedItems.Count > 0)
             {
-                ListViewItem[] tmpItems = new ListViewItem[sortedItems.Count];
-                sortedItems.Values.CopyTo(tmpItems, 0);
-                listViewSelection.Items.AddRange(tmpItems);
+                ListViewItem[] items = new ListViewItem[sortedItems.Count];
+                sortedItems.Values.CopyTo(items, 0);
+                listViewSelection.Items.AddRange(items);
             }
 
             // Recouchage du focus et de la sélection. Peut avoir changé si besoin.
@@ -376,15 +376,15 @@ namespace Torvozo.CRMApplication
             Boolean allowDelete = _forceReadOnly == false && _forceDisabledActions == false && _selectedLinkedB2CCustomers.Count > 0;
             if (allowDelete == true)
             {
-                foreach (ShortView tmpLinkedB2CCustomer in _selectedLinkedB2CCustomers)
+                foreach (ShortView selectedLink in _selectedLinkedB2CCustomers)
                 {
                     if (_managedLink == ManagedLinkTypeEnum.Parents)
                     {
-                        result = B2CCustomerLinkServiceManager.MyInstance.GetLinkRight(_login, tmpLinkedB2CCustomer, b2cSource, B2CCustomerLinksFunctionEnum.RemoveLink);
+                        result = B2CCustomerLinkServiceManager.MyInstance.GetLinkRight(_login, selectedLink, b2cSource, B2CCustomerLinksFunctionEnum.RemoveLink);
                     }
                     else
                     {
-                        result = B2CCustomerLinkServiceManager.MyInstance.GetLinkRight(_login, b2cSource, tmpLinkedB2CCustomer, B2CCustomerLinksFunctionEnum.RemoveLink);
+                        result = B2CCustomerLinkServiceManager.MyInstance.GetLinkRight(_login, b2cSource, selectedLink, B2CCustomerLinksFunctionEnum.RemoveLink);
                     }
                     // Delete is allowed only if every selected link may be removed. The loop stops
                     // at the first refusal, so one forbidden link disables Delete for the whole
@@ -475,12 +475,12 @@ namespace Torvozo.CRMApplication
             }
 
             // Ouvrir la fiche de l'identité lié.
-            B2CCustomerView tmpContactView = B2CCustomerServiceManager.MyInstance.GetFullView(_login, _selectedLinkedB2CCustomers[0].Id) as B2CCustomerView;
-            if (tmpContactView != null)
+            B2CCustomerView linkedCustomerView = B2CCustomerServiceManager.MyInstance.GetFullView(_login, _selectedLinkedB2CCustomers[0].Id) as B2CCustomerView;
+            if (linkedCustomerView != null)
             {
-                using (B2CCustomerPropertySheetWindowManager tmpService = new B2CCustomerPropertySheetWindowManager(_login, tmpContactView, false, false))
+                using (B2CCustomerPropertySheetWindowManager customerWindow = new B2CCustomerPropertySheetWindowManager(_login, linkedCustomerView, false, false))
                 {
-                    PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(tmpService));
+                    PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(customerWindow));
                 }
             }
 
@@ -556,9 +556,9 @@ namespace Torvozo.CRMApplication
                         if (_creationMode == CreationModeEnum.AddWithEdition)
                         {
                             // Ouvrir la fiche pour éditer la nouvelle personne.
-                            using (B2CCustomerPropertySheetWindowManager tmpService = new B2CCustomerPropertySheetWindowManager(_login, newB2CCustomer, false, false))
+                            using (B2CCustomerPropertySheetWindowManager customerWindow = new B2CCustomerPropertySheetWindowManager(_login, newB2CCustomer, false, false))
                             {
-                                PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(tmpService));
+                                PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(customerWindow));
                             }
                         }
                         else
@@ -636,39 +636,39 @@ namespace Torvozo.CRMApplication
                 case CreationModeEnum.AddFromObjectPad:
                     {
                         // Ouvrir une fenêtre de sélection...
-                        Torvozo.Application.ObjectPadWindowManager tmpService = null;
+                        Torvozo.Application.ObjectPadWindowManager objectPad = null;
                         if (_managedLink == ManagedLinkTypeEnum.Parents)
                         {
-                            tmpService = new B2CParentsObjectPadWindowManager(_login, b2cSource.Id);
+                            objectPad = new B2CParentsObjectPadWindowManager(_login, b2cSource.Id);
                         }
                         else
                         {
-                            tmpService = new B2CChildrenObjectPadWindowManager(_login, b2cSource.Id);
+                            objectPad = new B2CChildrenObjectPadWindowManager(_login, b2cSource.Id);
                         }
 
-                        if (tmpService != null)
+                        if (objectPad != null)
                         {
-                            PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(tmpService));
+                            PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(objectPad));
 
                             // Only a confirmed search with at least one Id adds links. Empty Ids
                             // and Ids with no short view are skipped without a message.
-                            if (tmpService.DialogResult == DialogResult.OK &&
-                                tmpService.SelectedIds != null && tmpService.SelectedIds.Length > 0)
+                            if (objectPad.DialogResult == DialogResult.OK &&
+                                objectPad.SelectedIds != null && objectPad.SelectedIds.Length > 0)
                             {
-                                foreach (Object tmpGUID in tmpService.SelectedIds)
+                                foreach (Object selectedId in objectPad.SelectedIds)
                                 {
-                                    if (String.IsNullOrEmpty((String)tmpGUID) == false)
+                                    if (String.IsNullOrEmpty((String)selectedId) == false)
                                     {
-                                        ShortView tmpView = B2CCustomerServiceManager.MyInstance.GetShortView(_login, (String)tmpGUID);
-                                        if (tmpView != null)
+                                        ShortView selectedShortView = B2CCustomerServiceManager.MyInstance.GetShortView(_login, (String)selectedId);
+                                        if (selectedShortView != null)
                                         {
-                                            directAdditions.Add(tmpView);
+                                            directAdditions.Add(selectedShortView);
                                         }
                                     }
                                 }
                             }
 
-                            tmpService.Dispose();
+                            objectPad.Dispose();
                         }
                     }
                     break;
@@ -679,16 +679,16 @@ namespace Torvozo.CRMApplication
             {
                 // Each link is added on its own. A refusal shows a message but does not stop the
                 // rest, so some links can be added while others are refused.
-                foreach (ShortView tmpDirectAddition in directAdditions)
+                foreach (ShortView addedCustomer in directAdditions)
                 {
                     ValidationView result = null;
                     if (_managedLink == ManagedLinkTypeEnum.Parents)
                     {
-                        result = B2CCustomerLinkServiceManager.MyInstance.AddParentLink(_login, b2cSource, tmpDirectAddition);
+                        result = B2CCustomerLinkServiceManager.MyInstance.AddParentLink(_login, b2cSource, addedCustomer);
                     }
                     else
                     {
-                        result = B2CCustomerLinkServiceManager.MyInstance.AddChildLink(_login, b2cSource, tmpDirectAddition);
+                        result = B2CCustomerLinkServiceManager.MyInstance.AddChildLink(_login, b2cSource, addedCustomer);
                     }
 
                     if (result != null && result.Value == false)
@@ -775,16 +775,16 @@ namespace Torvozo.CRMApplication
             ShortView b2cSource = BasicB2CCustomer.BasicB2CCustomerToShortView(_b2cCustomerSource);
             // As with adding, a refused removal shows its message and the loop goes on with the
             // other selected links.
-            foreach (ShortView tmpB2CCustomer in _selectedLinkedB2CCustomers)
+            foreach (ShortView selectedLink in _selectedLinkedB2CCustomers)
             {
                 ValidationView result = null;
                 if (_managedLink == ManagedLinkTypeEnum.Parents)
                 {
-                    result = B2CCustomerLinkServiceManager.MyInstance.RemoveParentLink(_login, b2cSource, tmpB2CCustomer);
+                    result = B2CCustomerLinkServiceManager.MyInstance.RemoveParentLink(_login, b2cSource, selectedLink);
                 }
                 else
                 {
-                    result = B2CCustomerLinkServiceManager.MyInstance.RemoveChildLink(_login, b2cSource, tmpB2CCustomer);
+                    result = B2CCustomerLinkServiceManager.MyInstance.RemoveChildLink(_login, b2cSource, selectedLink);
                 }
 
                 if (result != null && result.Value == false)
@@ -818,11 +818,11 @@ namespace Torvozo.CRMApplication
                 listViewSelection.FocusedItem = listViewSelection.SelectedItems[0];
 
                 // Stocker les identités sélectionnées.
-                foreach (ListViewItem tmpItem in listViewSelection.SelectedItems)
+                foreach (ListViewItem item in listViewSelection.SelectedItems)
                 {
-                    if (tmpItem != null && tmpItem.Tag != null && tmpItem.Tag is ShortView)
+                    if (item != null && item.Tag != null && item.Tag is ShortView)
                     {
-                        _selectedLinkedB2CCustomers.Add(tmpItem.Tag as ShortView);
+                        _selectedLinkedB2CCustomers.Add(item.Tag as ShortView);
                     }
                 }
             }
@@ -850,21 +850,21 @@ namespace Torvozo.CRMApplication
                 ListItemView secondItem = new ListItemView(CreationModeEnum.AddWithEdition.ToString(), FindMessage(LocalizationEnum.ParentAddWithEdition));
                 ListItemView thirdItem = new ListItemView(CreationModeEnum.AddFromObjectPad.ToString(), FindMessage(LocalizationEnum.ParentAddFromSearch));
                 Object[] elements = new Object[] { firstItem, secondItem, thirdItem };
-                using (Torvozo.Application.ListWindowManager tmpService = new Torvozo.Application.ListWindowManager(TorvoZo.Windows.Forms.TypeDisplay.ListViewDetails, elements))
+                using (Torvozo.Application.ListWindowManager creationModeChoice = new Torvozo.Application.ListWindowManager(TorvoZo.Windows.Forms.TypeDisplay.ListViewDetails, elements))
                 {
-                    tmpService.TitleText = FindMessage(LocalizationEnum.ParentAddTitle);
-                    tmpService.DefinitionText = FindMessage(LocalizationEnum.ParentAddDefinitionText);
-                    tmpService.TitleIcon = ResourceAccessorNew.MyInstance.GetIcon("TorvoZo.Resources.Objects.B2CCustomer");
-                    tmpService.DefinitionImage = ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.B2CCustomer", 32, 32);
-                    tmpService.ControlHeader = String.Empty;
-                    PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(tmpService));
-                    if (tmpService.DialogResult == DialogResult.OK && tmpService.SelectedObject != null)
+                    creationModeChoice.TitleText = FindMessage(LocalizationEnum.ParentAddTitle);
+                    creationModeChoice.DefinitionText = FindMessage(LocalizationEnum.ParentAddDefinitionText);
+                    creationModeChoice.TitleIcon = ResourceAccessorNew.MyInstance.GetIcon("TorvoZo.Resources.Objects.B2CCustomer");
+                    creationModeChoice.DefinitionImage = ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.B2CCustomer", 32, 32);
+                    creationModeChoice.ControlHeader = String.Empty;
+                    PresentationLayerHelper.OnSecondaryWindowRequired(this.FindForm(), new TorvoZo.Windows.Forms.SecondaryWindowEventArgs(creationModeChoice));
+                    if (creationModeChoice.DialogResult == DialogResult.OK && creationModeChoice.SelectedObject != null)
                     {
-                        if (tmpService.SelectedObject == firstItem)
+                        if (creationModeChoice.SelectedObject == firstItem)
                         {
                             _creationMode = CreationModeEnum.AddFast;
                         }
-                        else if (tmpService.SelectedObject == secondItem)
+                        else if (creationModeChoice.SelectedObject == secondItem)
                         {
                             _creationMode = CreationModeEnum.AddWithEdition;
                         }
@@ -876,13 +876,13 @@ namespace Torvozo.CRMApplication
 
                     // The icon and bitmap made for this window are freed here; disposing the
                     // window manager is not relied on to free them.
-                    if (tmpService.TitleIcon != null)
+                    if (creationModeChoice.TitleIcon != null)
                     {
-                        tmpService.TitleIcon.Dispose();
+                        creationModeChoice.TitleIcon.Dispose();
                     }
-                    if (tmpService.DefinitionImage != null)
+                    if (creationModeChoice.DefinitionImage != null)
                     {
-                        tmpService.DefinitionImage.Dispose();
+                        creationModeChoice.DefinitionImage.Dispose();
                     }
                 }
             }

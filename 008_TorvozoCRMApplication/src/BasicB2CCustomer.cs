@@ -489,31 +489,31 @@ namespace Torvozo.CRMApplication
 
         public override void Save()
         {
-            ValidationView view = B2CCustomerServiceManager.MyInstance.GetObjectRight(_login, BasicB2CCustomerToShortView(this), ObjectFunctionEnum.Update);
-            ValidationView view2 = null;
-            if (view == null || view.Value)
+            ValidationView rightValidation = B2CCustomerServiceManager.MyInstance.GetObjectRight(_login, BasicB2CCustomerToShortView(this), ObjectFunctionEnum.Update);
+            ValidationView updateValidation = null;
+            if (rightValidation == null || rightValidation.Value)
             {
-                view2 = B2CCustomerServiceManager.MyInstance.UpdateObject(_login, _b2cCustomerView);
-                if (view2 == null || view2.Value)
+                updateValidation = B2CCustomerServiceManager.MyInstance.UpdateObject(_login, _b2cCustomerView);
+                if (updateValidation == null || updateValidation.Value)
                 {
                     IsObjectCreating = false;
                     SetSaved();
                 }
             }
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view2);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightValidation);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidation);
         }
 
         public override void Delete()
         {
-            ValidationView view = B2CCustomerServiceManager.MyInstance.GetObjectRight(_login, BasicB2CCustomerToShortView(this), ObjectFunctionEnum.Delete);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view);
-            ValidationView view2 = null;
-            if (view == null || view.Value)
+            ValidationView rightValidation = B2CCustomerServiceManager.MyInstance.GetObjectRight(_login, BasicB2CCustomerToShortView(this), ObjectFunctionEnum.Delete);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightValidation);
+            ValidationView removeValidation = null;
+            if (rightValidation == null || rightValidation.Value)
             {
-                view2 = B2CCustomerServiceManager.MyInstance.RemoveObject(_login, _b2cCustomerView);
+                removeValidation = B2CCustomerServiceManager.MyInstance.RemoveObject(_login, _b2cCustomerView);
             }
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view2);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, removeValidation);
         }
 
         public override void Retrieve()

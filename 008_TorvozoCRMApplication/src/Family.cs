@@ -69,21 +69,21 @@ namespace Torvozo.CRMApplication
 
         public override void Save()
         {
-            ValidationView view = FamilyServiceManager.MyInstance.GetObjectRight(_login, FamilyViewToShortView(_familyView), ObjectFunctionEnum.Update);
-            ValidationView view2 = null;
-            if (view == null || view.Value)
+            ValidationView rightValidation = FamilyServiceManager.MyInstance.GetObjectRight(_login, FamilyViewToShortView(_familyView), ObjectFunctionEnum.Update);
+            ValidationView updateValidation = null;
+            if (rightValidation == null || rightValidation.Value)
             {
-                view2 = FamilyServiceManager.MyInstance.UpdateObject(_login, _familyView);
+                updateValidation = FamilyServiceManager.MyInstance.UpdateObject(_login, _familyView);
             }
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view2);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightValidation);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidation);
         }
 
         public override void Delete()
         {
-            ValidationView view = FamilyServiceManager.MyInstance.GetObjectRight(_login, FamilyViewToShortView(_familyView), ObjectFunctionEnum.Delete);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view);
-            if (view == null || view.Value)
+            ValidationView rightValidation = FamilyServiceManager.MyInstance.GetObjectRight(_login, FamilyViewToShortView(_familyView), ObjectFunctionEnum.Delete);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightValidation);
+            if (rightValidation == null || rightValidation.Value)
             {
                 HelperClass.ShowValidationViewMessage(_windowManagerOwner, FamilyServiceManager.MyInstance.RemoveObject(_login, _familyView));
             }

@@ -548,20 +548,20 @@ namespace Torvozo.CRMApplication
 
         public override void Save()
         {
-            ValidationView view = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Write);
-            ValidationView view2 = null;
-            ValidationView view3 = null;
+            ValidationView rightValidation = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Write);
+            ValidationView updateValidation = null;
+            ValidationView operationsValidation = null;
             
             // Rights are checked before anything is written. Order operations are written before
             // the order itself, and the order is updated only if the operations update did not
             // fail. A null validation view counts as success at every step.
-            if (view == null || view.Value)
+            if (rightValidation == null || rightValidation.Value)
             {
-                view3 = OrderServiceManager.MyInstance.UpdateOrderOperations(_login, _orderView, _operations);
+                operationsValidation = OrderServiceManager.MyInstance.UpdateOrderOperations(_login, _orderView, _operations);
 
-                if (view3 == null || view3.Value)
+                if (operationsValidation == null || operationsValidation.Value)
                 {
-                    view2 = OrderServiceManager.MyInstance.UpdateObject(_login, _orderView);
+                    updateValidation = OrderServiceManager.MyInstance.UpdateObject(_login, _orderView);
                 }
             }
 
@@ -574,18 +574,18 @@ namespace Torvozo.CRMApplication
             
             // All three results are passed on in this order. A step that was skipped still has a
             // null view here.
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view2);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view3);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightValidation);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidation);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, operationsValidation);
 
             // The id is recorded only when the rights check, the order update and the operations
             // update all passed or returned null. A denied right leaves the other two null, but
             // the first test already stops it.
-            if (view == null || view.Value)
+            if (rightValidation == null || rightValidation.Value)
             {
-                if (view2 == null || view2.Value)
+                if (updateValidation == null || updateValidation.Value)
                 {
-                    if (view3 == null || view3.Value)
+                    if (operationsValidation == null || operationsValidation.Value)
                     {
                         Order.LastSavedObjectIdToSelect = this.Id;
                     }
@@ -597,17 +597,17 @@ namespace Torvozo.CRMApplication
         {
             // Unlike Save, the rights message is shown before removal is attempted. Removal
             // happens only when the right is granted or unanswered.
-            ValidationView view = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Delete);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view);
+            ValidationView rightValidation = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Delete);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightValidation);
            
-            ValidationView view2 = null;
+            ValidationView removeValidation = null;
 
-            if (view == null || view.Value)
+            if (rightValidation == null || rightValidation.Value)
             {
-                view2 = OrderServiceManager.MyInstance.RemoveObject(_login, _orderView);
+                removeValidation = OrderServiceManager.MyInstance.RemoveObject(_login, _orderView);
             }
 
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, view2);
+            HelperClass.ShowValidationViewMessage(_windowManagerOwner, removeValidation);
         }
 
         /// <summary>

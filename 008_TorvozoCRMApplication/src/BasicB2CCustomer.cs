@@ -469,8 +469,7 @@ namespace Torvozo.CRMApplication
 
         public override object Clone()
         {
-            B2CCustomerView copy = (B2CCustomerView)_b2cCustomerView.Copy();
-            return Create(_windowManagerOwner, _login, copy, IsObjectCreating);
+            return Create(_windowManagerOwner, _login, (B2CCustomerView)_b2cCustomerView.Copy(), IsObjectCreating);
         }
 
         /// <summary>The wrapper that fits the view's contact type.</summary>

@@ -106,7 +106,7 @@ namespace Torvozo.CRMApplication
         private AvailableProperties4OrderWindow _hiddenProperties;
         private AvailableProperties4OrderWindow _disabledProperties;
 
-        private System.Drawing.Image _editOperationsImage = (ResourceAccessor.MyInstance as ResourceAccessorNew).GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.Order-Edit", 32, 32);
+        private System.Drawing.Image _editOperationsImage = ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.Order-Edit", 32, 32);
         private System.Drawing.Image _editB2CCustomerImage = ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.B2CCustomer", 32, 32);
         private System.Drawing.Image _setConformityImage = ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Actions.Edit", 32, 32);
 
@@ -587,8 +587,7 @@ namespace Torvozo.CRMApplication
                     // Raise PropertyChanged once for every public property of Order. This pushes
                     // each value through the same handler that live edits use, so every bound
                     // control is filled without a separate loading path.
-                    PropertyInfo[] properties = typeof(Order).GetProperties();
-                    foreach (PropertyInfo prop in properties)
+                    foreach (PropertyInfo prop in typeof(Order).GetProperties())
                     {
                         this.Order_PropertyChanged(this.Order, new PropertyChangedEventArgs(prop.Name));
                     }

@@ -86,7 +86,7 @@ namespace Torvozo.CRMApplication
                 return;
             }
             _currentCard.ContractId = GetSelectedId(oneToOneContract);
-            ValidationView rightEdit = CardServiceManager.MyInstance.GetCardRight(_login, _b2cSV, _currentCard, CardFunctionEnum.EditContract);
+            ValidationView rightEdit = CardServiceManager.MyInstance.GetCardRight(_login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.EditContract);
             oneToOneContract.ButtonEditVisible = (rightEdit == null || rightEdit.Value == true) && oneToOneContract.SelectedObject != null;
         }
 
@@ -103,8 +103,7 @@ namespace Torvozo.CRMApplication
                 ShortView chosen = contractChoice.SelectedObject as ShortView;
                 if (contractChoice.DialogResult == DialogResult.OK && chosen != null)
                 {
-                    OneToOneRelationStruct relation = new OneToOneRelationStruct(chosen, chosen.StringRepresentation);
-                    oneToOneContract.SelectedObject = relation;
+                    oneToOneContract.SelectedObject = new OneToOneRelationStruct(chosen, chosen.StringRepresentation);
                 }
             }
         }

@@ -26,7 +26,7 @@ namespace Torvozo.CRMApplication
         // Properties
         private IWindowManager _windowManagerOwner;
         private LoginView _login;
-        private ShortView _b2cSV;
+        private ShortView _b2cCustomerShortView;
         private CardView _initCard;
         private CardView _currentCard;
         private bool _isCardCreation;
@@ -382,7 +382,7 @@ namespace Torvozo.CRMApplication
         {
             _windowManagerOwner = windowManagerOwner;
             _login = login;
-            _b2cSV = BasicB2CCustomer.BasicB2CCustomerToShortView(b2cCustomer);
+            _b2cCustomerShortView = BasicB2CCustomer.BasicB2CCustomerToShortView(b2cCustomer);
             _isCardCreation = isCardCreation;
             // The caller's card is copied field by field into two separate CardView objects.
             // _initCard keeps the loaded values and _currentCard receives the edits, so the
@@ -427,12 +427,12 @@ namespace Torvozo.CRMApplication
             }
 
             // Get list of card type
-            ShortView[] allShortView = CardServiceManager.MyInstance.GetListItem(
+            ShortView[] cardTypes = CardServiceManager.MyInstance.GetListItem(
                 _login, _currentCard, CardDataListEnum.CardTypeList);
-            if (allShortView != null)
+            if (cardTypes != null)
             {
                 List<OneToOneRelationStruct> allValues = new List<OneToOneRelationStruct>();
-                foreach (ShortView shortView in allShortView)
+                foreach (ShortView shortView in cardTypes)
                 {
                     allValues.Add(new OneToOneRelationStruct(shortView, shortView.StringRepresentation));
                     if (shortView.Id == _currentCard.ContractTypeId)
@@ -459,22 +459,22 @@ namespace Torvozo.CRMApplication
             }
 
             // Check if function is enabled
-            oneToOneContractType.Enabled = ((allShortView != null) && (allShortView.Length > 0));
+            oneToOneContractType.Enabled = ((cardTypes != null) && (cardTypes.Length > 0));
             // If it's not a card creation and the drop down is enabled, check role service
             if (_isCardCreation == false && oneToOneContractType.Enabled)
             {
                 ValidationView rightContractType = CardServiceManager.MyInstance.GetCardRight(
-                    _login, _b2cSV, _currentCard, CardFunctionEnum.UpdateCardTypeCardContextFunction);
+                    _login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.UpdateCardTypeCardContextFunction);
                 // As with other rights, a null ValidationView counts as allowed.
                 oneToOneContractType.Enabled = (rightContractType == null || rightContractType.Value == true);
             }
 
             // Get list of contracts
-            ShortView[] allShortView2 = CardServiceManager.MyInstance.GetListItem(_login, _currentCard, CardDataListEnum.ContractList);
-            if (allShortView2 != null)
+            ShortView[] contracts = CardServiceManager.MyInstance.GetListItem(_login, _currentCard, CardDataListEnum.ContractList);
+            if (contracts != null)
             {
                 List<OneToOneRelationStruct> allValues = new List<OneToOneRelationStruct>();
-                foreach (ShortView shortView in allShortView2)
+                foreach (ShortView shortView in contracts)
                 {
                     allValues.Add(new OneToOneRelationStruct(shortView, shortView.StringRepresentation));
                     if (shortView.Id == _currentCard.ContractId)
@@ -503,12 +503,12 @@ namespace Torvozo.CRMApplication
             oneToOneContract.ButtonEditVisible = false;
 
             // Check if it's possible to manage contracts
-            oneToOneContract.Enabled = (allShortView2 != null && allShortView2.Length > 0);
+            oneToOneContract.Enabled = (contracts != null && contracts.Length > 0);
             // If it's not a card creation and that the combobox is enabled, we have to check right service
             if (_isCardCreation == false && oneToOneContract.Enabled)
             {
                 ValidationView rightContract = CardServiceManager.MyInstance.GetCardRight(
-                    _login, _b2cSV, _currentCard, CardFunctionEnum.UpdateCardTypeCardContextFunction);
+                    _login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.UpdateCardTypeCardContextFunction);
                 oneToOneContract.Enabled = (rightContract == null || rightContract.Value == true);
             }
 
@@ -516,24 +516,24 @@ namespace Torvozo.CRMApplication
             if (oneToOneContract.Enabled)
             {
                 ValidationView rightContract = CardServiceManager.MyInstance.GetCardRight(
-                    _login, _b2cSV, _currentCard, CardFunctionEnum.LinkAContract);
+                    _login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.LinkAContract);
                 oneToOneContract.ButtonBrowseVisible = (rightContract == null || rightContract.Value == true);
             }
 
             // Same for edit button
-            ValidationView rightContract2 = CardServiceManager.MyInstance.GetCardRight(
-                _login, _b2cSV, _currentCard, CardFunctionEnum.EditContract);
+            ValidationView editContractRight = CardServiceManager.MyInstance.GetCardRight(
+                _login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.EditContract);
             // The edit button additionally needs a selected contract. It is evaluated before the
             // status list is filled, with whatever SelectedObject the control holds at this point.
             oneToOneContract.ButtonEditVisible =
-                (rightContract2 == null || rightContract2.Value == true) && oneToOneContract.SelectedObject != null;
+                (editContractRight == null || editContractRight.Value == true) && oneToOneContract.SelectedObject != null;
 
             // Get list of block reasons
-            ShortView[] allShortView3 = CardServiceManager.MyInstance.GetListItem(_login, _currentCard, CardDataListEnum.BlockingReasonList);
-            if (allShortView3 != null)
+            ShortView[] blockingReasons = CardServiceManager.MyInstance.GetListItem(_login, _currentCard, CardDataListEnum.BlockingReasonList);
+            if (blockingReasons != null)
             {
                 List<OneToOneRelationStruct> allValues = new List<OneToOneRelationStruct>();
-                foreach (ShortView shortView in allShortView3)
+                foreach (ShortView shortView in blockingReasons)
                 {
                     allValues.Add(new OneToOneRelationStruct(shortView, shortView.StringRepresentation));
                     if (shortView.Id == _currentCard.BlockingReasonId)
@@ -558,7 +558,7 @@ namespace Torvozo.CRMApplication
             }
 
             // Check if function is enabled
-            oneToOneBlockReason.Enabled = (allShortView3 != null && allShortView3.Length > 0);
+            oneToOneBlockReason.Enabled = (blockingReasons != null && blockingReasons.Length > 0);
 
             // Prepare values to be displayed in the combobox status
             OneToOneRelationStruct statusValid = new OneToOneRelationStruct(Status.Valid, FindMessage(LocalizationEnum.Valid));
@@ -579,7 +579,7 @@ namespace Torvozo.CRMApplication
                 // Check if it's possible to set a card to blocked status
                 allStatusData.Add(statusValid);
                 ValidationView rightBlock = CardServiceManager.MyInstance.GetCardRight(
-                    _login, _b2cSV, _currentCard, CardFunctionEnum.SetCardBlocked);
+                    _login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.SetCardBlocked);
                 if (rightBlock == null || rightBlock.Value == true)
                 {
                     allStatusData.Add(statusBlocked);
@@ -593,7 +593,7 @@ namespace Torvozo.CRMApplication
                 allStatusData.Add(statusBlocked);
                 // Check if it's possible to set a card to valid
                 ValidationView rightBlock = CardServiceManager.MyInstance.GetCardRight(
-                    _login, _b2cSV, _currentCard, CardFunctionEnum.SetCardValid);
+                    _login, _b2cCustomerShortView, _currentCard, CardFunctionEnum.SetCardValid);
                 if (rightBlock == null || rightBlock.Value == true)
                 {
                     allStatusData.Add(statusValid);

@@ -87,14 +87,14 @@ namespace Torvozo.CRMApplication
 					break;
 				case "B2CCustomerId":
 					{
-						ShortView b2cCustomerSearch = B2CCustomerServiceManager.MyInstance.GetShortView(_login, Order.B2CCustomerId);
+						ShortView b2cCustomer = B2CCustomerServiceManager.MyInstance.GetShortView(_login, Order.B2CCustomerId);
 						// A failed lookup or one with an empty id clears the selection rather than
 						// leaving the previous customer shown.
-						if (b2cCustomerSearch != null &&
-							!String.IsNullOrEmpty(b2cCustomerSearch.Id))
+						if (b2cCustomer != null &&
+							!String.IsNullOrEmpty(b2cCustomer.Id))
 						{
 							// Check in initial dictionary.
-							if (!_selectedB2CCustomers.ContainsKey(b2cCustomerSearch.Id) &&
+							if (!_selectedB2CCustomers.ContainsKey(b2cCustomer.Id) &&
 								_selectedB2CCustomers.Count > _cMaxSelectedItemsInOneToOne)
 							{
 								// Remove the first item.
@@ -117,19 +117,19 @@ namespace Torvozo.CRMApplication
 							}
 
 							// Add or update item into dictionary.
-							_selectedB2CCustomers[b2cCustomerSearch.Id] = new OneToOneRelationStruct(b2cCustomerSearch, b2cCustomerSearch.StringRepresentation);
+							_selectedB2CCustomers[b2cCustomer.Id] = new OneToOneRelationStruct(b2cCustomer, b2cCustomer.StringRepresentation);
 
 							// Update the OneToOneRelation list.
 							oneToOneB2CCustomer.SelectedObjectChanged -= oneToOneB2CCustomer_SelectedObjectChanged;
 							// The values are copied into an array because FillValuesList takes an
 							// array. The list then holds every cached customer, not only the
 							// current one.
-							OneToOneRelationStruct[] keepDictionary = new OneToOneRelationStruct[_selectedB2CCustomers.Values.Count];
-							_selectedB2CCustomers.Values.CopyTo(keepDictionary, 0);
-							oneToOneB2CCustomer.FillValuesList(keepDictionary);
+							OneToOneRelationStruct[] cachedValues = new OneToOneRelationStruct[_selectedB2CCustomers.Values.Count];
+							_selectedB2CCustomers.Values.CopyTo(cachedValues, 0);
+							oneToOneB2CCustomer.FillValuesList(cachedValues);
 
 							// Select the needed B2CCustomer.
-							oneToOneB2CCustomer.SelectedObject = _selectedB2CCustomers[b2cCustomerSearch.Id];
+							oneToOneB2CCustomer.SelectedObject = _selectedB2CCustomers[b2cCustomer.Id];
 							oneToOneB2CCustomer.SelectedObjectChanged += oneToOneB2CCustomer_SelectedObjectChanged;
 						}
 						else if (oneToOneB2CCustomer.SelectedObject != null)
@@ -255,13 +255,13 @@ namespace Torvozo.CRMApplication
 					break;
 				case "DeliveryContactId":
 					{
-						ShortView B2CCustomerSearch = B2CCustomerServiceManager.MyInstance.GetShortView(_login, Order.DeliveryContactId);
-						if (B2CCustomerSearch != null &&
-							!String.IsNullOrEmpty(B2CCustomerSearch.Id))
+						ShortView deliveryContact = B2CCustomerServiceManager.MyInstance.GetShortView(_login, Order.DeliveryContactId);
+						if (deliveryContact != null &&
+							!String.IsNullOrEmpty(deliveryContact.Id))
 						{
 							// Same bounded cache as for B2C customers: a new contact is added only
 							// after evicting one entry once the cache is above the limit.
-							if (!_selectedDeliveryContacts.ContainsKey(B2CCustomerSearch.Id) &&
+							if (!_selectedDeliveryContacts.ContainsKey(deliveryContact.Id) &&
 								_selectedDeliveryContacts.Count > _cMaxSelectedItemsInOneToOne)
 							{
 								// Remove the first item.
@@ -281,16 +281,16 @@ namespace Torvozo.CRMApplication
 							}
 
 							// Add or update item into dictionary.
-							_selectedDeliveryContacts[B2CCustomerSearch.Id] = new OneToOneRelationStruct(B2CCustomerSearch, B2CCustomerSearch.StringRepresentation);
+							_selectedDeliveryContacts[deliveryContact.Id] = new OneToOneRelationStruct(deliveryContact, deliveryContact.StringRepresentation);
 
 							// Update the OneToOneRelation list.
 							oneToOneRelationDeliveryContact.SelectedObjectChanged -= oneToOneRelationDeliveryContact_SelectedObjectChanged;
-							OneToOneRelationStruct[] keepDictionary = new OneToOneRelationStruct[_selectedDeliveryContacts.Values.Count];
-							_selectedDeliveryContacts.Values.CopyTo(keepDictionary, 0);
-							oneToOneRelationDeliveryContact.FillValuesList(keepDictionary);
+							OneToOneRelationStruct[] cachedValues = new OneToOneRelationStruct[_selectedDeliveryContacts.Values.Count];
+							_selectedDeliveryContacts.Values.CopyTo(cachedValues, 0);
+							oneToOneRelationDeliveryContact.FillValuesList(cachedValues);
 
 							// Select the needed B2CCustomer.
-							oneToOneRelationDeliveryContact.SelectedObject = _selectedDeliveryContacts[B2CCustomerSearch.Id];
+							oneToOneRelationDeliveryContact.SelectedObject = _selectedDeliveryContacts[deliveryContact.Id];
 							oneToOneRelationDeliveryContact.SelectedObjectChanged += oneToOneRelationDeliveryContact_SelectedObjectChanged;
 						}
 						else if (oneToOneRelationDeliveryContact.SelectedObject != null)
@@ -320,8 +320,7 @@ namespace Torvozo.CRMApplication
 					break;
 				case "TotalAmount":
 					// Get current currency.
-					string result = CurrencyServiceManager.MyInstance.Format(Order.TotalAmount, CurrencyServiceManager.MyInstance.GetMainCurrency());
-					labelAmountWithTaxValue.Text = result ?? String.Empty;
+					labelAmountWithTaxValue.Text = CurrencyServiceManager.MyInstance.Format(Order.TotalAmount, CurrencyServiceManager.MyInstance.GetMainCurrency()) ?? String.Empty;
 					break;
 				case "Town":
 					if (Order.Town != null)

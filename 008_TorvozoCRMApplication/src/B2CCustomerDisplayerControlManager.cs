@@ -169,13 +169,13 @@ namespace Torvozo.CRMApplication
             {
                 var oldCursor = _windowManagerOwner.Cursor;
                 _windowManagerOwner.Cursor = Cursors.WaitCursor;
-                var toSave = GetAttributeViews();
-                if (_additionalAttributeToDisplay != null && !string.IsNullOrEmpty(_additionalAttributeToDisplay.Id) && toSave != null && toSave.ContainsKey(_additionalAttributeToDisplay.Id))
+                var searchAttributes = GetAttributeViews();
+                if (_additionalAttributeToDisplay != null && !string.IsNullOrEmpty(_additionalAttributeToDisplay.Id) && searchAttributes != null && searchAttributes.ContainsKey(_additionalAttributeToDisplay.Id))
                 {
-                    toSave.Remove(_additionalAttributeToDisplay.Id);
+                    searchAttributes.Remove(_additionalAttributeToDisplay.Id);
                 }
 
-                var groups = B2CCustomerServiceManager.MyInstance.GetB2CCustomerGroups(_login, toSave);
+                var groups = B2CCustomerServiceManager.MyInstance.GetB2CCustomerGroups(_login, searchAttributes);
 
                 if (groups == null || groups.Length == 0)
                 {
@@ -184,9 +184,9 @@ namespace Torvozo.CRMApplication
                 else
                 {
                     var attributeSelectedGroupTypeId = Guid.NewGuid();
-                    using (var listAttributeTypeView = Torvozo.Application.HelperClass.GetListAttributeTypeViewControlManager(new ListAttributeTypeView(attributeSelectedGroupTypeId.ToString(), null, groups[0], AttributeValueRestrictionsEnum.ReadOnlyUser, groups, false, false, null)))
+                    using (var listManager = Torvozo.Application.HelperClass.GetListAttributeTypeViewControlManager(new ListAttributeTypeView(attributeSelectedGroupTypeId.ToString(), null, groups[0], AttributeValueRestrictionsEnum.ReadOnlyUser, groups, false, false, null)))
                     {
-                        using (var selectedGroupControl = new ControlListData(listAttributeTypeView))
+                        using (var selectedGroupControl = new ControlListData(listManager))
                         {
                             using (var secondaryWindowManagerSelectionForService = new SecondaryWindowManager(ResourceAccessorNew.MyInstance.GetIcon("TorvoZo.Resources.Objects.Family"), FindMessage(LocalizationEnum.SearchGroupResultTitle), string.Empty, ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.Family", 32, 32), FindMessage(LocalizationEnum.SearchGroupResultDefinition)))
                             {
@@ -194,9 +194,9 @@ namespace Torvozo.CRMApplication
                                 selectedGroupControl.SelectByDoubleClick += control_SelectByDoubleClick;
                                 _currentDisplayedWindowManagerForSelection = secondaryWindowManagerSelectionForService;
                                 PresentationLayerHelper.ShowSecondaryWindow(_windowManagerOwner, new SecondaryWindowEventArgs(secondaryWindowManagerSelectionForService, selectedGroupControl));
-                                if (secondaryWindowManagerSelectionForService.DialogResult == DialogResult.OK && listAttributeTypeView.Value != null && listAttributeTypeView.Value is ListItem)
+                                if (secondaryWindowManagerSelectionForService.DialogResult == DialogResult.OK && listManager.Value != null && listManager.Value is ListItem)
                                 {
-                                    SelectedId = ((ListItem)listAttributeTypeView.Value).Id;
+                                    SelectedId = ((ListItem)listManager.Value).Id;
                                 }
                                 selectedGroupControl.SelectByDoubleClick -= control_SelectByDoubleClick;
                                 _currentDisplayedWindowManagerForSelection = null;
@@ -233,15 +233,15 @@ namespace Torvozo.CRMApplication
 
         private static Dictionary<string, AttributeTypeView> GetAttributes(B2CCustomerView fastB2cCustomer, AttributeTypeView additionalAttributeToDisplay)
         {
-            Dictionary<string, AttributeTypeView> res = null;
+            Dictionary<string, AttributeTypeView> attributes = null;
             if (fastB2cCustomer != null && fastB2cCustomer.GenericAttributeTypes != null && fastB2cCustomer.GenericAttributeTypes.Count > 0)
             {
-                res = new Dictionary<string, AttributeTypeView>(fastB2cCustomer.GenericAttributeTypes);
+                attributes = new Dictionary<string, AttributeTypeView>(fastB2cCustomer.GenericAttributeTypes);
                 if (additionalAttributeToDisplay != null && !string.IsNullOrEmpty(additionalAttributeToDisplay.Id) && !fastB2cCustomer.GenericAttributeTypes.ContainsKey(additionalAttributeToDisplay.Id))
                 {
-                    res[additionalAttributeToDisplay.Id] = additionalAttributeToDisplay;
+                    attributes[additionalAttributeToDisplay.Id] = additionalAttributeToDisplay;
                 }
-                return res;
+                return attributes;
             }
             return null;
         }

@@ -75,17 +75,17 @@ namespace Torvozo.CRMApplication
         public override PropertySheetControl GetPropertySheetControl(object id, out Size propertySheetSize)
         {
             propertySheetSize = PresentationLayerHelper.cStandardWindowSize;
-            ShortView sv = (id == null) ? null : B2CCustomerServiceManager.MyInstance.GetShortView(_login, id.ToString());
-            PropertySheetControl ps = HelperClass.CreatePropertySheetB2CCustomer(this, _login, sv, false, FilteredObjectsNumber > 1, false);
-            if (ps != null)
+            ShortView shortView = (id == null) ? null : B2CCustomerServiceManager.MyInstance.GetShortView(_login, id.ToString());
+            PropertySheetControl propertySheet = HelperClass.CreatePropertySheetB2CCustomer(this, _login, shortView, false, FilteredObjectsNumber > 1, false);
+            if (propertySheet != null)
             {
                 if (_createdPropertySheets == null)
                 {
                     _createdPropertySheets = new List<PropertySheetControl>();
                 }
-                _createdPropertySheets.Add(ps);
+                _createdPropertySheets.Add(propertySheet);
             }
-            return ps;
+            return propertySheet;
         }
 
         public override ObjectPadWindowManager GetObjectPadWindowManagerFromAttribute(ObjectPadAttributeTypeView objectPadAttribute)
@@ -97,9 +97,9 @@ namespace Torvozo.CRMApplication
         {
             if (!Disposed && disposing && _createdPropertySheets != null)
             {
-                foreach (PropertySheetControl ps in _createdPropertySheets)
+                foreach (PropertySheetControl propertySheet in _createdPropertySheets)
                 {
-                    ps.Dispose();
+                    propertySheet.Dispose();
                 }
             }
             base.Dispose(disposing);

@@ -365,7 +365,7 @@ namespace Torvozo.CRMApplication
                     // Both ids stay null unless a group was selected and a members step exists.
                     if (!string.IsNullOrEmpty(_attributeFastGroup.SelectedGroupId) && (_attributeFastGroup.NextAdditionalData != null))
                     {
-                        bool familyFounded = false;
+                        bool familyFound = false;
 
                         //Check previous linked items
                         List<B2CCustomerView> familyMembers = _attributeFastGroup.NextAdditionalData.PreviousLinkedFastB2CCustomers;
@@ -377,7 +377,7 @@ namespace Torvozo.CRMApplication
                             {
                                 if (currentMember.ContactType == B2CCustomerContactTypeEnum.Client)
                                 {
-                                    familyFounded = true;
+                                    familyFound = true;
                                     SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
                                     SelectedB2CCustomerId = currentMember.Id;
                                     break;
@@ -386,7 +386,7 @@ namespace Torvozo.CRMApplication
                         }
 
                         //Check new linked items is not family who was founded
-                        if (!familyFounded)
+                        if (!familyFound)
                         {
                             familyMembers = _attributeFastGroup.NextAdditionalData.NewLinkedFastB2CCustomers;
                             if ((familyMembers != null) && (familyMembers.Count > 0))

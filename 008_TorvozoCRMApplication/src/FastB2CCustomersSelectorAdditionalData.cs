@@ -147,10 +147,10 @@ namespace Torvozo.CRMApplication
                 // Failures are gathered into one result, which stays null when every call succeeds
                 // or returns null.
                 ValidationView deleteValidationTotal = null;
-                foreach (B2CCustomerView loopB2CustomerToDelete in _b2CCustomersToDelete)
+                foreach (B2CCustomerView customerToDelete in _b2CCustomersToDelete)
                 {
                     // Every deletion is attempted, even after an earlier one has failed.
-                    ValidationView deleteValidation = B2CCustomerServiceManager.MyInstance.RemoveObject(_login, loopB2CustomerToDelete);
+                    ValidationView deleteValidation = B2CCustomerServiceManager.MyInstance.RemoveObject(_login, customerToDelete);
 
                     if ((deleteValidation != null) && !deleteValidation.Value)
                     {
@@ -184,12 +184,12 @@ namespace Torvozo.CRMApplication
                 parentShortView.ShortName = _fastGroup.InternalReference;
                 parentShortView.StringRepresentation = _fastGroup.ToString();
 
-                foreach (B2CCustomerView loopB2CustomerToUnlink in _b2CCustomersToUnlink)
+                foreach (B2CCustomerView customerToUnlink in _b2CCustomersToUnlink)
                 {
                     ShortView childShortView = new ShortView();
-                    childShortView.Id = loopB2CustomerToUnlink.Id;
-                    childShortView.ShortName = loopB2CustomerToUnlink.InternalReference;
-                    childShortView.StringRepresentation = loopB2CustomerToUnlink.ToString();
+                    childShortView.Id = customerToUnlink.Id;
+                    childShortView.ShortName = customerToUnlink.InternalReference;
+                    childShortView.StringRepresentation = customerToUnlink.ToString();
 
                     ValidationView unlinkValidation = B2CCustomerLinkServiceManager.MyInstance.RemoveChildLink(_login, parentShortView, childShortView);
 

@@ -62,9 +62,9 @@ namespace Torvozo.CRMApplication
         {
             // The touch-screen extension follows the right when the service returns a
             // ValidationView; any other result, null included, turns it on.
-            if (TouchScreenServiceManager.MyInstance.GetTouchScreenRight() is Torvozo.Services.ValidationView retValue)
+            if (TouchScreenServiceManager.MyInstance.GetTouchScreenRight() is Torvozo.Services.ValidationView touchScreenRight)
             {
-                this.UseTouchScreenExtension = retValue.Value;
+                this.UseTouchScreenExtension = touchScreenRight.Value;
             }
             else
             {

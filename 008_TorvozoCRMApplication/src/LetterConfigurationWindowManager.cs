@@ -56,8 +56,8 @@ namespace Torvozo.CRMApplication
 		{
 			// A missing touch screen right counts as allowed, so the extension is used unless the
 			// right exists and is false.
-			ValidationView myTSright = TouchScreenServiceManager.MyInstance.GetTouchScreenRight();
-			UseTouchScreenExtension = (myTSright == null || myTSright.Value);
+			ValidationView touchScreenRight = TouchScreenServiceManager.MyInstance.GetTouchScreenRight();
+			UseTouchScreenExtension = (touchScreenRight == null || touchScreenRight.Value);
 
 			TitleIcon = _defaultIcon;
 			TitleText = FindMessage(LocalizationEnum.TitleText);

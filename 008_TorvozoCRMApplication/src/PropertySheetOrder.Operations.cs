@@ -42,8 +42,8 @@ namespace Torvozo.CRMApplication
             // the tree always reflects the service and not local edits.
             this.Order.Operations = OrderServiceManager.MyInstance.GetOrderOperations(_login, Order.OrderToOrderView(this.Order));
 
-            decimal totalTaxAmount = (decimal)0.0;
-            decimal totalAmountWithTaxes = (decimal)0.0;
+            decimal totalTaxAmount = 0m;
+            decimal totalAmountWithTaxes = 0m;
 
             // With no operations, no root node is created, so the tree stays empty and the order
             // node cannot be selected. The totals below then show zero.
@@ -55,7 +55,7 @@ namespace Torvozo.CRMApplication
 
                 foreach (OrderOperationView operation in this.Order.Operations)
                 {
-                    decimal taxAmount = (decimal)0.0;
+                    decimal taxAmount = 0m;
 
                     // A zero amount or zero rate gives no tax. Skipping the formula in these cases
                     // also keeps the division below from running when it is not needed.
@@ -69,7 +69,7 @@ namespace Torvozo.CRMApplication
                         // the tax is the rest. For example, with Amount 120 and rate 20, net is
                         // 100 and tax is 20.
                         taxAmount = operation.Amount -
-                            (operation.Amount * ((decimal)100.0) / (((decimal)100.0) + operation.TaxRate));
+                            (operation.Amount * 100m / (100m + operation.TaxRate));
                     }
 
                     // Totals are summed across operations regardless of each operation's currency.
@@ -390,7 +390,7 @@ namespace Torvozo.CRMApplication
         /// </summary>
         private void timerCheckingReport_Tick(object sender, EventArgs e)
         {
-            if ((_selectedNode != null) && (_checkingNode != _selectedNode) && (lastNodeSelection.AddMilliseconds(500) < DateTime.Now))
+            if ((_selectedNode != null) && (_checkingNode != _selectedNode) && (lastNodeSelection.AddMilliseconds(minNodeSelectionDelay) < DateTime.Now))
             {
                 // The timer is stopped while the report loads, so a slow load cannot start another
                 // tick, and it restarts only after the timestamp is reset.
@@ -592,12 +592,12 @@ namespace Torvozo.CRMApplication
         /// Recursively applies one status to the order and every ticket below the node. Operation
         /// nodes are only walked through.
         /// </summary>
-        private void SetTreeConformityStatus(OrderConformityStatusEnum status, string rejectionReason, TreeNode node)
+        private void SetTreeConformityStatus(OrderConformityStatusEnum status, string rejectionReasonId, TreeNode node)
         {
             if (node.Tag is OrderOperationItemView)
             {
                 OrderOperationItemView item = (OrderOperationItemView)node.Tag;
-                this.Order.UpdateOperationItem(item, status, rejectionReason);
+                this.Order.UpdateOperationItem(item, status, rejectionReasonId);
                 RefreshNode(node);
             }
             else if (node.Tag is Order)
@@ -608,7 +608,7 @@ namespace Torvozo.CRMApplication
 
             foreach (TreeNode n in node.Nodes)
             {
-                SetTreeConformityStatus(status, rejectionReason, n);
+                SetTreeConformityStatus(status, rejectionReasonId, n);
             }
         }
 
@@ -799,11 +799,11 @@ namespace Torvozo.CRMApplication
             _b2bCustomers.Clear();
             if (list != null)
             {
-                foreach (ShortView v in list)
+                foreach (ShortView b2bCustomer in list)
                 {
-                    OneToOneRelationStruct oneToOneRelationStruct = new OneToOneRelationStruct(v, v.StringRepresentation);
-                    values.Add(oneToOneRelationStruct);
-                    _b2bCustomers[v.Id] = oneToOneRelationStruct;
+                    OneToOneRelationStruct value = new OneToOneRelationStruct(b2bCustomer, b2bCustomer.StringRepresentation);
+                    values.Add(value);
+                    _b2bCustomers[b2bCustomer.Id] = value;
                 }
             }
             this.oneToOneRelationB2BCustomer.FillValuesList(values.ToArray());

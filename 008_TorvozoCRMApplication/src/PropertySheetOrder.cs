@@ -381,10 +381,10 @@ namespace Torvozo.CRMApplication
             this.SetControlProperty(this.textBoxZipCode, typeof(Order).GetProperty("ZipCode"));
             this.SetControlProperty(this.oneToOneRelationDeliveryContact, typeof(Order).GetProperty("DeliveryContactId"));
 
-            List<OneToOneRelationStruct> oneToOneRelationStruct = null;
+            List<OneToOneRelationStruct> relationValues = null;
             ShortView[] shortViews = null;
 
-            oneToOneRelationStruct = new List<OneToOneRelationStruct>();
+            relationValues = new List<OneToOneRelationStruct>();
             // Each lookup dictionary is cleared before it is refilled, so a repeated load does not
             // mix old entries with new ones. Entries are keyed by ShortView.Id. If an Id appears
             // twice, the dictionary keeps the last entry, while the list shown to the user keeps
@@ -398,15 +398,15 @@ namespace Torvozo.CRMApplication
                 foreach (ShortView shortViewItem in shortViews)
                 {
                     OneToOneRelationStruct value = new OneToOneRelationStruct(shortViewItem, shortViewItem.StringRepresentation);
-                    oneToOneRelationStruct.Add(value);
+                    relationValues.Add(value);
                     _countries[shortViewItem.Id] = value;
                 }
             }
             // The country list is filled even when it is empty, so the control never keeps items
             // from an earlier load.
-            oneToOneRelationCountry.FillValuesList(oneToOneRelationStruct.ToArray());
+            oneToOneRelationCountry.FillValuesList(relationValues.ToArray());
 
-            oneToOneRelationStruct = new List<OneToOneRelationStruct>();
+            relationValues = new List<OneToOneRelationStruct>();
             _locations.Clear();
             shortViews = OrderServiceManager.MyInstance.GetListItem(_login, null, OrderDataListEnum.Locations);
             if (shortViews != null)
@@ -414,13 +414,13 @@ namespace Torvozo.CRMApplication
                 foreach (ShortView shortViewItem in shortViews)
                 {
                     OneToOneRelationStruct value = new OneToOneRelationStruct(shortViewItem, shortViewItem.StringRepresentation);
-                    oneToOneRelationStruct.Add(value);
+                    relationValues.Add(value);
                     _locations[shortViewItem.Id] = value;
                 }
             }
-            oneToOneRelationLocation.FillValuesList(oneToOneRelationStruct.ToArray());
+            oneToOneRelationLocation.FillValuesList(relationValues.ToArray());
 
-            oneToOneRelationStruct = new List<OneToOneRelationStruct>();
+            relationValues = new List<OneToOneRelationStruct>();
             _rejectionReasons.Clear();
             shortViews = OrderServiceManager.MyInstance.GetListItem(_login, null, OrderDataListEnum.OrderRejectionReasons);
             if (shortViews != null)
@@ -428,7 +428,7 @@ namespace Torvozo.CRMApplication
                 foreach (ShortView shortViewItem in shortViews)
                 {
                     OneToOneRelationStruct value = new OneToOneRelationStruct(shortViewItem, shortViewItem.StringRepresentation);
-                    oneToOneRelationStruct.Add(value);
+                    relationValues.Add(value);
                     _rejectionReasons[shortViewItem.Id] = value;
                     // Each rejection reason also becomes a menu item under both the invalid and
                     // the blocked split buttons. The ShortView is kept in Tag so the click handler
@@ -457,7 +457,7 @@ namespace Torvozo.CRMApplication
 
                 }
             }
-            oneToOneRelationRejectionReason.FillValuesList(oneToOneRelationStruct.ToArray());
+            oneToOneRelationRejectionReason.FillValuesList(relationValues.ToArray());
             // The split button's tooltip shows the first reason, which is the one checked above.
             // If no rejection reasons were loaded, the drop-down stays empty and the tooltip keeps
             // its designer value.
@@ -474,7 +474,7 @@ namespace Torvozo.CRMApplication
             }
 
 
-            oneToOneRelationStruct = new List<OneToOneRelationStruct>();
+            relationValues = new List<OneToOneRelationStruct>();
             _sources.Clear();
             shortViews = OrderServiceManager.MyInstance.GetListItem(_login, null, OrderDataListEnum.OrderSources);
             if (shortViews != null)
@@ -482,14 +482,14 @@ namespace Torvozo.CRMApplication
                 foreach (ShortView shortViewItem in shortViews)
                 {
                     OneToOneRelationStruct value = new OneToOneRelationStruct(shortViewItem, shortViewItem.StringRepresentation);
-                    oneToOneRelationStruct.Add(value);
+                    relationValues.Add(value);
                     _sources[shortViewItem.Id] = value;
                 }
             }
             // Sources follow the same load pattern as countries and locations.
-            oneToOneRelationSource.FillValuesList(oneToOneRelationStruct.ToArray());
+            oneToOneRelationSource.FillValuesList(relationValues.ToArray());
 
-            oneToOneRelationStruct = new List<OneToOneRelationStruct>();
+            relationValues = new List<OneToOneRelationStruct>();
             _deliveryModes.Clear();
             // Delivery modes come from the enum rather than the service. Both the Id and the
             // second ShortView argument are the enum name, for example "Home", so a stored
@@ -501,10 +501,10 @@ namespace Torvozo.CRMApplication
                     deliveryModeEnum.ToString(),
                     GetDeliveryModeName(deliveryModeEnum));
                 OneToOneRelationStruct value = new OneToOneRelationStruct(shortViewItem, shortViewItem.StringRepresentation);
-                oneToOneRelationStruct.Add(value);
+                relationValues.Add(value);
                 _deliveryModes[shortViewItem.Id] = value;
             }
-            oneToOneRelationDeliveryMode.FillValuesList(oneToOneRelationStruct.ToArray());
+            oneToOneRelationDeliveryMode.FillValuesList(relationValues.ToArray());
 
             // The image list is cleared first so the keys can be added again without clashing.
             // Tree nodes refer to these images by the OperationImageKeyEnum names, so each key

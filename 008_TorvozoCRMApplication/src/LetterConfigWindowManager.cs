@@ -58,7 +58,7 @@ namespace Torvozo.CRMApplication
 		/// <summary>
 		/// Zero means no flag is set. If the enum is used as flags, no control starts enabled.
 		/// </summary>
-		private Controls4LetterConfigurationWindowEnum _enabledControls = 0;
+		private Controls4LetterConfigurationWindowEnum _enabledControls = Controls4LetterConfigurationWindowEnum.None;
 
 		/// <summary>
 		/// A new manager starts with every Produce flag off and every template, printer, subject

@@ -251,7 +251,7 @@ namespace Torvozo.CRMApplication
 				return;
 			}
 
-            Cursor c = Cursor;
+            Cursor previousCursor = Cursor;
 			Cursor = Cursors.WaitCursor;
             // The pad is created with false, and only a single selection is taken; an OK with zero
             // or several ids leaves the buyer unchanged.
@@ -269,7 +269,7 @@ namespace Torvozo.CRMApplication
                     }
                 }
             }
-			Cursor = c;
+			Cursor = previousCursor;
 		}
 
         private void oneToOneB2CCustomer_EditButtonClicked(object sender, EventArgs e)
@@ -279,10 +279,10 @@ namespace Torvozo.CRMApplication
                 return;
             }
 
-            Cursor c = Cursor;
+            Cursor previousCursor = Cursor;
             Cursor = Cursors.WaitCursor;
             EditB2CCustomer(Order.B2CCustomerId);
-            Cursor = c;
+            Cursor = previousCursor;
         }
 
         /// <summary>
@@ -300,7 +300,7 @@ namespace Torvozo.CRMApplication
                 return;
             }
 
-            Cursor c = Cursor;
+            Cursor previousCursor = Cursor;
             Cursor = Cursors.WaitCursor;
             B2CCustomerView customer = (B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(_login, id);
             if (customer != null)
@@ -334,7 +334,7 @@ namespace Torvozo.CRMApplication
                 }
             }
 
-            Cursor = c;
+            Cursor = previousCursor;
         }
 
         /// <summary>
@@ -385,10 +385,10 @@ namespace Torvozo.CRMApplication
                 return;
             }
 
-            Cursor c = Cursor;
+            Cursor previousCursor = Cursor;
             Cursor = Cursors.WaitCursor;
             EditB2CCustomer(Order.DeliveryContactId);
-            Cursor = c;
+            Cursor = previousCursor;
         }
 
         private void oneToOneRelationDeliveryContact_BrowseButtonClicked(object sender, EventArgs e)
@@ -398,7 +398,7 @@ namespace Torvozo.CRMApplication
                 return;
             }
 
-            Cursor c = Cursor;
+            Cursor previousCursor = Cursor;
             Cursor = Cursors.WaitCursor;
             using (Torvozo.Application.ObjectPadWindowManager objectPad = new B2CCustomerObjectPadWindowManager(_login, false))
             {
@@ -412,7 +412,7 @@ namespace Torvozo.CRMApplication
                     }
                 }
             }
-            Cursor = c;
+            Cursor = previousCursor;
         }
 
         /// <summary>

@@ -171,21 +171,21 @@ Public MustInherit Class ContractorService
 			Return Nothing
 		End If
 
-		For Each itemIdentifiers As TicketItemIdentifier In TicketItemIdentifiers
+		For Each ticketItemIdentifier As TicketItemIdentifier In TicketItemIdentifiers
 			Dim locked As Boolean = False
 			Try
-				Session.LockTransaction(itemIdentifiers.TicketOrderItemID)
+				Session.LockTransaction(ticketItemIdentifier.TicketOrderItemID)
 				locked = True
-				Session.Flow.TraceFromVendorFlow(itemIdentifiers.TicketOrderItemID, TicketItemIdentifiers)
+				Session.Flow.TraceFromVendorFlow(ticketItemIdentifier.TicketOrderItemID, TicketItemIdentifiers)
 
-				Dim errInfo() As CancelationError = CancelTicketItemIdentifier(itemIdentifiers)
+				Dim errInfo() As CancelationError = CancelTicketItemIdentifier(ticketItemIdentifier)
 
-				Session.Flow.TraceToVendorFlow(itemIdentifiers.TicketOrderItemID, errInfo)
+				Session.Flow.TraceToVendorFlow(ticketItemIdentifier.TicketOrderItemID, errInfo)
 				' Success is counted once per order item identifier, not per ticket.
 				If IsNothing(errInfo) OrElse errInfo.Length = 0 Then
 					successCounter += 1
-					If Session.Logger.IsValidLevel(LogLevel.Verbose) AndAlso Not IsNothing(itemIdentifiers.TicketItems) Then
-						For Each ticketIdentifier As TicketIdentifier In itemIdentifiers.TicketItems
+					If Session.Logger.IsValidLevel(LogLevel.Verbose) AndAlso Not IsNothing(ticketItemIdentifier.TicketItems) Then
+						For Each ticketIdentifier As TicketIdentifier In ticketItemIdentifier.TicketItems
 							Session.Logger.Trace(LogLevel.Verbose, String.Format("Cancellation done (reservation={0})", ticketIdentifier.ReservationNumber))
 						Next ticketIdentifier
 					End If
@@ -201,14 +201,14 @@ Public MustInherit Class ContractorService
 				Session.Logger.TraceException(LogLevel.Error, ex)
 				' An unexpected failure rejects every requested ticket of this identifier with
 				' UndefinedError.
-				rejectedCancelations.AddRange(GetRejectedCancelations(itemIdentifiers, GetErrorInfo(ErrorCodeEnum.UndefinedError)))
+				rejectedCancelations.AddRange(GetRejectedCancelations(ticketItemIdentifier, GetErrorInfo(ErrorCodeEnum.UndefinedError)))
 			Finally
 				If locked Then
-					Session.UnlockTransaction(itemIdentifiers.TicketOrderItemID)
+					Session.UnlockTransaction(ticketItemIdentifier.TicketOrderItemID)
 				End If
 			End Try
 
-		Next itemIdentifiers
+		Next ticketItemIdentifier
 
 		If successCounter > 0 Then
 			Session.Logger.Trace(LogLevel.Info, New MessageBuilder("Cancellations done").AppendItemCount(successCounter).ToString)
@@ -335,10 +335,10 @@ Public MustInherit Class ContractorService
 		Next ti
 
 		'Exclude already canceled items
-		Dim canceledItems As New List(Of GDTAPersist.TicketItem)
+		Dim itemsToCancel As New List(Of GDTAPersist.TicketItem)
 		For Each ti As GDTAPersist.TicketItem In ticketOrderItem.TicketItems
 			If Not ti.IsCanceled AndAlso identifiers.ContainsKey(ti.Id) Then
-				canceledItems.Add(ti)
+				itemsToCancel.Add(ti)
 			End If
 		Next ti
 
@@ -346,7 +346,7 @@ Public MustInherit Class ContractorService
 		' cancelled. Later steps rely on this filtered list and never see the full stored
 		' list.
 		ticketOrderItem.TicketItems.Clear()
-		ticketOrderItem.TicketItems.AddRange(canceledItems)
+		ticketOrderItem.TicketItems.AddRange(itemsToCancel)
 
 		Return True
 	End Function
@@ -1109,8 +1109,8 @@ Public MustInherit Class ContractorService
 
 	Private Function GetConfirmation(ticketOrderItem As GDTAPersist.TicketOrderItem) As TicketOrderItemConfirmation
 
-		Dim [cObj] As New TicketOrderItemConfirmation
-		With [cObj]
+		Dim confirmation As New TicketOrderItemConfirmation
+		With confirmation
 			.ContactID = GetContactId(ticketOrderItem.ContactId)
 			.TicketOrderItemID = ticketOrderItem.Id
 
@@ -1123,7 +1123,7 @@ Public MustInherit Class ContractorService
 
 		End With
 
-		Return [cObj]
+		Return confirmation
 	End Function
 
 	Private Function GetConfirmation(ticketItem As GDTAPersist.TicketItem) As TicketItemConfirmation
@@ -1374,7 +1374,6 @@ Public MustInherit Class ContractorService
 #Region "Mapping WS Objects (Confirmation) => persistance Objects (AlreadyBooked)"
 
 	Private Function GetAlreadyBookedOrderConfirmation(order As GDTAPersist.Order) As OrderConfirmation
-		Dim orderItemsSubs As New GCollectionGOrderItem
 		Dim orderConfirmation As New OrderConfirmation
 		With orderConfirmation
 			.OrderID = order.Id
@@ -1414,8 +1413,8 @@ Public MustInherit Class ContractorService
 	End Function
 
 	Private Function GetAlreadyBookedTicketOrderItemConfirmation(orderItem As GDTAPersist.TicketOrderItem) As TicketOrderItemConfirmation
-		Dim [cObj] As New TicketOrderItemConfirmation
-		With [cObj]
+		Dim confirmation As New TicketOrderItemConfirmation
+		With confirmation
 			.ContactID = GetContactId(orderItem.ContactId)
 			.TicketOrderItemID = orderItem.Id
 			Dim TicketItemConfirmations As New List(Of TicketItemConfirmation)
@@ -1424,7 +1423,7 @@ Public MustInherit Class ContractorService
 			Next ticketItem
 			.TicketItemConfirmations = TicketItemConfirmations.ToArray
 		End With
-		Return [cObj]
+		Return confirmation
 	End Function
 
 	Private Function GetAlreadyBookedTicketItemConfirmation(ticketItem As GDTAPersist.TicketItem) As TicketItemConfirmation
@@ -2075,37 +2074,37 @@ Public MustInherit Class ContractorService
 				Return contactA.ContactID.Value = contactB.ContactID.Value
 
 			ElseIf TypeOf contactA Is GB2BContact Then
-				Dim contactBBcBcontact As GB2BContact = DirectCast(contactB, GB2BContact)
-				Dim contactABcontact As GB2BContact = DirectCast(contactA, GB2BContact)
-				Return (contactABcontact.Name.Value = contactBBcBcontact.Name.Value AndAlso
-					contactABcontact.Description.Value = contactBBcBcontact.Description.Value AndAlso
-					contactABcontact.AdditionalName.Value = contactBBcBcontact.AdditionalName.Value AndAlso
-					contactABcontact.Iban.Value = contactBBcBcontact.Iban.Value AndAlso
-					contactABcontact.Unique_Id.Value = contactBBcBcontact.Unique_Id.Value)
+				Dim b2bContactB As GB2BContact = DirectCast(contactB, GB2BContact)
+				Dim b2bContactA As GB2BContact = DirectCast(contactA, GB2BContact)
+				Return (b2bContactA.Name.Value = b2bContactB.Name.Value AndAlso
+					b2bContactA.Description.Value = b2bContactB.Description.Value AndAlso
+					b2bContactA.AdditionalName.Value = b2bContactB.AdditionalName.Value AndAlso
+					b2bContactA.Iban.Value = b2bContactB.Iban.Value AndAlso
+					b2bContactA.Unique_Id.Value = b2bContactB.Unique_Id.Value)
 
 			ElseIf TypeOf contactA Is GGroupContact Then
-				Dim contactBGGroupContact As GGroupContact = DirectCast(contactB, GGroupContact)
-				Dim contactAGGGroupContact As GGroupContact = DirectCast(contactA, GGroupContact)
-				Return (contactAGGGroupContact.Name.Value = contactBGGroupContact.Name.Value AndAlso
-					contactAGGGroupContact.Description.Value = contactBGGroupContact.Description.Value)
+				Dim groupContactB As GGroupContact = DirectCast(contactB, GGroupContact)
+				Dim groupContactA As GGroupContact = DirectCast(contactA, GGroupContact)
+				Return (groupContactA.Name.Value = groupContactB.Name.Value AndAlso
+					groupContactA.Description.Value = groupContactB.Description.Value)
 			Else
-				Dim contactBGB2CContact As GB2CContact = DirectCast(contactB, GB2CContact)
-				Dim contactAGGGB2CContact As GB2CContact = DirectCast(_contact, GB2CContact)
-				Return (contactAGGGB2CContact.Title.Value = contactBGB2CContact.Title.Value AndAlso
-					contactAGGGB2CContact.FirstName.Value = contactBGB2CContact.FirstName.Value AndAlso
-					contactAGGGB2CContact.MiddleName.Value = contactBGB2CContact.MiddleName.Value AndAlso
-					contactAGGGB2CContact.LastName.Value = contactBGB2CContact.LastName.Value AndAlso
-					contactAGGGB2CContact.BirthDate.IsEgalTo(contactBGB2CContact.BirthDate) AndAlso
-					contactAGGGB2CContact.Gender = contactBGB2CContact.Gender AndAlso
-					contactAGGGB2CContact.Nationality.Value = contactBGB2CContact.Nationality.Value AndAlso
-					contactAGGGB2CContact.AcceptsMailing.Value = contactBGB2CContact.AcceptsMailing.Value AndAlso
-					contactAGGGB2CContact.Abbreviation.Value = contactBGB2CContact.Abbreviation.Value AndAlso
-					contactAGGGB2CContact.Salutation.Value = contactBGB2CContact.Salutation.Value AndAlso
-					contactAGGGB2CContact.Phone.Value = contactBGB2CContact.Phone.Value AndAlso
-					contactAGGGB2CContact.MobilePhone.Value = contactBGB2CContact.MobilePhone.Value AndAlso
-					contactAGGGB2CContact.Fax.Value = contactBGB2CContact.Fax.Value AndAlso
-					contactAGGGB2CContact.EMail.Value = contactBGB2CContact.EMail.Value AndAlso
-					contactAGGGB2CContact.Website.Value = contactBGB2CContact.Website.Value)
+				Dim b2cContactB As GB2CContact = DirectCast(contactB, GB2CContact)
+				Dim b2cContactA As GB2CContact = DirectCast(_contact, GB2CContact)
+				Return (b2cContactA.Title.Value = b2cContactB.Title.Value AndAlso
+					b2cContactA.FirstName.Value = b2cContactB.FirstName.Value AndAlso
+					b2cContactA.MiddleName.Value = b2cContactB.MiddleName.Value AndAlso
+					b2cContactA.LastName.Value = b2cContactB.LastName.Value AndAlso
+					b2cContactA.BirthDate.IsEgalTo(b2cContactB.BirthDate) AndAlso
+					b2cContactA.Gender = b2cContactB.Gender AndAlso
+					b2cContactA.Nationality.Value = b2cContactB.Nationality.Value AndAlso
+					b2cContactA.AcceptsMailing.Value = b2cContactB.AcceptsMailing.Value AndAlso
+					b2cContactA.Abbreviation.Value = b2cContactB.Abbreviation.Value AndAlso
+					b2cContactA.Salutation.Value = b2cContactB.Salutation.Value AndAlso
+					b2cContactA.Phone.Value = b2cContactB.Phone.Value AndAlso
+					b2cContactA.MobilePhone.Value = b2cContactB.MobilePhone.Value AndAlso
+					b2cContactA.Fax.Value = b2cContactB.Fax.Value AndAlso
+					b2cContactA.EMail.Value = b2cContactB.EMail.Value AndAlso
+					b2cContactA.Website.Value = b2cContactB.Website.Value)
 			End If
 
 		End Function

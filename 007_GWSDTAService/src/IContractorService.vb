@@ -15,7 +15,7 @@ Public Interface IContractorService
     Function CheckOrderConsumptionStatus(ConsumptionIdentifierList As ConsumptionIdentifier()) As GWSDTACommon.ConsumptionItem()
     Function CheckOnlineStatus() As AccessLocationItem()
 
-#Region "2019-01 Changes"
+#Region "Ticket item cancellation and permissions"
     Function CancelTicketItems(TicketItemIdentifiers() As TicketItemIdentifier) As CancelationError()
     ''' <summary>
     ''' A permission is looked up by its serial number; the batch calls below take serial numbers or

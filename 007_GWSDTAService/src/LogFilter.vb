@@ -10,7 +10,7 @@ Public Class LogFilter
         _Services = services
 
         ' The threshold is capped at 2. A filter configured above 2 still accepts levels 2 and up.
-        _minLevel = Math.Min(2, CInt(logLevel))
+        _minLevel = Math.Min(CInt(LogLevel.Info), CInt(logLevel))
     End Sub
 
     Public ReadOnly Property Catalog As String

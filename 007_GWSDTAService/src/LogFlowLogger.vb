@@ -100,7 +100,6 @@ Public Class LogFlowLogger
 
             Dim serializer As New XmlSerializer(obj.GetType)
             serializer.Serialize(writer, obj)
-            stream = CType(writer.BaseStream, MemoryStream)
 
             Dim xmlString As String = New UTF8Encoding().GetString(stream.ToArray)
             ' Asc maps the decoded UTF-8 byte-order mark to '?' (63). Dropping it makes the text

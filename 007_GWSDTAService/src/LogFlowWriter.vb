@@ -63,20 +63,20 @@ Public Class LogFlowWriter
                 map.Add(e, e)
             Next
 
-            Dim strArray As String() = Directory.GetDirectories(_flowFolderPath)
-            For index As Integer = 0 To strArray.Length - 1
-                Dim path1 As String = strArray(index)
-                Dim name As String = New DirectoryInfo(path1).Name
+            Dim serviceFolders As String() = Directory.GetDirectories(_flowFolderPath)
+            For index As Integer = 0 To serviceFolders.Length - 1
+                Dim serviceFolder As String = serviceFolders(index)
+                Dim name As String = New DirectoryInfo(serviceFolder).Name
                 If map.ContainsKey(name) Then
-                    For Each path2 As String In Directory.GetDirectories(path1)
-                        Dim creationTime As Date = New DirectoryInfo(path2).CreationTime
+                    For Each requestFolder As String In Directory.GetDirectories(serviceFolder)
+                        Dim creationTime As Date = New DirectoryInfo(requestFolder).CreationTime
                         ' Age counts whole days from the creation date. With archives = 3, a
                         ' folder created on the 1st is deleted from the 4th on.
                         Dim d As Date = New Date(creationTime.Year, creationTime.Month, creationTime.Day).AddDays(CDbl(_archives))
                         If d <= Today Then
                             ' A failed delete is skipped and not counted.
                             Try
-                                Directory.Delete(path2, True)
+                                Directory.Delete(requestFolder, True)
                                 total += 1
                             Catch ex As Exception
                             End Try

@@ -71,11 +71,11 @@ Public Class LogWriter
                 MakeArchi(date0.Date)
 
                 Dim found = File.Exists(_filePath)
-                Dim sr = File.AppendText(_filePath)
+                Dim writer = File.AppendText(_filePath)
 
-                sr.WriteLine(msg)
-                sr.Flush()
-                sr.Close()
+                writer.WriteLine(msg)
+                writer.Flush()
+                writer.Close()
                 If Not found Then
                     ' The creation time marks the file's day. It is set only on a new file, and
                     ' MakeArchi compares it with today.

@@ -101,7 +101,7 @@ Friend Class GGTSKPhoto
 
       '----- Create the Pause Menu Item and add it to the Context Menu -----
 
-      mnuPause = New System.Windows.Forms.MenuItem(GGlobal.MMessage.FindMessage(0, 0), AddressOf mnuPause_Click)
+      mnuPause = New System.Windows.Forms.MenuItem(GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUITDfrmGTSKPh, GDeclaration.ELabel.EmnuPause), AddressOf mnuPause_Click)
       mnuPause.DefaultItem = True
       BuildContextMenu.MenuItems.Add(mnuPause)
 
@@ -109,7 +109,7 @@ Friend Class GGTSKPhoto
       BuildContextMenu.MenuItems.Add("-")
       '----- Create Exit Menu Item and add it to the Context Menu -----
 
-      mnuQuit = New System.Windows.Forms.MenuItem(GGlobal.MMessage.FindMessage(0, 1), AddressOf mnuQuit_Click)
+      mnuQuit = New System.Windows.Forms.MenuItem(GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUITDfrmGTSKPh, GDeclaration.ELabel.EmnuQuit), AddressOf mnuQuit_Click)
       BuildContextMenu.MenuItems.Add(mnuQuit)
    End Function
 
@@ -210,7 +210,7 @@ Friend Class GGTSKPhoto
 
    Public Function Init() As Boolean
       Dim nValue As Short
-      Dim nErr As Short
+      Dim bMessageOK As Boolean
       Dim strValue As String
       Dim section() As String
       Dim nPos As Integer
@@ -236,8 +236,8 @@ Friend Class GGTSKPhoto
       MDataBaseName = GBasicGBGlobal_definst.GB.G7Path & "\" & MDataBaseName
 
       '----- initialize the database of messages -----
-      nErr = GGlobal.MMessage.Init(MDataBaseName)
-      If nErr = False Then
+      bMessageOK = GGlobal.MMessage.Init(MDataBaseName)
+      If bMessageOK = False Then
          Return False
       End If
 
@@ -307,34 +307,34 @@ Friend Class GGTSKPhoto
    ''' </summary>
    Private Function InitDsnSD370() As Boolean
 
-      Dim gbiz As New GData.GDGlobal
-      Dim Dma As GData.GGData = gbiz.GD
-      If Dma.Init() = False Then
+      Dim dataGlobal As New GData.GDGlobal
+      Dim gd As GData.GGData = dataGlobal.GD
+      If gd.Init() = False Then
          Return False
       End If
 
 
       Dim gGSDControl As New GSDControl.GSDGlobal
-      Dim Ma As GSDControl.GGSDControl = gGSDControl.GGSDC
-      If Ma.Init() = False Then
+      Dim sdControl As GSDControl.GGSDControl = gGSDControl.GGSDC
+      If sdControl.Init() = False Then
          Return False
       End If
 
-      GSharedPath = Dma.GSharedPath
-      UseOcc = Ma.UseOcc
-      OccRegionId = Ma.CommonConfig.RegionId
+      GSharedPath = gd.GSharedPath
+      UseOcc = sdControl.UseOcc
+      OccRegionId = sdControl.CommonConfig.RegionId
 
       Dim SkCompany As New GSDControl.GACSkiCompany
 
       ' Stops start-up with a message if the company is unknown or its DAZ server or database is
       ' blank.
-      If SkCompany.Find(Dma.CompanyCode) = False OrElse String.IsNullOrEmpty(SkCompany.DAZServer.Value) OrElse String.IsNullOrEmpty(SkCompany.DAZDatabase.Value) Then
+      If SkCompany.Find(gd.CompanyCode) = False OrElse String.IsNullOrEmpty(SkCompany.DAZServer.Value) OrElse String.IsNullOrEmpty(SkCompany.DAZDatabase.Value) Then
          MsgBox("DAZ connection is not configured yet : Check configuration in Access Adapter module")
          Return False
 
       End If
-      SqlLogin = Ma.CommonConfig.SqlLogin
-      SqlPassword = Ma.CommonConfig.SqlPassword
+      SqlLogin = sdControl.CommonConfig.SqlLogin
+      SqlPassword = sdControl.CommonConfig.SqlPassword
 
       Dim DSN As New GBasic.GDsn
       DSN.InitSQLServer(strDSN, SkCompany.DAZServer.Value, SkCompany.DAZDatabase.Value)
@@ -343,8 +343,8 @@ Friend Class GGTSKPhoto
       End If
 
       ' These modules are needed only to read settings, so their connections are released.
-      Dma.DisconnectDB()
-      Ma.DisconnectDB()
+      gd.DisconnectDB()
+      sdControl.DisconnectDB()
 
       Return True
    End Function
@@ -358,16 +358,16 @@ Friend Class GGTSKPhoto
 
       Select Case GGlobal.AppState
          Case GDeclaration.eState.EStatePause
-            strTip &= " - " & GGlobal.MMessage.FindMessage(0, 2)
+            strTip &= " - " & GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUITDfrmGTSKPh, GDeclaration.ELabel.EPause)
 
             aIcon = GUI.GGUI.LoadIconFromAssembly("TskPhotoPause.ico", System.Reflection.Assembly.GetExecutingAssembly())
 
          Case GDeclaration.eState.EStateOffSchedule
-            strTip &= " - " & GGlobal.MMessage.FindMessage(0, 3)
+            strTip &= " - " & GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUITDfrmGTSKPh, GDeclaration.ELabel.EOff)
 
             aIcon = GUI.GGUI.LoadIconFromAssembly("TskPhotoOff.ico", System.Reflection.Assembly.GetExecutingAssembly())
          Case GDeclaration.eState.EStateErrorDB
-            strTip &= " - " & GGlobal.MMessage.FindMessage(0, 4)
+            strTip &= " - " & GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUITDfrmGTSKPh, GDeclaration.ELabel.EError)
 
             aIcon = GUI.GGUI.LoadIconFromAssembly("TskPhotoError.ico", System.Reflection.Assembly.GetExecutingAssembly())
       End Select

@@ -323,7 +323,7 @@ Friend Class SD350
       MDB.EndTransaction(bContinue)
 
       If bContinue = False Then
-         strMsg = GGlobal.MMessage.FindMessage(1, ELabel.EErrInsertPhoto)
+         strMsg = GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUISD350, ELabel.EErrInsertPhoto)
          strMsg &= " (InsertRecord)"
          strMsg &= ControlChars.CrLf & GBasicGBGlobal_definst.GB.Error.System
 
@@ -476,7 +476,7 @@ Friend Class SD350
       Return True
 
 ERR_DecodeName:
-      _Trace.Print(TraceLevel.Warning, GGlobal.MMessage.FindMessage(1, ELabel.EErrDecodeName) & " <" & FileName & ">")
+      _Trace.Print(TraceLevel.Warning, GGlobal.MMessage.FindMessage(GDeclaration.EUITSKPHDomain.EUISD350, ELabel.EErrDecodeName) & " <" & FileName & ">")
       Return False
    End Function
 

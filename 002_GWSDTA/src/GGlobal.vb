@@ -55,9 +55,9 @@ Public Module GGlobal
 
   Private Function LoadSettings() As ApplicationSettings
     Dim connectionString = ParseString(ConfigurationManager.AppSettings("dsn"), "GDTA")
-    Dim numberOfArchives = CStr(ParseArchive(ConfigurationManager.AppSettings("logArchives"), 0))
+    Dim numberOfArchives = ParseArchive(ConfigurationManager.AppSettings("logArchives"), 0)
     Dim logFlow = ParseBoolean(ConfigurationManager.AppSettings("logFlow"), False)
-    Dim useTransactionScope = ParseBoolean(ConfigurationManager.AppSettings("useSqlTransaction"), True)
+    Dim useSqlTransaction = ParseBoolean(ConfigurationManager.AppSettings("useSqlTransaction"), True)
     Dim logPath = ParseString(ConfigurationManager.AppSettings("logPath"), "C:\Ixnorel7\Log\DTA")
     Dim level = ParseLogLevel(ConfigurationManager.AppSettings("logLevel"), LogLevel.Inform)
     Dim filters = New List(Of LogFilter)
@@ -72,8 +72,7 @@ Public Module GGlobal
       End If
     Catch ex As Exception
     End Try
-    ' numberOfArchives goes to text and back to an integer, so its value is unchanged.
-    Return New ApplicationSettings(logPath, CInt(numberOfArchives), level, logFlow, connectionString, useTransactionScope, filters)
+    Return New ApplicationSettings(logPath, numberOfArchives, level, logFlow, connectionString, useSqlTransaction, filters)
   End Function
 
   Private Function ParseLogLevel(ByVal level As String, ByVal fallback As LogLevel) As LogLevel

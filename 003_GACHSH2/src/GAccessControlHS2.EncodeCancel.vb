@@ -210,7 +210,6 @@ Public Class GMEncodeCancel
         If newExpireDate < (GGlobal.GD.GDConfig.EndDate.EndOfDay) Then newExpireDate = GGlobal.GD.GDConfig.EndDate.EndOfDay
 
         ' Prepara alla scadenza del permesso
-        Dim lista As New List(Of GHandShake.GPermission)(wlr.Permissions)
         For Each p As GHandShake.GPermission In wlr.Permissions
             For Each tsp As GHandShake.GTSProperty In p.TSPropertyList
                 If tsp.TType = "VALIDITY" Then
@@ -327,7 +326,7 @@ Public Class GMEncodeCancel
         End If
 
         ' This is set whenever a control exists, even when the send failed.
-        Request.SerialNumber.Value = CInt(12).ToString & "-" & GHandShake.GGlobal.MakeSerialNumberBarCode(CByte(Request.CashDeskCode.Value), Request.GetControlNumber)
+        Request.SerialNumber.Value = CInt(GDevice.GDeclaration.EChipType.SWISSPASS).ToString & "-" & GHandShake.GGlobal.MakeSerialNumberBarCode(CByte(Request.CashDeskCode.Value), Request.GetControlNumber)
 
         Return True
 

@@ -48,9 +48,9 @@ Friend Class GMPermission
             Return ResponseView
         End If
 
-        Dim Utid As String = GHandShake.GGlobal.MakeUTIDBarCode(CType(bm_HS2.CashDeskID, Integer), CType(bm_HS2.TicketID, Integer))
+        Dim Utid As String = GHandShake.GGlobal.MakeUTIDBarCode(CType(bm_HS2.CashDeskID, Integer), bm_HS2.TicketID)
         ' SerialNumber is set only after both checks above pass.
-        SerialNumber = New DataCarrierIdView(GDevice.GDeclaration.EChipType.SWISSPASS, GHandShake.GGlobal.MakeSerialNumberBarCode(CType(bm_HS2.CashDeskID, Integer), CType(bm_HS2.TicketID, Integer)))
+        SerialNumber = New DataCarrierIdView(GDevice.GDeclaration.EChipType.SWISSPASS, GHandShake.GGlobal.MakeSerialNumberBarCode(CType(bm_HS2.CashDeskID, Integer), bm_HS2.TicketID))
         Return FindPermission(CompanyCode, bm_HS2.CompanyID, GAccessControlHSH2.MakeCodingBarCode(), Utid, SerialNumber)
     End Function
 

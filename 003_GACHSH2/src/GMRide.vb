@@ -185,7 +185,7 @@ Friend Class GMRide
             ' Non-zero statuses are looked up in message group 3. A status with no message
             ' text drops the ride entirely.
             If Transac.Status <> 0 Then
-                View.ErrorStatus = GGlobal.MMessage.FindMessage(3, CInt(Transac.Status))
+                View.ErrorStatus = GGlobal.MMessage.FindMessage(3, Transac.Status)
                 If String.IsNullOrEmpty(View.ErrorStatus) Then
                     Exit Sub
                 End If
@@ -355,7 +355,7 @@ Friend Class GMRide
     ''' </summary>
     Public Function GetCounters(ByVal CompanyCode As String, ByVal flags As GSDControl.CounterTypeEnum) As GSDControl.CounterView()
         Dim request As New GSDControl.GHS2Request(CompanyCode)
-        Dim dcountrs As Dictionary(Of Integer, GSDControl.CounterView)
+        Dim countersById As Dictionary(Of Integer, GSDControl.CounterView)
         Dim views() As CounterView
         Dim InquiryOption As GHandShake.GGlobal.EACHS2InquiryOption = GHandShake.GGlobal.EACHS2InquiryOption.eiocounter
         ' Thresholds are requested only when the threshold flag is set.
@@ -370,11 +370,11 @@ Friend Class GMRide
         If answer Is Nothing Then
             Return Nothing
         End If
-        dcountrs = New Dictionary(Of Integer, CounterView)
+        countersById = New Dictionary(Of Integer, CounterView)
         For Each counter As GHandShake.GCounter In answer.GetCounters()
             ' Once a counter Id has been kept, later counters with the same Id are ignored. A
             ' skipped counter does not reserve its Id.
-            If dcountrs.ContainsKey(counter.Id) = False Then
+            If countersById.ContainsKey(counter.Id) = False Then
                 Dim view As New CounterView()
                 With view
                     .Id = counter.Id.ToString()
@@ -417,13 +417,13 @@ Friend Class GMRide
                 End With
                 ' A view is kept only when all bits of its Type are present in flags.
                 If (flags And view.Type) = view.Type Then
-                    dcountrs.Add(counter.Id, view)
+                    countersById.Add(counter.Id, view)
                 End If
             End If
         Next
         ' With no counters kept, ReDim views(-1) yields an empty array rather than Nothing.
-        ReDim views(dcountrs.Values.Count - 1)
-        dcountrs.Values.CopyTo(views, 0)
+        ReDim views(countersById.Values.Count - 1)
+        countersById.Values.CopyTo(views, 0)
         Return views
     End Function
 

@@ -18,17 +18,17 @@ Friend Class GWTContractCustomer
     End Function
 
     ''' <summary>
-    ''' Looks up by company code plus customer code. Con is both the key source and the lookup
+    ''' Looks up by company code plus customer code. ContractCustomer is both the key source and the lookup
     ''' target. On a miss, only the error info is set and False goes back to the caller.
     ''' </summary>
     Public Function FindObject(ByRef O As Object) As Boolean Implements GWTInterface.FindObject
         'executed for match/update data
-        Dim Con As GData.GContractCustomer
+        Dim ContractCustomer As GData.GContractCustomer
 
-        Con = O
-        FindObject = GDataGDGlobal_definst.GD.FindContractCustomer(Con.CompanyCode, Con.Code, Con)
+        ContractCustomer = O
+        FindObject = GDataGDGlobal_definst.GD.FindContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, ContractCustomer)
         If Not FindObject Then
-            GGimpi.Error.Info = "Code=" & Con.Code.Value
+            GGimpi.Error.Info = "Code=" & ContractCustomer.Code.Value
         End If
     End Function
 
@@ -45,10 +45,10 @@ Friend Class GWTContractCustomer
     ''' ECUT_None always goes with an empty Contract_Code.
     ''' </summary>
     Public Function CleanObject(ByRef O As Object) As Boolean Implements GWTInterface.CleanObject
-        Dim Uno As GData.GContractCustomer
-        Uno = O
-        If Uno.ContractType = GData.GDeclaration.EContractCUType.ECUT_None And Uno.Contract_Code.Value <> "" Then
-            Uno.Contract_Code.Value = ""
+        Dim ContractCustomer As GData.GContractCustomer
+        ContractCustomer = O
+        If ContractCustomer.ContractType = GData.GDeclaration.EContractCUType.ECUT_None And ContractCustomer.Contract_Code.Value <> "" Then
+            ContractCustomer.Contract_Code.Value = ""
         End If
         Return True
     End Function
@@ -61,13 +61,13 @@ Friend Class GWTContractCustomer
     Public Function IsObjectValid(ByRef O As Object) As Boolean Implements GWTInterface.IsObjectValid
 
 
-        Dim Cus As GData.GContractCustomer
+        Dim ContractCustomer As GData.GContractCustomer
 
-        Cus = O
+        ContractCustomer = O
 
         IsObjectValid = True
-        If Cus.Contract_Code.Value <> "" Then
-            IsObjectValid = Validator.IsFieldValid(Cus.ContractType <> GData.GDeclaration.EContractCUType.ECUT_None, GValidator.EErrValidity.EEVMissingContractType, "")
+        If ContractCustomer.Contract_Code.Value <> "" Then
+            IsObjectValid = Validator.IsFieldValid(ContractCustomer.ContractType <> GData.GDeclaration.EContractCUType.ECUT_None, GValidator.EErrValidity.EEVMissingContractType, "")
         End If
 
     End Function
@@ -132,59 +132,59 @@ Friend Class GWTContractCustomer
     ''' </summary>
     Public Sub InitObject(ByRef O As Object) Implements GWTInterface.InitObject
 
-        Dim Uno As GData.GContractCustomer
-        Uno = O
-        Uno.CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
-        Uno.ContactJob.Value = String.Empty
-        Uno.ExternalRef.Value = String.Empty
-        Uno.ActivityCode.Value = String.Empty
-        Uno.LegalStatus.Value = String.Empty
+        Dim ContractCustomer As GData.GContractCustomer
+        ContractCustomer = O
+        ContractCustomer.CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+        ContractCustomer.ContactJob.Value = String.Empty
+        ContractCustomer.ExternalRef.Value = String.Empty
+        ContractCustomer.ActivityCode.Value = String.Empty
+        ContractCustomer.LegalStatus.Value = String.Empty
 
-        Uno.ActCalendar_Code.Value = String.Empty
-        Uno.ActCalendar_CompanyCode.Value = String.Empty
+        ContractCustomer.ActCalendar_Code.Value = String.Empty
+        ContractCustomer.ActCalendar_CompanyCode.Value = String.Empty
         ' This type is numeric, so it resets to 0 rather than to an empty string.
-        Uno.ActCalendar_Type.Value = 0
+        ContractCustomer.ActCalendar_Type.Value = 0
 
 
-        Uno.BillingPeriod.Value = String.Empty
-        Uno.BillingPeriod_CompanyCode.Value = String.Empty
+        ContractCustomer.BillingPeriod.Value = String.Empty
+        ContractCustomer.BillingPeriod_CompanyCode.Value = String.Empty
 
-        Uno.DefaultPayment.Value = String.Empty
-        Uno.DefaultPayment_CompanyCode.Value = String.Empty
+        ContractCustomer.DefaultPayment.Value = String.Empty
+        ContractCustomer.DefaultPayment_CompanyCode.Value = String.Empty
 
         ' CashDeskPayment and Valid are the only flags that default to True. Every other flag
         ' starts False.
-        Uno.CashDeskPayment.Value = True
+        ContractCustomer.CashDeskPayment.Value = True
 
-        Uno.NumberOfVoucher.Value = False
-        Uno.OrderEntry.Value = False
-        Uno.InvoicingWithGroup.Value = False
+        ContractCustomer.NumberOfVoucher.Value = False
+        ContractCustomer.OrderEntry.Value = False
+        ContractCustomer.InvoicingWithGroup.Value = False
 
-        Uno.Group_CompanyCode.Value = String.Empty
-        Uno.Group_Code.Value = String.Empty
-        Uno.Group_Type.Value = String.Empty
+        ContractCustomer.Group_CompanyCode.Value = String.Empty
+        ContractCustomer.Group_Code.Value = String.Empty
+        ContractCustomer.Group_Type.Value = String.Empty
 
-        Uno.PaymentGroup_Code.Value = String.Empty
-        Uno.PaymentGroup_CompanyCode.Value = String.Empty
-        Uno.PaymentGroup_Type.Value = String.Empty
+        ContractCustomer.PaymentGroup_Code.Value = String.Empty
+        ContractCustomer.PaymentGroup_CompanyCode.Value = String.Empty
+        ContractCustomer.PaymentGroup_Type.Value = String.Empty
 
-        Uno.DeliveryNoteValid.Value = False
-        Uno.SmallDeliveryNote = GData.GDeclaration.EDeliveryNoteProperties.EDNP_NoneDelivery
-        Uno.BigDeliveryNote = GData.GDeclaration.EDeliveryNoteProperties.EDNP_NoneDelivery
-        Uno.DeliveryNoteCopyQuantity = 0
-        Uno.ExternalRef.Value = String.Empty
-        Uno.SortOrder = 0
-        Uno.Valid.Value = True
+        ContractCustomer.DeliveryNoteValid.Value = False
+        ContractCustomer.SmallDeliveryNote = GData.GDeclaration.EDeliveryNoteProperties.EDNP_NoneDelivery
+        ContractCustomer.BigDeliveryNote = GData.GDeclaration.EDeliveryNoteProperties.EDNP_NoneDelivery
+        ContractCustomer.DeliveryNoteCopyQuantity = 0
+        ContractCustomer.ExternalRef.Value = String.Empty
+        ContractCustomer.SortOrder = 0
+        ContractCustomer.Valid.Value = True
         ' Both dates take the clock time when the object is initialised, not when it is
         ' written.
-        Uno.InsertDate.Value = Now
-        Uno.UpdateDate.Value = Now
+        ContractCustomer.InsertDate.Value = Now
+        ContractCustomer.UpdateDate.Value = Now
         ' Starting with ECUT_None and an empty code keeps the record valid when neither
         ' contract column is mapped.
-        Uno.ContractType = GData.GDeclaration.EContractCUType.ECUT_None
-        Uno.Contract_Code.Value = ""
-        Uno.DunningDate_Code.Value = String.Empty
-        Uno.DunningDate_CompanyCode.Value = String.Empty
+        ContractCustomer.ContractType = GData.GDeclaration.EContractCUType.ECUT_None
+        ContractCustomer.Contract_Code.Value = ""
+        ContractCustomer.DunningDate_Code.Value = String.Empty
+        ContractCustomer.DunningDate_CompanyCode.Value = String.Empty
 
     End Sub
 
@@ -193,90 +193,90 @@ Friend Class GWTContractCustomer
     ''' True, so unrelated columns are ignored rather than rejected.
     ''' </summary>
     Public Function InitField(ByRef CurField As GColImp, ByRef O As Object) As Boolean Implements GWTInterface.InitField
-        Dim U As GData.GContractCustomer
+        Dim ContractCustomer As GData.GContractCustomer
         Dim IntTmp As Integer
-        U = O
+        ContractCustomer = O
 
         InitField = True
 
         Select Case CurField.RefInfo_Code
             Case GDeclaration.ERefInfoCode.ERI_CC_Code
-                InitField = GWGlobal.SetFieldText(CurField, U.Code, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Code, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Name
-                InitField = GWGlobal.SetFieldText(CurField, U.Name, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Name, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_CustomerType
-                InitField = GWGlobal.SetFieldText(CurField, U.CustomerType, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.CustomerType, True)
                 ' The company part of each referenced code is taken from the cashier, matching
                 ' the CompanyCode set in InitObject.
-                U.CustomerType_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+                ContractCustomer.CustomerType_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
             Case GDeclaration.ERefInfoCode.ERI_CC_Address1
-                InitField = GWGlobal.SetFieldText(CurField, U.Address1, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Address1, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Address2
-                InitField = GWGlobal.SetFieldText(CurField, U.Address2, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Address2, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Address3
-                InitField = GWGlobal.SetFieldText(CurField, U.Address3, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Address3, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_PostCode
-                InitField = GWGlobal.SetFieldText(CurField, U.PostCode, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.PostCode, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Country
-                InitField = GWGlobal.SetFieldText(CurField, U.Country, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Country, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Town
-                InitField = GWGlobal.SetFieldText(CurField, U.Town, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Town, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_TelephonNumber
-                InitField = GWGlobal.SetFieldText(CurField, U.TelephonNumber, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.TelephonNumber, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_FaxNumber
-                InitField = GWGlobal.SetFieldText(CurField, U.FaxNumber, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.FaxNumber, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Mail
-                InitField = GWGlobal.SetFieldText(CurField, U.Mail, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Mail, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Comment
-                InitField = GWGlobal.SetFieldText(CurField, U.Comment, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Comment, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Contract_Code
-                InitField = GWGlobal.SetFieldText(CurField, U.Contract_Code, True)
-                U.Contract_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Contract_Code, True)
+                ContractCustomer.Contract_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
             Case GDeclaration.ERefInfoCode.ERI_CC_Contract_Type
                 ' The type is read into IntTmp and assigned only on success. A bad value
                 ' therefore leaves the ECUT_None set in InitObject.
                 InitField = GWGlobal.SetFieldNum(CurField, IntTmp)
-                If InitField Then U.ContractType = IntTmp
+                If InitField Then ContractCustomer.ContractType = IntTmp
             Case GDeclaration.ERefInfoCode.ERI_CC_Nationality
-                InitField = GWGlobal.SetFieldText(CurField, U.Nationality, True)
-                U.Nationality_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.Nationality, True)
+                ContractCustomer.Nationality_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
             Case GDeclaration.ERefInfoCode.ERI_CC_DateOfPayment
-                InitField = GWGlobal.SetFieldText(CurField, U.DateOfPayment, True)
-                U.DateOfPayment_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.DateOfPayment, True)
+                ContractCustomer.DateOfPayment_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
             Case GDeclaration.ERefInfoCode.ERI_CC_DateOfPaymentType
-                InitField = GWGlobal.SetFieldText(CurField, U.DateOfPaymentType, True)
-                U.DateOfPaymentType_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.DateOfPaymentType, True)
+                ContractCustomer.DateOfPaymentType_CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
             Case GDeclaration.ERefInfoCode.ERI_CC_AccountCode
-                InitField = GWGlobal.SetFieldText(CurField, U.AccountCode, True)
-                U.AccountCompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.AccountCode, True)
+                ContractCustomer.AccountCompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
             Case GDeclaration.ERefInfoCode.ERI_CC_ContactName
-                InitField = GWGlobal.SetFieldText(CurField, U.ContactName, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.ContactName, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_ContactSurname
-                InitField = GWGlobal.SetFieldText(CurField, U.ContactSurName, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.ContactSurName, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Valid
-                InitField = GWGlobal.SetFieldBoolean(CurField, U.Valid)
+                InitField = GWGlobal.SetFieldBoolean(CurField, ContractCustomer.Valid)
             Case GDeclaration.ERefInfoCode.ERI_CC_TaxId
-                InitField = GWGlobal.SetFieldText(CurField, U.TaxID, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.TaxID, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BAddress1
-                InitField = GWGlobal.SetFieldText(CurField, U.BAddress1, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BAddress1, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BAddress2
-                InitField = GWGlobal.SetFieldText(CurField, U.BAddress2, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BAddress2, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BAddress3
-                InitField = GWGlobal.SetFieldText(CurField, U.BAddress3, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BAddress3, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BContactName
-                InitField = GWGlobal.SetFieldText(CurField, U.BContactName, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BContactName, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Bcountry
-                InitField = GWGlobal.SetFieldText(CurField, U.BCountry, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BCountry, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BFaxNumber
-                InitField = GWGlobal.SetFieldText(CurField, U.BFaxNumber, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BFaxNumber, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Bmail
-                InitField = GWGlobal.SetFieldText(CurField, U.BMail, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BMail, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BPostCode
-                InitField = GWGlobal.SetFieldText(CurField, U.BPostCode, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BPostCode, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_BTelephonNumber
-                InitField = GWGlobal.SetFieldText(CurField, U.BTelephonNumber, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BTelephonNumber, True)
             Case GDeclaration.ERefInfoCode.ERI_CC_Btown
-                InitField = GWGlobal.SetFieldText(CurField, U.BTown, True)
+                InitField = GWGlobal.SetFieldText(CurField, ContractCustomer.BTown, True)
         End Select
 
     End Function

@@ -21,12 +21,12 @@ Friend Class GWTInfoList
     ''' </summary>
     Public Function FindObject(ByRef O As Object) As Boolean Implements GWTInterface.FindObject
         'executed for match/update data
-        Dim Uno As GData.GInfoList
+        Dim InfoList As GData.GInfoList
 
-        Uno = O
-        FindObject = GDataGDGlobal_definst.GD.FindInfoList(Uno.CompanyCode, Uno.Code, Uno)
+        InfoList = O
+        FindObject = GDataGDGlobal_definst.GD.FindInfoList(InfoList.CompanyCode, InfoList.Code, InfoList)
         If Not FindObject Then
-            GGimpi.Error.Info = "Code=" & Uno.Code.Value
+            GGimpi.Error.Info = "Code=" & InfoList.Code.Value
         End If
     End Function
 
@@ -90,9 +90,9 @@ Friend Class GWTInfoList
     ''' unless a column maps them.
     ''' </summary>
     Public Sub InitObject(ByRef O As Object) Implements GWTInterface.InitObject
-        Dim Uno As GData.GInfoList
-        Uno = O
-        Uno.CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+        Dim InfoList As GData.GInfoList
+        InfoList = O
+        InfoList.CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
     End Sub
 
     ''' <summary>
@@ -100,16 +100,16 @@ Friend Class GWTInfoList
     ''' ignored.
     ''' </summary>
     Public Function InitField(ByRef CurField As GColImp, ByRef O As Object) As Boolean Implements GWTInterface.InitField
-        Dim U As GData.GInfoList
-        U = O
+        Dim InfoList As GData.GInfoList
+        InfoList = O
 
         InitField = True
 
         Select Case CurField.RefInfo_Code
             Case GDeclaration.ERefInfoCode.ERI_IL_Code
-                InitField = GWGlobal.SetFieldText(CurField, U.Code, True)
+                InitField = GWGlobal.SetFieldText(CurField, InfoList.Code, True)
             Case GDeclaration.ERefInfoCode.ERI_IL_Label
-                InitField = GWGlobal.SetFieldText(CurField, U.Label, True)
+                InitField = GWGlobal.SetFieldText(CurField, InfoList.Label, True)
         End Select
 
     End Function

@@ -17,16 +17,16 @@ Friend Class GWTInfoListItem
 
     Public Function FindObject(ByRef O As Object) As Boolean Implements GWTInterface.FindObject
         'executed for match/update data
-        Dim Uno As GData.GInfoListItem
+        Dim InfoListItem As GData.GInfoListItem
 
-        Uno = O
+        InfoListItem = O
         ' Both the list code and the item code form the key. A row that maps only one of them
         ' searches with whatever the other holds after GetNewObject.
-        FindObject = GDataGDGlobal_definst.GD.FindInfoListItem(Uno.CompanyCode, Uno.InfoList_Code, Uno.Code, Uno)
+        FindObject = GDataGDGlobal_definst.GD.FindInfoListItem(InfoListItem.CompanyCode, InfoListItem.InfoList_Code, InfoListItem.Code, InfoListItem)
         If Not FindObject Then
             ' Both parts of the key are recorded so a miss can be traced to the list or to the
             ' item.
-            GGimpi.Error.Info = "InfoList=" & Uno.InfoList_Code.Value & ",Code=" & Uno.Code.Value
+            GGimpi.Error.Info = "InfoList=" & InfoListItem.InfoList_Code.Value & ",Code=" & InfoListItem.Code.Value
         End If
     End Function
 
@@ -83,16 +83,16 @@ Friend Class GWTInfoListItem
     End Function
 
     Public Sub InitObject(ByRef O As Object) Implements GWTInterface.InitObject
-        Dim Uno As GData.GInfoListItem
-        Uno = O
+        Dim InfoListItem As GData.GInfoListItem
+        InfoListItem = O
         ' The company comes from the cashier, so items always fall under lists of the
         ' cashier's company.
-        Uno.CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
+        InfoListItem.CompanyCode.Value = GGimpi.Cashier.CompanyCode.Value
     End Sub
 
     Public Function InitField(ByRef CurField As GColImp, ByRef O As Object) As Boolean Implements GWTInterface.InitField
-        Dim U As GData.GInfoListItem
-        U = O
+        Dim InfoListItem As GData.GInfoListItem
+        InfoListItem = O
 
         InitField = True
 
@@ -100,11 +100,11 @@ Friend Class GWTInfoListItem
         ' comes from ERI_ILI_Code, so one row can name both.
         Select Case CurField.RefInfo_Code
             Case GDeclaration.ERefInfoCode.ERI_IL_Code
-                InitField = GWGlobal.SetFieldText(CurField, U.InfoList_Code, True)
+                InitField = GWGlobal.SetFieldText(CurField, InfoListItem.InfoList_Code, True)
             Case GDeclaration.ERefInfoCode.ERI_ILI_Code
-                InitField = GWGlobal.SetFieldText(CurField, U.Code, True)
+                InitField = GWGlobal.SetFieldText(CurField, InfoListItem.Code, True)
             Case GDeclaration.ERefInfoCode.ERI_ILI_Label
-                InitField = GWGlobal.SetFieldText(CurField, U.Label, True)
+                InitField = GWGlobal.SetFieldText(CurField, InfoListItem.Label, True)
         End Select
 
     End Function

@@ -101,7 +101,7 @@ Friend Class GWTFamily
 
     ''' <summary>
     ''' The duplicate check runs only for a non-blank external reference. A family with a blank
-    ''' reference is added without one. Tmp receives the lookup result, so Cus keeps the
+    ''' reference is added without one. Tmp receives the lookup result, so MyFamily keeps the
     ''' imported values.
     ''' </summary>
     Public Function AddNew(ByRef O As Object, ByRef GCommit As Boolean) As Boolean Implements GWTInterface.AddNew
@@ -109,16 +109,16 @@ Friend Class GWTFamily
         Dim Tmp As New GGCLient.GFamily
         Dim Res As Boolean
         Dim bFound As Boolean
-        Dim Cus As GGCLient.GFamily
+        Dim MyFamily As GGCLient.GFamily
 
 
-        Cus = O
+        MyFamily = O
         'initialization
         Res = False
         bFound = False
         'testing duplicate
-        If Trim(Cus.FExternalRef.Value) <> "" Then
-            bFound = GGCLientGGCGlobal_definst.GGC.FindFamilyFromRef(Cus.CompanyCode, Cus.FExternalRef, Tmp)
+        If Trim(MyFamily.FExternalRef.Value) <> "" Then
+            bFound = GGCLientGGCGlobal_definst.GGC.FindFamilyFromRef(MyFamily.CompanyCode, MyFamily.FExternalRef, Tmp)
             If bFound Then
                 ' Res stays False, so a duplicate is reported as a failed add.
                 GBasicGBGlobal_definst.GB.Error.Info = "ObjDuplicated"
@@ -126,7 +126,7 @@ Friend Class GWTFamily
         End If
         If Not bFound Then
             'action
-            Res = Cus.AddNew(GCommit)
+            Res = MyFamily.AddNew(GCommit)
         End If
 
         Return Res

@@ -67,7 +67,7 @@ Module GWGlobal
   ''' written either way.
   ''' </summary>
   Public Function RunBatch(ByRef pBatch As GBatch) As Boolean
-    Dim i As Boolean
+    Dim ImportFound As Boolean
     Dim StartTime As GBDate
     Dim EndTime As GBDate
     Dim fMakeDir As Boolean
@@ -132,13 +132,13 @@ Module GWGlobal
     if Batch.Simulation.Value Then Batch.Atomicity = GDeclaration.EAtomicity.EABatch
 
     '''' Initialize Import Cursor 
-    i = Batch.FindFirstImport(Import)
-    While i
+    ImportFound = Batch.FindFirstImport(Import)
+    While ImportFound
       ImportList.Add(Import, Nothing, Nothing, Nothing)
       Import.NumOrder = ImportList.Count
       ' A fresh object for each lookup, because the previous one is now held in ImportList.
       Import = New GImport
-      i = Batch.FindNextImport(Import)
+      ImportFound = Batch.FindNextImport(Import)
     End While
 
     For Each Import In ImportList
@@ -190,39 +190,39 @@ Module GWGlobal
   ''' that is not found, a failed before task or a failed import makes the import fail.
   ''' </summary>
   Private Function RunImport() As Boolean
-    Dim i As Boolean
+    Dim fRet As Boolean
 
     Import.Trace(GGlobal.MMsg.GetTraceLabel(GDeclaration.ETraceMessage.ETMStartWork, True))
     Import.WriteDataReportNode()
 
-    i = Line.Find(Import.CompanyCode , Import.Line_Code)
-    if i Then
+    fRet = Line.Find(Import.CompanyCode , Import.Line_Code)
+    if fRet Then
       Line.GetAllColImp()
 
-      If i Then i = RunAllTasks (Import , GDeclaration.ETaskStartType.ETSTBeforeRun)
-      If i Then
-        i = BasicRunImport()
+      If fRet Then fRet = RunAllTasks (Import , GDeclaration.ETaskStartType.ETSTBeforeRun)
+      If fRet Then
+        fRet = BasicRunImport()
       End If
       ' A failed after task is traced at level 1 but does not fail the import.
-      If i Then
-        i = RunAllTasks (Import , GDeclaration.ETaskStartType.ETSTAfterRun)
-        if not i then
+      If fRet Then
+        fRet = RunAllTasks (Import , GDeclaration.ETaskStartType.ETSTAfterRun)
+        if not fRet then
           GGIMPI.Error.Level = 1
           Import.TraceError(0)
-          i = True
+          fRet = True
         End if
       End If
 
     End If
 
-    if not i then
+    if not fRet then
       Import.TraceError(lineNum)
     end if
 
     Import.WriteEndDataReportNode()
     Import.Trace(GGlobal.MMsg.GetTraceLabel(GDeclaration.ETraceMessage.ETMEndWork, True))
 
-    RunImport = i
+    RunImport = fRet
 
 
   End Function
@@ -802,11 +802,11 @@ Trap:
   ''' no file is read.
   ''' </summary>
   Private Function ExtractFromLine(ByRef O As Object , ByRef Worker As GWTInterface) As Boolean
-    Dim i As Boolean
+    Dim fRet As Boolean
     Dim CurField As GColImp
     Dim FieldIndex As Short
 
-    i = True
+    fRet = True
     Worker.InitObject(O)
 
     For FieldIndex = 1 To Line.ColImpList.Count
@@ -814,25 +814,25 @@ Trap:
       If Not CurField.Visible.Value And CurField.RefInfo.IsDBRefInfo() Then
 
         If CurField.Asked.Value Then
-          i = CurField.AskValue()
+          fRet = CurField.AskValue()
         End If
 
         If CurField.Value.Value = "" Then
           CurField.Value.Value = CurField.DefaultValue.Value
         End If
 
-        If i Then i = BuildValue(CurField)
+        If fRet Then fRet = BuildValue(CurField)
 
-        If i Then i = CurField.Translate()
-        If i Then i = Worker.InitField(CurField, O)
-        If Not i Then
+        If fRet Then fRet = CurField.Translate()
+        If fRet Then fRet = Worker.InitField(CurField, O)
+        If Not fRet Then
           Exit For
         End If
       End If
     Next FieldIndex
 
-    If i Then i = MakeDataOperation(Worker, Import.DataOperation, O)
-    ExtractFromLine = i
+    If fRet Then fRet = MakeDataOperation(Worker, Import.DataOperation, O)
+    ExtractFromLine = fRet
   End Function
 
   ''' <summary>
@@ -852,29 +852,29 @@ Trap:
   ''' one per import. EALine opens none here, because each operation completes its own transaction.
   ''' </summary>
   Private Function BeginTransaction(ByRef Worker As GWTInterface) As Boolean
-    Dim i As Boolean
-    i = True
+    Dim fRet As Boolean
+    fRet = True
 
     Select Case Batch.Atomicity
       Case GDeclaration.EAtomicity.EABatch
         If Not TransWorkerList.ExistItem(Worker.GetBaseId()) Then
           TransWorkerList.Add(Worker, Worker.GetBaseId(), Nothing, Nothing)
-          i = Worker.BeginTransaction()
+          fRet = Worker.BeginTransaction()
         End If
       Case GDeclaration.EAtomicity.EAImport
-        i = Worker.BeginTransaction()
+        fRet = Worker.BeginTransaction()
       Case GDeclaration.EAtomicity.EALine
         'Nothing to do
     End Select
 
-    BeginTransaction = i
+    BeginTransaction = fRet
   End Function
 
   Private Function EndTransaction(ByRef Worker As GWTInterface, ByRef commit As Boolean) As Boolean
-    Dim tmp As Object
-    Dim i As Boolean
+    Dim TransWorker As Object
+    Dim fRet As Boolean
 
-    i = True
+    fRet = True
 
     ' With line atomicity every line is already committed, so the counts stand even when the
     ' import fails.
@@ -889,10 +889,10 @@ Trap:
         Case GDeclaration.EAtomicity.EABatch
           ' A batch transaction ends only after the last import, or at once on failure.
           If Import.NumOrder = ImportList.Count Or Not commit Then
-            For Each tmp In TransWorkerList
-              i = tmp.EndTransaction(commit And Not Batch.Simulation.Value)
-              If Not i Then Exit For
-            Next tmp
+            For Each TransWorker In TransWorkerList
+              fRet = TransWorker.EndTransaction(commit And Not Batch.Simulation.Value)
+              If Not fRet Then Exit For
+            Next TransWorker
           End If
           ' On failure the whole batch is rolled back, so the counts of every import are reset to
           ' 0.
@@ -904,7 +904,7 @@ Trap:
             Next CurImport
           End If
         Case GDeclaration.EAtomicity.EAImport
-          i = Worker.EndTransaction(commit)
+          fRet = Worker.EndTransaction(commit)
         Case GDeclaration.EAtomicity.EALine
           'Nothing to do
       End Select
@@ -912,33 +912,33 @@ Trap:
       ' Counters are saved only on a real commit: at the end of each import, or after the last
       ' import in batch mode. Line atomicity saves them in MakeDataOperation instead.
       If (Batch.Atomicity = GDeclaration.EAtomicity.EAImport Or (Batch.Atomicity = GDeclaration.EAtomicity.EABatch And Import.NumOrder = ImportList.Count)) AndAlso (commit And Not Batch.Simulation.Value) Then
-        i = SaveCounters()
+        fRet = SaveCounters()
       End If
     End If
-    If Not i Then
+    If Not fRet Then
       Import.TraceError(0)
     End If
 
-    EndTransaction = i
+    EndTransaction = fRet
   End Function
 
   ''' <summary>
   ''' Saves the counter items of every builder cached in this batch, stopping at the first failure.
   ''' </summary>
   Private Function SaveCounters() As Boolean
-    Dim i As Boolean
-    i = True
+    Dim fRet As Boolean
+    fRet = True
     For Each CurBuilder As GBuilder In BuilderList
       For Each CurBuilderItem As GBuilderItem In CurBuilder.ItemList
         If CurBuilderItem.ItemType = GDeclaration.EBuilderItemType.EBITCounter Then
-          i = CurBuilderItem.Update(True)
-          If Not i Then Exit For
+          fRet = CurBuilderItem.Update(True)
+          If Not fRet Then Exit For
         End If
       Next CurBuilderItem
-      If Not i Then Exit For
+      If Not fRet Then Exit For
     Next CurBuilder
 
-    SaveCounters = i
+    SaveCounters = fRet
     
   End Function
 
@@ -1388,20 +1388,20 @@ Trap:
   ''' Runs the tasks of the given start type in list order and stops at the first failure.
   ''' </summary>
   Public Function RunAllTasks(ByRef Import As GImport, ByRef StartType As GDeclaration.ETaskStartType) As Boolean
-    Dim i As Boolean
+    Dim fRet As Boolean
     Dim CurTaskImp As GTaskImp
 
-    i = True
+    fRet = True
     For  Each CurTaskImp In Import.TaskImpList
       If CurTaskImp.StartType = StartType Then
-        i = CurTaskImp.RunTask(Import)
-        If Not i Then
+        fRet = CurTaskImp.RunTask(Import)
+        If Not fRet Then
           Exit For
         End If
       End If
     Next CurTaskImp
 
-    RunAllTasks = i
+    RunAllTasks = fRet
 
   End Function
 

@@ -259,7 +259,7 @@ Friend Class GWTOrderOperation
 		
 	End Sub
 	
-	Private Function GetNewInsertNum(ByRef oop As GSOOrder, ByRef NumInsert As Integer) As Boolean
+	Private Function GetNewInsertNum(ByRef SOOrder As GSOOrder, ByRef NumInsert As Integer) As Boolean
 		
 		' ------------------------------------------------------------------------------
 		'Fonction spécifique - renvoie un nouvel InsertNum : le dernier existant + 1
@@ -268,9 +268,9 @@ Friend Class GWTOrderOperation
 		Dim MyOrder As New GOrder
 		Dim W_Success As Boolean
 		
-		W_Success = MyOrder.Find(oop.WorkTable, oop.OrderCompanyCode, oop.Order_Code)
+		W_Success = MyOrder.Find(SOOrder.WorkTable, SOOrder.OrderCompanyCode, SOOrder.Order_Code)
 		
-		If Not W_Success Then GGIMPI.Error.InitWithString(MMsg.GetGlobalErrMessage(EErrGlobal.EGEErrObjectNotFound, True), GBasic.GDeclaration.EErrorLevel.EELError, "GWTOrderOperation", "GetNewInsertNum", "Order.Code=" & oop.Order_Code.Value, "", 0, "")
+		If Not W_Success Then GGIMPI.Error.InitWithString(MMsg.GetGlobalErrMessage(EErrGlobal.EGEErrObjectNotFound, True), GBasic.GDeclaration.EErrorLevel.EELError, "GWTOrderOperation", "GetNewInsertNum", "Order.Code=" & SOOrder.Order_Code.Value, "", 0, "")
 		
 		If W_Success Then
 			' The count is taken on the order found above. The result is the number the next line
@@ -283,16 +283,16 @@ Friend Class GWTOrderOperation
 		
 	End Function
 	
-	Private Function UpdateOrderTotalAmount(ByRef oop As GSOOrder, ByRef GCommit As Boolean) As Boolean
+	Private Function UpdateOrderTotalAmount(ByRef SOOrder As GSOOrder, ByRef GCommit As Boolean) As Boolean
 		
 		Dim MyOrder As New GOrder
 		Dim MyAmount As New GBDouble
 		Dim W_Success As Boolean
 		
-		W_Success = MyOrder.Find(oop.WorkTable, oop.OrderCompanyCode, oop.Order_Code)
+		W_Success = MyOrder.Find(SOOrder.WorkTable, SOOrder.OrderCompanyCode, SOOrder.Order_Code)
 		
 		If Not W_Success Then
-			GGIMPI.Error.InitWithString(MMsg.GetGlobalErrMessage(EErrGlobal.EGEErrObjectNotFound, True), GBasic.GDeclaration.EErrorLevel.EELError, "GWTOrderOperation", "UpdateOrderTotalAmount", "Order.Code=" & oop.Order_Code.Value, "", 0, "")
+			GGIMPI.Error.InitWithString(MMsg.GetGlobalErrMessage(EErrGlobal.EGEErrObjectNotFound, True), GBasic.GDeclaration.EErrorLevel.EELError, "GWTOrderOperation", "UpdateOrderTotalAmount", "Order.Code=" & SOOrder.Order_Code.Value, "", 0, "")
 		End If
 		
 		If W_Success Then

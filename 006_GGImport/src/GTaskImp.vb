@@ -106,7 +106,7 @@ Friend Class GTaskImp
         
         Dim cmd As New GBasic.GBString
         Dim File As New GBasic.GBasicFile
-        Dim buf As Object
+        Dim processId As Object
         
         Select Case TaskType
             
@@ -123,8 +123,8 @@ Friend Class GTaskImp
                     Import.Trace(GGlobal.MMsg.GetSingleObjectName(GDeclaration.EObjectName.EONTaskImp, True) & ": " & GGlobal.MMsg.GetTraceLabel(GDeclaration.ETraceMessage.ETMRunningShellCmd, True) & " [" & cmd.Value & "]")
                     ' Shell starts the command without waiting. The next call blocks until the
                     ' process ends, so the task does not return while the command still runs.
-                    buf = Shell(cmd.Value, AppWinStyle.NormalFocus, False)
-                    Call UpgradeSupport.GBasicGBGlobal_definst.GB.FSystem.WaitForEndOfProcess(buf)
+                    processId = Shell(cmd.Value, AppWinStyle.NormalFocus, False)
+                    Call UpgradeSupport.GBasicGBGlobal_definst.GB.FSystem.WaitForEndOfProcess(processId)
                 End If
             Case GDeclaration.ETaskImpType.ETITDeteteFile
                 
@@ -134,7 +134,7 @@ Friend Class GTaskImp
                 If File.Path <> "" Then
                     
                     Import.Trace(GGlobal.MMsg.GetSingleObjectName(GDeclaration.EObjectName.EONTaskImp, True) & ": " & GGlobal.MMsg.GetTraceLabel(GDeclaration.ETraceMessage.ETMDeletingFile, True) & " [" & File.Path & "]")
-                    buf = File.Delete()
+                    Call File.Delete()
                     
                 End If
         End Select
@@ -144,7 +144,7 @@ Friend Class GTaskImp
         Exit Function
 ErrorHandler: 
         RunTask = False
-        Call GGlobal.GGIMPI.Error.InitWithString(Err.Description, CType(0, GBasic.GDeclaration.EErrorLevel), "GTaskImp", "RunTask", cmd.Value, Err.Description, Err.Number, "")
+        Call GGlobal.GGIMPI.Error.InitWithString(Err.Description, GBasic.GDeclaration.EErrorLevel.NoError, "GTaskImp", "RunTask", cmd.Value, Err.Description, Err.Number, "")
         Exit Function
         
     End Function

@@ -84,20 +84,20 @@ Friend Class frmLineList
     End Sub
 
     Private Sub cmdNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNew.Click
-        Dim ML As New GLine()
+        Dim NewLineObj As New GLine()
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ' A new line gets the filtered import type preset.
-        If TypeImpFilter <> EImportType.EITNone Then ML.TypeImp = TypeImpFilter
-        ML.Show(Me)
+        If TypeImpFilter <> EImportType.EITNone Then NewLineObj.TypeImp = TypeImpFilter
+        NewLineObj.Show(Me)
         ' An empty code after Show is taken to mean nothing was created, and the list is left as
         ' it was.
-        If ML.Code.Value <> "" Then
+        If NewLineObj.Code.Value <> "" Then
             MyList.Refresh()
             TL.MoveFirst()
             ' find created code in Tdbgrid                      
             While TL.Row <= TL.VisibleRows
                 ' The cell text is trimmed before it is compared with the new code.
-                If Trim(TL.Columns.Item(0).CellText(TL.Bookmark)) = ML.Code.Value Then
+                If Trim(TL.Columns.Item(0).CellText(TL.Bookmark)) = NewLineObj.Code.Value Then
                     CurRow = TL.Bookmark
                     Exit While
                 End If

@@ -26,7 +26,7 @@ Friend Class GImport
     Public nbDelete As Integer
 
     Public Function Clone() As GImport
-        Dim i As GTaskImp
+        Dim TaskImp As GTaskImp
         Dim Import As New GImport
 
         With Import
@@ -47,9 +47,9 @@ Friend Class GImport
             ' source import.
             If Not TaskImpList Is Nothing Then
                 Import.TaskImpList = New GCollectionGTaskImp
-                For Each i In TaskImpList
-                    Import.TaskImpList.Add(i.Clone, Nothing, Nothing, Nothing)
-                Next i
+                For Each TaskImp In TaskImpList
+                    Import.TaskImpList.Add(TaskImp.Clone, Nothing, Nothing, Nothing)
+                Next TaskImp
             End If
         End With
 

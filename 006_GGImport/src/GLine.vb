@@ -15,7 +15,7 @@ Friend Class GLine
     End Sub
 
     Public Function Clone() As GLine
-        Dim q As GColImp
+        Dim ColImp As GColImp
         Dim Line As New GLine
 
         With Line
@@ -25,11 +25,11 @@ Friend Class GLine
             .TypeImp = TypeImp
             If Not ColImpList Is Nothing Then
                 Line.ColImpList = New GCollectionGColImp
-                For Each q In ColImpList
+                For Each ColImp In ColImpList
                     ' Each column is cloned, so the copy's columns are independent of the source
                     ' line.
-                    Line.ColImpList.Add(q.Clone, Nothing, Nothing, Nothing)
-                Next q
+                    Line.ColImpList.Add(ColImp.Clone, Nothing, Nothing, Nothing)
+                Next ColImp
             End If
         End With
 

@@ -10,7 +10,7 @@ Friend Class GMMsg
 
 	Public Function GetGlobalErrMessage(ByVal Code As GDeclaration.EErrGlobal, Optional ByVal CleanMsg As Boolean = True) As String
 		
-		GetGlobalErrMessage = GetMessage(28, Code, CleanMsg)
+		GetGlobalErrMessage = GetMessage(EGGIMPDomain.EGGIMPDGlobalErr, Code, CleanMsg)
 		
 	End Function
 	
@@ -19,7 +19,7 @@ Friend Class GMMsg
 		'Parameters  : - Operation : operation to convert
 		'Return      : Returns a label (60 characters maximum)
 		
-		GetSaleOperationTypeLabel = GetMessage(6, SaleOperationType, CleanMsg)
+		GetSaleOperationTypeLabel = GetMessage(EGGIMPDomain.EGGIMPDSaleOperationType, SaleOperationType, CleanMsg)
 		
 	End Function
 	
@@ -28,7 +28,7 @@ Friend Class GMMsg
 		'Parameters  : - Property as GDEclaration.EColImpProperty
 		'Return      : Label
 		
-		GetColImpProperty = GetMessage(13, Property_Renamed, CleanMsg)
+		GetColImpProperty = GetMessage(EGGIMPDomain.EGGIMPColImpProperty, Property_Renamed, CleanMsg)
 		
 	End Function
 	
@@ -37,31 +37,31 @@ Friend Class GMMsg
 		'Parameters  : - Property as GDEclaration.ETaskImpProperty
 		'Return      : Label
 		
-		GetTaskImpProperty = GetMessage(33, Property_Renamed, CleanMsg)
+		GetTaskImpProperty = GetMessage(EGGIMPDomain.EGGIMPDTaskImpProperty, Property_Renamed, CleanMsg)
 		
 	End Function
 	
 	Public Function GetRefInfoLabel(ByVal RefInfoCode As GDeclaration.ERefInfoCode, Optional ByVal CleanMsg As Boolean = True) As String
 		
-		GetRefInfoLabel = GetMessage(0, RefInfoCode, CleanMsg)
+		GetRefInfoLabel = GetMessage(EGGIMPDomain.EGGIMPDRefInfo, RefInfoCode, CleanMsg)
 		
 	End Function
 	
 	Public Function GetBuilderItemProperty(ByVal Property_Renamed As GDeclaration.EBuilderItemProperty, Optional ByVal CleanMsg As Boolean = True) As String
 		
-		GetBuilderItemProperty = GetMessage(26, Property_Renamed, CleanMsg)
+		GetBuilderItemProperty = GetMessage(EGGIMPDomain.EGGIMPDBuilderItemProperty, Property_Renamed, CleanMsg)
 		
 	End Function
 	
 	Public Function GetTraceLabel(ByVal TraceMsg As GDeclaration.ETraceMessage, Optional ByVal CleanMsg As Boolean = True) As String
 		
-		GetTraceLabel = GetMessage(20, TraceMsg, CleanMsg)
+		GetTraceLabel = GetMessage(EGGIMPDomain.EGGIMPDTrace, TraceMsg, CleanMsg)
 		
 	End Function
 	
 	Public Function GetDataOperationTypeLabel(ByVal DataOperation As GDeclaration.EDataOperation, Optional ByVal CleanMsg As Boolean = True) As String
 		
-		GetDataOperationTypeLabel = GetMessage(23, DataOperation, CleanMsg)
+		GetDataOperationTypeLabel = GetMessage(EGGIMPDomain.EGGIMPDDataOperationType, DataOperation, CleanMsg)
 		
 	End Function
 	
@@ -99,7 +99,7 @@ Friend Class GMMsg
 		
 		' Same lookup as GetMessage but with a different domain from GetPluralObjectName; both
 		' take the EObjectName code.
-		Data = GGlobal.MMessage.FindMessage(7, CShort(ObjectName))
+		Data = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSingleObjectNames, CShort(ObjectName))
 		If CleanMsg Then Data = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(Data)
 		GetSingleObjectName = Data
 		
@@ -116,7 +116,7 @@ Friend Class GMMsg
 		'Return      : Label (EObjectName)
 		Dim Data As String
 		
-		Data = GGlobal.MMessage.FindMessage(34, CShort(ObjectName))
+		Data = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDPluralObjectNames, CShort(ObjectName))
 		If CleanMsg Then Data = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(Data)
 		GetPluralObjectName = Data
 		
@@ -128,7 +128,7 @@ Friend Class GMMsg
 		'Return      : Label
 		
 		'Update the Message file first!
-		GetDataOperationLabel = GetMessage(9, DataOperation, CleanMsg)
+		GetDataOperationLabel = GetMessage(EGGIMPDomain.EGGIMPDDataOperation, DataOperation, CleanMsg)
 		
 	End Function
 	
@@ -175,7 +175,7 @@ Friend Class GMMsg
 	Public Function GetGlobalMessage(ByVal Code As GDeclaration.EGlobalMessage, Optional ByVal CleanMsg As Boolean = False) As String
 		'Returns a transaction message
 		
-		GetGlobalMessage = GetMessage(25, Code, CleanMsg)
+		GetGlobalMessage = GetMessage(EGGIMPDomain.EGGIMPDGlobalMessage, Code, CleanMsg)
 		
 	End Function
 	

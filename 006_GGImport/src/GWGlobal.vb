@@ -281,7 +281,7 @@ Trap:
                                 gc_ErrError , _
                                 "GWGlobal" , _
                                 "SetFieldBoolean" , _
-                                CurField.Value.Value & "->" & GGlobal.MMessage.FindMessage(14, 3), _
+                                CurField.Value.Value & "->" & GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDDataType, EDataType.EDTBit), _
                                 Err.Description , _
                                 Err.Number , _
                                 "")
@@ -310,7 +310,7 @@ Trap:
                                 gc_ErrError , _
                                 "GWGlobal" , _
                                 "SetDBFieldDate" , _
-                                CurField.Value.Value & "->" & GGlobal.MMessage.FindMessage(14, 2), _
+                                CurField.Value.Value & "->" & GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDDataType, EDataType.EDTDate), _
                                 Err.Description , _
                                 Err.Number , _
                                 "")
@@ -400,7 +400,7 @@ Trap:
                                 gc_ErrError , _
                                 "GWGlobal" , _
                                 "SetFieldNum" , _
-                                CurField.RefInfo.Label & ": " & CurField.Value.Value & "->" & GGlobal.MMessage.FindMessage(14,1), _
+                                CurField.RefInfo.Label & ": " & CurField.Value.Value & "->" & GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDDataType,EDataType.EDTNum), _
                                 Err.Description , _
                                 Err.Number , _
                                 "")
@@ -658,7 +658,7 @@ Trap:
       fRet = ImpFile.Init(CurrentFilePath)
     End If
     If fRet Then
-      Import.Trace(GGlobal.MMsg.GetTraceLabel(GDeclaration.ETraceMessage.ETMTreatingData, True) & ": " & GGlobal.MMessage.FindMessage(9, Import.DataOperation))
+      Import.Trace(GGlobal.MMsg.GetTraceLabel(GDeclaration.ETraceMessage.ETMTreatingData, True) & ": " & GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDDataOperation, Import.DataOperation))
 
       ' A LastLineNumber of 0 means up to the end of the file.
       RowIndex = CInt(IIf(Import.LastLineNumber = 0 , NbLine , Import.LastLineNumber))
@@ -716,7 +716,7 @@ Trap:
                     ' Nothing was split off, meaning the separator is missing from the line, so
                     ' the line fails.
                     If TestLine = FRemaining.Value Then
-                      GGIMPI.Error.InitWithString(GGlobal.MMessage.FindMessage(21, 0) & " (" & GGlobal.MMessage.FindMessage(21, 1) & ")" , _
+                      GGIMPI.Error.InitWithString(GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPGWGlobal, EWorker.EInvalidFormat) & " (" & GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPGWGlobal, EWorker.EMissingSeparator) & ")" , _
                                                   gc_ErrError , _
                                                   "GWGlobal" , _
                                                   "BasicRunImport" , _
@@ -983,7 +983,7 @@ Trap:
       Case GDeclaration.EImportType.EITPaymentOrder
         Worker = New GWTPaymentOrder
       Case else   
-        GGIMPI.Error.InitWithString("Type d'import non géré" , gc_ErrError , "GWGlobal" , "GetWorker" , GGlobal.MMessage.FindMessage(2, CShort(TypeImp)) , "" , 0 , "")
+        GGIMPI.Error.InitWithString("Type d'import non géré" , gc_ErrError , "GWGlobal" , "GetWorker" , GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDTypeImp, CShort(TypeImp)) , "" , 0 , "")
         GetWorker = False
     End Select
 
@@ -1139,23 +1139,23 @@ Trap:
     GGlobal.SummaryFile.WriteLine("<BODY bgcolor=#D5D6D7 topmargin=0 leftmargin=0 rightmargin=0 marginheight=0 marginwidth=0>")
 
     GGlobal.SummaryFile.WriteLine("<TABLE border=0 Width=100%  cellspacing=0 cellpadding=0 >")
-    WriteSummaryTableHead(GGlobal.MMessage.FindMessage(22, 0))
+    WriteSummaryTableHead(GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMResultTitle))
     line4 = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileVersion
     WriteSummaryTableRow("Version", line4)
 
-    line2 = GGlobal.MMessage.FindMessage(22, 1)
-    line3 = GGlobal.MMessage.FindMessage(22, IIf(Automatic , GDeclaration.ESummaryMessage.ESMAutomatic , GDeclaration.ESummaryMessage.ESMManual  )) & _
+    line2 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMRunMode)
+    line3 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, IIf(Automatic , GDeclaration.ESummaryMessage.ESMAutomatic , GDeclaration.ESummaryMessage.ESMManual  )) & _
             IIf(Batch.Simulation.Value , " - " & GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GGlobal.MMsg.GetGlobalMessage (GDeclaration.EGlobalMessage.EGMSimulation, False)) , "")
     WriteSummaryTableRow(line2, line3)
     If Not Automatic And GGIMPI.Cashier IsNot Nothing Then
-      line1 = GGlobal.MMessage.FindMessage(22, 4)
+      line1 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMUser)
       line2 = GGIMPI.Cashier.Code.Value & " (" & GGIMPI.Cashier.Surname.Value & " " & GGIMPI.Cashier.Name.Value & ")"
       WriteSummaryTableRow(line1, line2)
     End If
 
-    line1 = GGlobal.MMessage.FindMessage(22, 7)
-    line2 = GGlobal.MMessage.FindMessage(22, 8)
-    line3 = GGlobal.MMessage.FindMessage(22, 12)
+    line1 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMStartRun)
+    line2 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMEndRun)
+    line3 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMDRunDuration)
 
     WriteSummaryTableRow(line1, startRun.DateTimeFormatString())
     WriteSummaryTableRow(line2, EndRun.DateTimeFormatString())
@@ -1163,11 +1163,11 @@ Trap:
     ' and 25 hours shows "01:00:00".
     RunningTime = VB6.Format((EndRun.Value.ToOADate - startRun.Value.ToOADate), "hh:nn:ss")
     WriteSummaryTableRow(line3, RunningTime)
-    line1 = GGlobal.MMessage.FindMessage(22, 9)
+    line1 = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMResult)
     if success Then
-      WriteSummaryTableRow(line1, GGlobal.MMessage.FindMessage(22, 10))
+      WriteSummaryTableRow(line1, GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMSuccess))
     Else
-      WriteSummaryTableRow(line1, GGlobal.MMessage.FindMessage(22, 11))
+      WriteSummaryTableRow(line1, GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMFail))
     End If
     GGlobal.SummaryFile.WriteLine("</TABLE>")
     ' The error block shows the last error recorded in GGIMPI.Error.
@@ -1176,7 +1176,7 @@ Trap:
     End If
 
     GGlobal.SummaryFile.WriteLine("<TABLE border=0 Width=100% bgcolor=#D5D6D7 cellspacing=0 cellpadding=0 >")
-    WriteSummaryTableHead(GGlobal.MMessage.FindMessage(22, 16), GGlobal.MMessage.FindMessage(22, 13) , GGlobal.MMessage.FindMessage(22, 14) , GGlobal.MMessage.FindMessage(22, 15))
+    WriteSummaryTableHead(GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMBatchList), GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMInsert) , GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMUpdate) , GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDSummary, GDeclaration.ESummaryMessage.ESMDelete))
 
     For Each CurImport In ImportList
       WriteSummaryTableRow(CurImport.Label.Value , CStr(CurImport.nbInsert) , CStr(CurImport.nbUpdate), CStr(CurImport.nbDelete))

@@ -66,7 +66,7 @@ Friend Class frmBatch
 
         ' Tab i takes message id i + 1, which matches Etab0 to Etab2.
         For i As Integer = 0 To SSTab.TabPages.Count - 1
-            SSTab.TabPages(i).Text = MMessage.FindMessage(3, 1 + i)
+            SSTab.TabPages(i).Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmBatch, 1 + i)
         Next
 
         List.Columns(CCODE).Caption = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMsg.GetGlobalMessage(EGlobalMessage.EGMCode))
@@ -77,18 +77,18 @@ Friend Class frmBatch
         cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENGUICancel)
 
         cmdClear.Text = MMsg.GetGlobalMessage(EGlobalMessage.EGMClear)
-        lblArchivePath.Text = MMessage.FindMessage(3, EfrmBatch.ElblArchivePath)
+        lblArchivePath.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmBatch, EfrmBatch.ElblArchivePath)
         lblAtomicity.Text = MMsg.GetGlobalMessage(EGlobalMessage.EGMAtomicity)
         chkSimulation.Text = MMsg.GetGlobalMessage(EGlobalMessage.EGMSimulation)
-        chkAllowAutomatic.Text = MMessage.FindMessage(3, EfrmBatch.EchkAllowAutomatic)
-        lblCulture.Text = MMessage.FindMessage(3, EfrmBatch.ElblCulture)
+        chkAllowAutomatic.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmBatch, EfrmBatch.EchkAllowAutomatic)
+        lblCulture.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmBatch, EfrmBatch.ElblCulture)
         ' This call order sets the order of the archive types in TreeContent.
         AddArchiveContent(EFileType.EHFTTrace)
         AddArchiveContent(EFileType.EHFTSummary)
         AddArchiveContent(EFileType.EHFTDataReport)
         AddArchiveContent(EFileType.EHFTFileImp)
-        lblArchiveContent.Text = MMessage.FindMessage(3, EfrmBatch.ElblArchiveContent)
-        lblHistory.Text = MMessage.FindMessage(3, EfrmBatch.ElblHistory)
+        lblArchiveContent.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmBatch, EfrmBatch.ElblArchiveContent)
+        lblHistory.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmBatch, EfrmBatch.ElblHistory)
         lblComment.Text = MMsg.GetGlobalMessage(EGlobalMessage.EGMComment)
 
         ' Load cmbAtomicity
@@ -102,7 +102,7 @@ Friend Class frmBatch
         ' in message group 17.
         Dim item As New GHistoContent
         item.Key = FT
-        item.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(17, FT))
+        item.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(EGGIMPDomain.EGGIMPDHistoFileType, FT))
         TreeContent.Items.Add(item, False)
     End Sub
     Private Sub cmdExploreArchive_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExploreArchive.Click
@@ -630,22 +630,22 @@ L0:
                 FileName = fileSearch.GetName
                 Select Case FileName
                     Case "Trace.txt"
-                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(17, 2))
+                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(EGGIMPDomain.EGGIMPDHistoFileType, EFileType.EHFTTrace))
                         nodeFile.Tag = TreeHisto.SelectedNode.Tag & "\Trace.txt"
                         nodeFile.ImageIndex = picTrace
                         historyDate.Nodes.Add(nodeFile)
                     Case "Summary.html"
-                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(17, 4))
+                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(EGGIMPDomain.EGGIMPDHistoFileType, EFileType.EHFTSummary))
                         nodeFile.Tag = TreeHisto.SelectedNode.Tag & "\Summary.html"
                         nodeFile.ImageIndex = picSummary
                         historyDate.Nodes.Add(nodeFile)
                     Case "DataReport.xml"
-                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(17, 8))
+                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(EGGIMPDomain.EGGIMPDHistoFileType, EFileType.EHFTDataReport))
                         nodeFile.Tag = TreeHisto.SelectedNode.Tag & "\DataReport.xml"
                         nodeFile.ImageIndex = picDataReport
                         historyDate.Nodes.Add(nodeFile)
                     Case Else
-                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(17, 0))
+                        nodeFile.Text = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(MMessage.FindMessage(EGGIMPDomain.EGGIMPDHistoFileType, 0))
                         nodeFile.Tag = TreeHisto.SelectedNode.Tag & "\" & fileSearch.GetName
                         nodeFile.ImageIndex = picFileImp
                         historyDate.Nodes.Add(nodeFile)

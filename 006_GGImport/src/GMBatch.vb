@@ -182,7 +182,7 @@ Friend Class GMBatch
         If b Then
             InitWithResult(result, Batch)
         Else
-            GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, 16, 0, GBasic.GDeclaration.EErrorLevel.NoError, "GMBatch", "Find", Code.Value)
+            GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, EGGIMPDomain.EGGIMPDGMBatch, EGMBatch.EBatchNotFound, GBasic.GDeclaration.EErrorLevel.NoError, "GMBatch", "Find", Code.Value)
         End If
 
         Find = b

@@ -191,7 +191,7 @@ Friend Class GMLine
 		If FindLine Then
 			Call InitWithResult(Result, Line)
 		Else
-			Call GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, 8, EGMLine.ELineNotFound, GBasic.GDeclaration.EErrorLevel.EEError, "GMLine", "Find", Code.Value, "", 0, "")
+			Call GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, EGGIMPDomain.EGGIMPDGMLine, EGMLine.ELineNotFound, GBasic.GDeclaration.EErrorLevel.EEError, "GMLine", "Find", Code.Value, "", 0, "")
 		End If
 		
 		Find = FindLine

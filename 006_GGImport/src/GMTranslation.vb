@@ -244,7 +244,7 @@ Friend Class GMTranslation
             ' left as the caller passed it.
             If Not RetVal Then
                 '(custom error)
-                Call GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, 4, 0, CType(0, GBasic.GDeclaration.EErrorLevel), "GMTranslation", "Translate", Translation.Code.Value & " " & Val_Renamed & "->?", "", 0, "")
+                Call GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, EGGIMPDomain.EGGIMPDGMTranslation, EGMTranslation.EValTransNotFound, GBasic.GDeclaration.EErrorLevel.NoError, "GMTranslation", "Translate", Translation.Code.Value & " " & Val_Renamed & "->?", "", 0, "")
             End If
         End If
         

@@ -149,7 +149,7 @@ Friend Class GBuilder
 
                 ' Message 18 gives the text for the item type that failed, and it is appended to
                 ' the error detail.
-                SItemType = MMessage.FindMessage(18, CStr(Item.ItemType))
+                SItemType = MMessage.FindMessage(EGGIMPDomain.EGGIMPDBuilderItemType, Item.ItemType)
 
                 Exit For
             End If

@@ -73,7 +73,7 @@ Friend Class frmBuilder
         listItem = Builder.ItemList.Item(i + 1)
         ' Two-digit order number, e.g. 3 shows as "03".
         XTab.Value(i, CNUMORDER) = VB6.Format(listItem.NumOrder, "00")
-        XTab.Value(i, CITEMTYPE) = MMessage.FindMessage(18, CShort(CStr(listItem.ItemType)))
+        XTab.Value(i, CITEMTYPE) = MMessage.FindMessage(EGGIMPDomain.EGGIMPDBuilderItemType, listItem.ItemType)
         XTab.Value(i, CVALUE) = GetParamList(listItem)
     End Sub
     Private Function GetParamList(ByRef builderItem As GBuilderItem) As String

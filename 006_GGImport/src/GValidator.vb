@@ -244,7 +244,7 @@ Friend Class GValidator
 
     Private Function GetErrValidityLabel(ByRef ErrValidity As EErrValidity) As String
         ' Message group 27 holds the validation labels, indexed by the enum ordinal.
-        GetErrValidityLabel = GGlobal.MMessage.FindMessage(27, CShort(ErrValidity))
+        GetErrValidityLabel = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDErrValidity, CShort(ErrValidity))
     End Function
 
 #End Region

@@ -38,7 +38,7 @@ Partial Friend Class frmAskValue
         Dim MsgTitle As String
 
         MsgTitle = GGlobal.MMsg.GetSingleObjectName(GDeclaration.EObjectName.EONLine, True) & " " & ColImp.Line_Code.Value & ", " & GGlobal.MMsg.GetSingleObjectName(GDeclaration.EObjectName.EONColImp, True) & " " & ColImp.NumOrder
-        Text = GGlobal.MMessage.FindMessage(29, EfrmAskValue.ETitle) & " [" & MsgTitle & "]"
+        Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmAskValue, EfrmAskValue.ETitle) & " [" & MsgTitle & "]"
 
         cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgOK)
         cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgCancel)
@@ -87,7 +87,7 @@ Partial Friend Class frmAskValue
 
         ' Reset to the generic message on each pass; the out-of-season text below replaces it only
         ' when needed.
-        lblErrStatus.Text = GGlobal.MMessage.FindMessage(29, EfrmAskValue.EErrInvalidValue)
+        lblErrStatus.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmAskValue, EfrmAskValue.EErrInvalidValue)
 
         Select Case ColImp.RefInfo.DataType
             Case GKRefInfo.ERefInfoDatatype.ERIString

@@ -31,15 +31,15 @@ Friend Class frmCopyLine
 	Private Sub LoadMessage()
 		
 		'Titre
-		Me.Text = GGlobal.MMessage.FindMessage(11, EfrmCopyLine.ETitle) & "..."
+		Me.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmCopyLine, EfrmCopyLine.ETitle) & "..."
 		'Boutons de commandes
 		Me.cmdOK.text = CStr(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(5)) 'Valider
 		Me.cmdCancel.text = CStr(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(4)) 'Abandonner
 		'Radio bouton et case à cocher
 		Me.lblSeparator.text = GGlobal.MMsg.GetRefInfoLabel(ERefInfoCode.ERISeparator, True) & " :"
 		Me.optLine.text = GGlobal.MMsg.GetSingleObjectName(EObjectName.EONLine, False)
-		Me.optFile.text = GGlobal.MMessage.FindMessage(11, EfrmCopyLine.EoptFile)
-		Me.chkWithHeadComment.text = GGlobal.MMessage.FindMessage(11, EfrmCopyLine.EchkWithHeadComment)
+		Me.optFile.text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmCopyLine, EfrmCopyLine.EoptFile)
+		Me.chkWithHeadComment.text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmCopyLine, EfrmCopyLine.EchkWithHeadComment)
 		
 	End Sub
 	

@@ -334,7 +334,7 @@ Partial Friend Class frmLine
 			' The grid stores the RefInfo code and shows the matching message text through these
 			' value items.
 			.Translate = True
-			If GGlobal.MMessage.FindFirstMessage(0, LMessage) Then
+			If GGlobal.MMessage.FindFirstMessage(EGGIMPDomain.EGGIMPDRefInfo, LMessage) Then
 				LValueItem = New C1.Win.C1TrueDBGrid.ValueItem
 				LValueItem.Value = CStr(LMessage.Code)
 				LValueItem.DisplayValue = LMessage.Message

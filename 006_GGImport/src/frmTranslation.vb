@@ -499,7 +499,7 @@ L0:
 
             '-- Load Ref Table
             If RefInfo.Code = GDeclaration.ERefInfoCode.ERICSaleCodeValidityReason Then
-                Found = GGlobal.MMessage.FindFirstMessage(6, Message)
+                Found = GGlobal.MMessage.FindFirstMessage(EGGIMPDomain.EGGIMPDSaleOperationType, Message)
                 While Found
                     ValueItem = New C1.Win.C1TrueDBGrid.ValueItem()
                     ValueItem.Value = CStr(Message.Code)

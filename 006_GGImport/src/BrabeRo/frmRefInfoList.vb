@@ -42,14 +42,14 @@ Friend Class frmRefInfoList
 		AlphaRefInfos = pList
 	End Sub
 	Private Sub LoadMessage()
-		Text = MMessage.FindMessage(15, EfrmRefInfoList.ETitle)
-		SSTab.TabPages(1).Text = MMessage.FindMessage(15, EfrmRefInfoList.EtabTypes)
-		SSTab.TabPages(TABDOMAINS).Text = MMessage.FindMessage(15, EfrmRefInfoList.EtabDomains)
-		SSTab.TabPages(TABALPHA).Text = MMessage.FindMessage(15, EfrmRefInfoList.EtabAlpha)
+		Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.ETitle)
+		SSTab.TabPages(1).Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.EtabTypes)
+		SSTab.TabPages(TABDOMAINS).Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.EtabDomains)
+		SSTab.TabPages(TABALPHA).Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.EtabAlpha)
 		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eButtonOK)
 		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eButtonCancel)
-		cmdSearch.Text = MMessage.FindMessage(15, EfrmRefInfoList.EcmdSearch)
-		lblSearch.Text = MMessage.FindMessage(15, EfrmRefInfoList.ElblSearch)
+		cmdSearch.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.EcmdSearch)
+		lblSearch.Text = MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.ElblSearch)
 	End Sub
 
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
@@ -88,7 +88,7 @@ Friend Class frmRefInfoList
 
 		lstTypes.Items.Clear()
 		t = New GBasic.GMessage
-		b = MMessage.FindFirstMessage(14, t)
+		b = MMessage.FindFirstMessage(EGGIMPDomain.EGGIMPDDataType, t)
 		Do While b = True
 			lstTypes.Items.Add(t.Message)
 			b = MMessage.FindNextMessage(t)
@@ -115,7 +115,7 @@ Friend Class frmRefInfoList
 		PreviousDomain = ""
 		DomainsRefInfos = New GCollectionGRefInfo
 		lstDomains.Items.Clear()
-		lstDomains.Items.Add(MMessage.FindMessage(15, EfrmRefInfoList.ENoDomain))
+		lstDomains.Items.Add(MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmRefInfoList, EfrmRefInfoList.ENoDomain))
 		For j = 1 To AlphaRefInfos.Count
 			DomainName = GetDomain(AlphaRefInfos.Item(j).Label)
 			NoDomain = (NoDomain Or (DomainName = ""))
@@ -325,7 +325,7 @@ Friend Class frmRefInfoList
 	Private Sub RefreshRefInfoCommnent()
 		Dim msg As String
 
-		msg = MMessage.FindMessage(1, RI.Code)
+		msg = MMessage.FindMessage(EGGIMPDomain.EGGIMPDRefInfoComment, RI.Code)
 		lblRefInfoCommentTypes.Text = msg
 		lblRefInfoCommentDomains.Text = msg
 		lblRefInfoCommentAlpha.Text = msg

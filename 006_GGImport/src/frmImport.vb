@@ -734,7 +734,7 @@ cmdDeleteClick_Error:
         ' Row i shows collection item i + 1.
         PTask = Import.TaskImpList.Item(i + 1)
         ' The order is shown with two digits, for example 3 as "03".
-        XTab.Value(i, CNUMORDER) = CStr(VB6.Format(PTask.NumOrder, "00")) ' NumOrder
+        XTab.Value(i, CNUMORDER) = VB6.Format(PTask.NumOrder, "00") ' NumOrder
         XTab.Value(i, CTASKTYPE) = GGlobal.MMessage.FindMessage(CShort(EObjectName.EONTypeImpTask), CType(PTask.TaskType, Integer)) ' TaskType
         XTab.Value(i, CSTARTTYPE) = GGlobal.MMessage.FindMessage(CShort(EObjectName.EONTaskStartType), CType(PTask.StartType, Integer)) ' StartType
         XTab.Value(i, CTASKVALUE) = PTask.TaskValue.Value ' TaskValue
@@ -937,8 +937,8 @@ cmdDeleteClick_Error:
         lblLabel.Text = GGlobal.MMsg.GetGlobalMessage(EGlobalMessage.EGMLabel, False)
         lblComment.Text = GGlobal.MMsg.GetGlobalMessage(EGlobalMessage.EGMComment, False)
 
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBAcceptKey, GUI.GDeclaration.EGGUIDglobalMessages))
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBCancelKey, GUI.GDeclaration.EGGUIDglobalMessages))
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBAcceptKey)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBCancelKey)
 
         msgFilePath = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.EmsgFilePath))
         msgDefaultFileDir = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.EmsgDefaultFileDir))
@@ -956,9 +956,9 @@ cmdDeleteClick_Error:
         List.Columns(CTASKTYPE).Caption = GGlobal.MMsg.GetTaskImpProperty(ETaskImpProperty.ETIPTaskType, True)
         List.Columns(CSTARTTYPE).Caption = GGlobal.MMsg.GetTaskImpProperty(ETaskImpProperty.ETIPStartType, True)
         List.Columns(CTASKVALUE).Caption = GGlobal.MMsg.GetTaskImpProperty(ETaskImpProperty.ETIPTaskValue, True)
-        cmdEdit.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBEditRecordSetKey, GUI.GDeclaration.EGGUIDglobalMessages))
-        cmdAdd.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBAppendRecordKey, GUI.GDeclaration.EGGUIDglobalMessages))
-        cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CType(GUI.GDeclaration.EGGUIDglobalMessages.EGBDeleteRecordKey, GUI.GDeclaration.EGGUIDglobalMessages))
+        cmdEdit.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBEditRecordSetKey)
+        cmdAdd.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBAppendRecordKey)
+        cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBDeleteRecordKey)
         lblMove.Text = GGlobal.MMsg.GetGlobalMessage(EGlobalMessage.EGMMoveItem, False)
 
         optSectionNum.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmImport, CShort(EfrmExport.ElblFirstLineNumber))

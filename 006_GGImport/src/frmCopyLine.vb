@@ -33,8 +33,8 @@ Friend Class frmCopyLine
 		'Titre
 		Me.Text = GGlobal.MMessage.FindMessage(EGGIMPDomain.EGGIMPDfrmCopyLine, EfrmCopyLine.ETitle) & "..."
 		'Boutons de commandes
-		Me.cmdOK.text = CStr(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(5)) 'Valider
-		Me.cmdCancel.text = CStr(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(4)) 'Abandonner
+		Me.cmdOK.text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgOK) 'Valider
+		Me.cmdCancel.text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgCancel) 'Abandonner
 		'Radio bouton et case à cocher
 		Me.lblSeparator.text = GGlobal.MMsg.GetRefInfoLabel(ERefInfoCode.ERISeparator, True) & " :"
 		Me.optLine.text = GGlobal.MMsg.GetSingleObjectName(EObjectName.EONLine, False)

@@ -1061,7 +1061,7 @@ Trap:
     BuildValue = True
 
     If Field.Builder_Code.Value <> "" Then
-      CurBuilder = BuilderList.FindItem(CStr(Field.Builder_Code.Value))
+      CurBuilder = BuilderList.FindItem(Field.Builder_Code.Value)
       If CurBuilder Is Nothing Then
         CurBuilder = New GBuilder
         BuildValue = CurBuilder.Find(GGIMPI.Cashier.CompanyCode , Field.Builder_Code)

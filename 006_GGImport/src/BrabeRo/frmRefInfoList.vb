@@ -119,13 +119,13 @@ Friend Class frmRefInfoList
 		For j = 1 To AlphaRefInfos.Count
 			DomainName = GetDomain(AlphaRefInfos.Item(j).Label)
 			NoDomain = (NoDomain Or (DomainName = ""))
-			If CStr(DomainName) <> CStr(PreviousDomain) And CStr(DomainName) <> "" Then
+			If DomainName <> PreviousDomain And DomainName <> "" Then
 				lstDomains.Items.Add(DomainName)
 			End If
 			If AlphaRefInfos.Item(j).Code = RefInfo.Code Then
 				' This is the index of the domain entry for this item, which is always the last
 				' entry so far, or 0 for the placeholder.
-				PreviousSelection = CShort(IIf((CStr(DomainName) = ""), 0, lstDomains.Items.Count - 1))
+				PreviousSelection = CShort(IIf((DomainName = ""), 0, lstDomains.Items.Count - 1))
 				RI = AlphaRefInfos.Item(j)
 			End If
 			PreviousDomain = DomainName

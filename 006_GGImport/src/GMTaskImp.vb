@@ -77,11 +77,7 @@ Friend Class GMTaskImp
 	
 	Private Function GetFieldList() As String
 		
-		Dim Result As String
-		
-		Result = "CompanyCode,Import_Code,TaskType,StartType,TaskValue,NumOrder"
-		
-		GetFieldList = Result
+		GetFieldList = "CompanyCode,Import_Code,TaskType,StartType,TaskValue,NumOrder"
 		
 	End Function
 	

@@ -92,11 +92,7 @@ Friend Class GWTClient
 
     Public Function GetNewObject() As Object Implements GWTInterface.GetNewObject
 
-        Dim Tiers As GGCLient.GClient
-
-        Tiers = New GGCLient.GClient
-
-        GetNewObject = Tiers
+        GetNewObject = New GGCLient.GClient
 
     End Function
 

@@ -383,8 +383,7 @@ Partial Friend Class frmLine
 
 	Private Function FilterZero(ByRef Val_Renamed As Integer) As String
 		' A zero length shows as a blank cell.
-		Dim temp As String = IIf(Val_Renamed = 0, "", CStr(Val_Renamed))
-		Return temp
+		Return IIf(Val_Renamed = 0, "", CStr(Val_Renamed))
 	End Function
 	
 	''' <summary>

@@ -30,7 +30,6 @@ Public Class GGGImport
         ConfigFile = ""
         DsnObject = New GBasic.GDsn
         '-----------------------------------
-        ''Modif NO 16 du 06/04/2004
         '-----------------------------
         GGlobal.Automatic = Automatic
         ' Each service starts only if the one before succeeded, so the first failure stops the

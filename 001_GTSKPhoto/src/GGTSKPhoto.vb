@@ -330,6 +330,8 @@ Friend Class GGTSKPhoto
       ' blank.
       If SkCompany.Find(gd.CompanyCode) = False OrElse String.IsNullOrEmpty(SkCompany.DAZServer.Value) OrElse String.IsNullOrEmpty(SkCompany.DAZDatabase.Value) Then
          MsgBox("DAZ connection is not configured yet : Check configuration in Access Adapter module")
+         gd.DisconnectDB()
+         sdControl.DisconnectDB()
          Return False
 
       End If
@@ -339,6 +341,8 @@ Friend Class GGTSKPhoto
       Dim DSN As New GBasic.GDsn
       DSN.InitSQLServer(strDSN, SkCompany.DAZServer.Value, SkCompany.DAZDatabase.Value)
       If DSN.Save(False) = False Then
+         gd.DisconnectDB()
+         sdControl.DisconnectDB()
          Return False
       End If
 

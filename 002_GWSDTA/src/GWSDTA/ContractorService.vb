@@ -493,7 +493,7 @@ Namespace GWSDTA
       Dim builder As New Text.StringBuilder(ex.Message)
 
       If ex.InnerException IsNot Nothing Then
-        builder.AppendLine(ex.InnerException.Message)
+        builder.AppendLine().AppendLine(ex.InnerException.Message)
       End If
 
       ' The fault code is the bare name "serverFaultCode" with no namespace. Clients that branch

@@ -719,7 +719,7 @@ Public Class GMEncodeCancel
             Dim TicketData As GData.GTicket = GetTicketData(Request, Ticket)
             ' A zero unit count is filled from the ticket data, and this changes the ticket
             ' itself.
-            If Not TicketData.PermissionNumberOfUnits.LongIsNull() Then
+            If Not TicketData Is Nothing AndAlso Not TicketData.PermissionNumberOfUnits.LongIsNull() Then
                 Ticket.NumberOfUnit = TicketData.PermissionNumberOfUnits.Value
             End If
         End If

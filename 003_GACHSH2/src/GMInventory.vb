@@ -108,16 +108,18 @@ Friend Class GMInventory
     ProductProperty = New GSDControl.GDTAProperty("HS2-ActiveSeasonCode", GGlobal.GB.ActiveSeasonCode)
     ProductProperties.Add(ProductProperty, ProductProperty.Key)
 
-    ' Filter.PriceGroup is used here without a Nothing check, unlike GetProductView. An exact
+    ' Without a price group no price group property is added. An exact
     ' price group entry is tried first, then the "*" wildcard. Either match writes the filter's
     ' own code, never "*".
-    Found = G7.Find(DGKey, "Price_Group", Filter.PriceGroup.Code.Value)
-    If Not Found Then
-      Found = G7.Find(DGKey, "Price_Group", "*")
-    End If
-    If Found Then
-      ProductProperty = New GSDControl.GDTAProperty("HS2-Price_Group", Filter.PriceGroup.Code.Value)
-      ProductProperties.Add(ProductProperty, ProductProperty.Key)
+    If Not Filter.PriceGroup Is Nothing Then
+      Found = G7.Find(DGKey, "Price_Group", Filter.PriceGroup.Code.Value)
+      If Not Found Then
+        Found = G7.Find(DGKey, "Price_Group", "*")
+      End If
+      If Found Then
+        ProductProperty = New GSDControl.GDTAProperty("HS2-Price_Group", Filter.PriceGroup.Code.Value)
+        ProductProperties.Add(ProductProperty, ProductProperty.Key)
+      End If
     End If
 
     ProductProperty = New GSDControl.GDTAProperty("HS2-Product_Category", Filter.Ticket.ProductType_Code.Value)

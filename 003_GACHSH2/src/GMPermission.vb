@@ -95,6 +95,7 @@ Friend Class GMPermission
                 .IsValidityDateAndHour = True
                 .IsKnownStartValididityDate = True
                 .IssuerG7CompanyCode = CompanyCode
+                .IssuerControlId = ControlId
                 .UTID = UTID
                 .coding = coding
                 .Id = hs2permission.UPId

@@ -102,6 +102,7 @@ Friend Class frmBuilderItem
 				lblCounterStep.Text = msgCounterStep
 				fraCounterFormat.Visible = True
 				txtCounterFormat.Visible = True
+				UpdCounterFormat.Visible = True
 				txtCounterFormat.Width = 228
 				txtCounterFormat.ReadOnly = True
 				fraCounterValue.Visible = True
@@ -128,7 +129,9 @@ Friend Class frmBuilderItem
 				ResetCounterValue()
 				ResetCounterStep()
 				ResetCounterFormat()
+				Dim keepConstValue As String = txtConstValue.Text
 				ResetCashDesk()
+				txtConstValue.Text = keepConstValue
 				cmdOK.Enabled = True
 				
 			Case CStr(GDeclaration.EBuilderItemType.EBITField)
@@ -243,7 +246,7 @@ Friend Class frmBuilderItem
 			builderItem.ItemType = CShort(GcmbBuilderItemType.BoundText)
 			builderItem.ConstValue.Value = txtConstValue.Text
 			builderItem.CounterValue = CInt(GNumCounterValue.Text)
-			builderItem.CounterStep = CInt(GNumCounterStep.Text)
+			builderItem.CounterStep = CInt(VB.IIf(GNumCounterStep.Text <> "", GNumCounterStep.Text, 0))
 			builderItem.CounterFormat.Value = txtCounterFormat.Text
 			SavePartialFields()
 		End If
@@ -431,7 +434,7 @@ Friend Class frmBuilderItem
 	Private Sub GNumFieldNumber_Change(ByVal Sender As Object, ByVal e As GXNumeric.GNumeric.ChangeEventArgs) Handles GNumFieldNumber.Change
 		Modify = True
 		'copy fieldNumber
-		GNumCounterValue.Text = e.Text
+		GNumCounterValue.Text = VB.IIf(e.Text <> "", e.Text, "0")
 	End Sub
 	
 	Private Sub GNumNbPartial_Change(ByVal Sender As Object, ByVal e As GXNumeric.GNumeric.ChangeEventArgs) Handles GNumNbPartial.Change

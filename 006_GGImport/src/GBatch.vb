@@ -322,7 +322,7 @@ Friend Class GBatch
     ''' </summary>
     Public Sub WriteDataReportNode()
 
-        DataReportFile.WriteLine("<Batch Code=" & """" & Code.Value & """" & " Label=" & """" & Label.Value & """" & ">")
+        DataReportFile.WriteLine("<Batch Code=" & """" & System.Security.SecurityElement.Escape(Code.Value) & """" & " Label=" & """" & System.Security.SecurityElement.Escape(Label.Value) & """" & ">")
 
         DataReportFile.WriteLine("<Description>")
 
@@ -330,7 +330,7 @@ Friend Class GBatch
 
         DataReportFile.WriteLine("<Simulation>" & Simulation.Value & "</Simulation>")
 
-        DataReportFile.WriteLine("<Comment>" & Comment.Value & "</Comment>")
+        DataReportFile.WriteLine("<Comment>" & System.Security.SecurityElement.Escape(Comment.Value) & "</Comment>")
 
         DataReportFile.WriteLine("</Description>")
 
@@ -352,6 +352,7 @@ Friend Class GBatch
 
         fBatch.Init(Me)
         fBatch.ShowDialog()
+        fBatch.Dispose()
 
     End Sub
 

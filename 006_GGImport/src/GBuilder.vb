@@ -174,6 +174,7 @@ Friend Class GBuilder
 
         fBuilder.Init(Me)
         fBuilder.ShowDialog()
+        fBuilder.Dispose()
 
     End Sub
 

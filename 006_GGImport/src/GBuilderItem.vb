@@ -244,6 +244,7 @@ Friend Class GBuilderItem
 
         fBuilderItem.Init(Me)
         fBuilderItem.ShowDialog()
+        fBuilderItem.Dispose()
 
 
     End Sub

@@ -377,10 +377,13 @@ Friend Class GColImp
         ' An empty Translation_Code leaves Value as it is and returns True.
         If mvarTranslation_Code.Value <> "" Then
 
-            ' The lookup runs only once per column, and later calls reuse the loaded translation.
+            ' A successful lookup runs only once per column, and later calls reuse the loaded translation.
             If Translation Is Nothing Then
                 Translation = New GTranslation
                 Result = Translation.Find(mvarCompanyCode, mvarTranslation_Code)
+                If Not Result Then
+                    Translation = Nothing
+                End If
             End If
 
             If Result Then
@@ -408,7 +411,7 @@ Friend Class GColImp
     ''' </summary>
     Public Sub WriteStartDataReportNode()
 
-        DataReportFile.WriteLine("<Field Code=" & """" & VB6.Format(RefInfo.Code, "000") & """" & " Label=" & """" & RefInfo.Label & """" & " Value=" & """" & Value.Value & """" & ">")
+        DataReportFile.WriteLine("<Field Code=" & """" & VB6.Format(RefInfo.Code, "000") & """" & " Label=" & """" & RefInfo.Label & """" & " Value=" & """" & System.Security.SecurityElement.Escape(Value.Value) & """" & ">")
 
         ' A truncation warning is written as a child of the field.
         If TextTruncated Then

@@ -34,7 +34,7 @@ Friend Class GImport
             .Code.Value = Code.Value
             .Label.Value = Label.Value
             .Line_Code.Value = Line_Code.Value
-            .FilePathType = FilePathType
+            .FilePath.Value = FilePath.Value
             .FirstLineNumber = FirstLineNumber
             .lastLineNumber = lastLineNumber
             .StartSectionTag.Value = StartSectionTag.Value
@@ -215,11 +215,11 @@ Friend Class GImport
 
         ' This leaves the Import element open for task nodes. WriteEndDataReportNode must be
         ' called afterwards to close it.
-        DataReportFile.WriteLine("<Import Code=""" & Code.Value & """ Label=""" & Label.Value & """>")
+        DataReportFile.WriteLine("<Import Code=""" & System.Security.SecurityElement.Escape(Code.Value) & """ Label=""" & System.Security.SecurityElement.Escape(Label.Value) & """>")
         DataReportFile.WriteLine("<Description>")
 
         DataReportFile.WriteLine("<DataOperation>" & MMsg.GetDataOperationLabel(DataOperation, True) & "</DataOperation>")
-        DataReportFile.WriteLine("<FilePath>" & FilePath.Value & "</FilePath>")
+        DataReportFile.WriteLine("<FilePath>" & System.Security.SecurityElement.Escape(FilePath.Value) & "</FilePath>")
 
         ' A FirstLineNumber of 0 selects tag-delimited sections. Otherwise the import uses the
         ' first-to-last line number range.
@@ -227,10 +227,12 @@ Friend Class GImport
             s.Value = StartSectionTag.Value
             ' Escaping the angle brackets keeps the tag text from being read as markup in the XML
             ' report.
+            s.Replace("&", "&amp;")
             s.Replace("<", "&lt;")
             s.Replace(">", "&gt;")
             DataReportFile.WriteLine("<StartSectionTag>" & s.Value & "</StartSectionTag>")
             s.Value = EndSectionTag.Value
+            s.Replace("&", "&amp;")
             s.Replace("<", "&lt;")
             s.Replace(">", "&gt;")
             DataReportFile.WriteLine("<EndSectionTag>" & s.Value & "</EndSectionTag>")
@@ -238,7 +240,7 @@ Friend Class GImport
             DataReportFile.WriteLine("<FirstLineNumber>" & CStr(FirstLineNumber) & "</FirstLineNumber>")
             DataReportFile.WriteLine("<LastLineNumber>" & CStr(lastLineNumber) & "</LastLineNumber>")
         End If
-        DataReportFile.WriteLine("<Comment>" & Comment.Value & "</Comment>")
+        DataReportFile.WriteLine("<Comment>" & System.Security.SecurityElement.Escape(Comment.Value) & "</Comment>")
         DataReportFile.WriteLine("</Description>")
     End Sub
 

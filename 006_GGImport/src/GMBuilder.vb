@@ -65,6 +65,7 @@ Friend Class GMBuilder
         Query = Query & " FROM Builder WHERE Code" & Code.VBtoSQLEgal
         Query = Query & " AND CompanyCode" & CompanyCode.VBtoSQLEgal
         b = GGlobal.MDB.ExecuteQueryWithResult(Query, result, nRow) And (nRow = 1)
+        Me.result = result
 
         If b Then
             InitWithResult(result, Builder)

@@ -159,6 +159,7 @@ Friend Class GMBuilderItem
                 builder.ItemList.Add(builderItem)
                 result.MoveNext()
             Loop
+            result.Close()
         End If
 
         GetAllItemFromBuilder = b

@@ -263,6 +263,7 @@ Friend Class GMColImp
                 ' never ends.
                 ResultLocal.MoveNext()
             Loop
+            ResultLocal.Close()
         End If
 
         GetAllColImpFromLine = bOK

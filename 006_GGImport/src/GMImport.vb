@@ -222,7 +222,12 @@ Friend Class GMImport
 
         bOK = MDB.ExecuteQueryWithResult(sSQL, result, lNumrows)
         If bOK Then
-            InitWithResult(result, Import)
+            If lNumrows Then
+                InitWithResult(result, Import)
+            Else
+                bOK = False
+            End If
+            result.Close()
         End If
         Find = bOK
     End Function

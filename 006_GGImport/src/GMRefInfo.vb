@@ -182,7 +182,7 @@ Friend Class GMRefInfo
                 vRetStr = vRetStr & " ORDER BY Code,MinUnit"
                 component = GDataGDGlobal_definst.GD
             Case ERefInfoCode.ERI_SMI_Code
-                vRetStr = "SELECT ltrim(rtrim(Code)) as SCode,Code+' '+trim(Label) as SLabel"
+                vRetStr = "SELECT ltrim(rtrim(Code)) as SCode,Code+' '+ltrim(rtrim(Label)) as SLabel"
                 vRetStr = vRetStr & " FROM MoreInfo"
                 vRetStr = vRetStr & " WHERE CompanyCode" & GGIMPI.Cashier.CompanyCode.VBtoSQLEgal
                 vRetStr = vRetStr & " ORDER BY Code"

@@ -88,7 +88,7 @@ Friend Class GMTaskImp
             .Import_Code.SQLToVB(result.rdoColumns("Import_Code").Value)
             .TaskType = result.rdoColumns("TaskType").Value
             .StartType = result.rdoColumns("StartType").Value
-            .TaskValue.SQLToVB(result.rdoColumns("TaskValue"))
+            .TaskValue.SQLToVB(result.rdoColumns("TaskValue").Value)
             .NumOrder = result.rdoColumns("NumOrder").Value
         End With
 

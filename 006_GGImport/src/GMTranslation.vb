@@ -99,6 +99,7 @@ Friend Class GMTranslation
     Public Function Find(ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString, ByRef Translation As GTranslation) As Boolean
         Dim result As GBasic.GMDBResultSet
         Dim Nb_Rec As Integer
+        Dim ExecOK As Boolean
         Dim QueryString As String
         Dim FindOK As Boolean
         
@@ -109,10 +110,15 @@ Friend Class GMTranslation
         QueryString = QueryString & " AND CompanyCode" & CompanyCode.VBtoSQLEgal
         ' Succeeds only when exactly one row matches. Zero rows and several rows both count as not
         ' found.
-        FindOK = ((GGlobal.MDB.ExecuteQueryWithResult(QueryString, result, Nb_Rec)) And (Nb_Rec = 1))
+        ExecOK = GGlobal.MDB.ExecuteQueryWithResult(QueryString, result, Nb_Rec)
+        FindOK = (ExecOK And (Nb_Rec = 1))
         
         If FindOK Then
             Call InitWithResult(result, Translation)
+        End If
+        
+        If ExecOK Then
+            result.Close()
         End If
         
         Find = FindOK

@@ -239,6 +239,8 @@ Friend Class GValidator
                 List.Add(Code, Code.Value)
                 rs.MoveNext()
             End While
+        Else
+            List = Nothing
         End If
     End Function
 

@@ -328,6 +328,7 @@ Friend Class frmBatch
         If GCreate Then
             lblCodeValue.Visible = False
             'Default value :
+            cmbAtomicity.SelectedIndex = oldAtomicity - 1
             Config.ReadString("DefaultArchivePath", "Path",
                 GBasicGBGlobal_definst.GB.GLocalPath & "\" + "Log" & "\" & "Import", path)
             txtArchivePath.Text = path
@@ -433,6 +434,7 @@ Friend Class frmBatch
         Frm.CodeSelected = codeImport
         Frm.GSelect = True
         Frm.ShowDialog()
+        Frm.Dispose()
         If codeImport.Value <> "" Then
 
             If Import.Find(GGIMPI.Cashier.CompanyCode, codeImport) Then

@@ -35,9 +35,10 @@ Friend Class frmBatchList
    End Sub
 
    Private Sub TDBGrid1_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles TDBGrid1.RowColChange
-      ' Keeps the current row in the selection, so Delete acts on it, but stops adding once every
-      ' row is already selected.
-      If MyList.SelBookmarks.Count < MyList.RowCount Then
+      ' Makes the current row the selection, so Delete acts on it, unless several rows are already
+      ' selected or the grid is empty.
+      If MyList.SelBookmarks.Count < 2 AndAlso MyList.RowCount > 0 Then
+         MyList.SelBookmarks.Clear()
          MyList.SelBookmarks.Add(TL.Bookmark, Nothing, Nothing, Nothing)
       End If
       ' Errors from here on are ignored, for instance reading a bookmark when the grid is empty.

@@ -31,7 +31,7 @@ Public Class GTDBGrid
       End Get
    End Property
 
-   ''' <summary>The selected rows (their bookmarks); Add selects one more.</summary>
+   ''' <summary>The selected rows (their bookmarks); Add selects one more, Clear none.</summary>
    Public ReadOnly Property SelBookmarks() As GSelBookmarks
       Get
          Return New GSelBookmarks(List)
@@ -62,6 +62,10 @@ Public Class GTDBGrid
       Public Sub Add(ByVal Bookmark As Object, Optional ByVal a As Object = Nothing, Optional ByVal b As Object = Nothing, Optional ByVal c As Object = Nothing)
          Dim i As Integer = CInt(Bookmark)
          If i >= 0 AndAlso i < Grid.Rows.Count Then Grid.Rows(i).Selected = True
+      End Sub
+
+      Public Sub Clear()
+         Grid.ClearSelection()
       End Sub
 
       Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

@@ -176,52 +176,55 @@ Friend Class frmCopyLine
 		
 		'Lire la première ligne et créer le premier champ correspondant aux titres de colonnes
 		Field = ""
-		If CopyFromFile = True Then CopyFromFile = FileImp.ReadLine(Field)
+		Try
+			If CopyFromFile = True Then CopyFromFile = FileImp.ReadLine(Field)
 		
-		If CopyFromFile = True Then
+			If CopyFromFile = True Then
 			
-			Line = New GBasic.GBString
-			' The existing column list is replaced only once the file has opened and its first
-			' line was read, so a failed open or read keeps the previous columns.
-			LineImp.ColImpList = New GCollectionGColImp
-			' An empty first line leaves Pos empty, so the loop never runs and the line ends with
-			' an empty column list while still reporting success.
-			Pos = Field
-			Line.Value = Field
+				Line = New GBasic.GBString
+				' The existing column list is replaced only once the file has opened and its first
+				' line was read, so a failed open or read keeps the previous columns.
+				LineImp.ColImpList = New GCollectionGColImp
+				' An empty first line leaves Pos empty, so the loop never runs and the line ends with
+				' an empty column list while still reporting success.
+				Pos = Field
+				Line.Value = Field
 			
-			' A field equal to the whole remaining text is treated as the last one: it gets no
-			' separator column after it and Line.Value is not advanced. Three header fields thus
-			' give five columns: field, separator, field, separator, field.
-			While Pos <> "" 
+				' A field equal to the whole remaining text is treated as the last one: it gets no
+				' separator column after it and Line.Value is not advanced. Three header fields thus
+				' give five columns: field, separator, field, separator, field.
+				While Pos <> "" 
 				
-				If CopyFromFile = True Then
+					If CopyFromFile = True Then
 					
-					Line.Separate(Separator, Field, Pos, CompareMethod.Text)
-					FieldImp = New GColImp
-					FieldImp.CompanyCode.Value = GGlobal.GGIMPI.Cashier.CompanyCode.Value
-					FieldImp.RefInfo_Code = ERefInfoCode.ERINeutralField
-					If WithHeadComment = True Then FieldImp.Comment.Value = Field
-					LineImp.ColImpList.Add(FieldImp)
-					
-					'Création de la zone séparatrice à partir du deuxième champ
-					If Field <> Line.Value Then
+						Line.Separate(Separator, Field, Pos, CompareMethod.Text)
 						FieldImp = New GColImp
 						FieldImp.CompanyCode.Value = GGlobal.GGIMPI.Cashier.CompanyCode.Value
-						FieldImp.RefInfo_Code = ERefInfoCode.ERISeparator
-						' Separator arrives already passed through TabToSQL in cmdOK_Click; the
-						' separator column stores it through SQLToTab.
-						FieldImp.DefaultValue.value = GGlobal.SQLToTab(Separator)
+						FieldImp.RefInfo_Code = ERefInfoCode.ERINeutralField
+						If WithHeadComment = True Then FieldImp.Comment.Value = Field
 						LineImp.ColImpList.Add(FieldImp)
-						Line.Value = Pos
-					End If
 					
-				End If
+						'Création de la zone séparatrice à partir du deuxième champ
+						If Field <> Line.Value Then
+							FieldImp = New GColImp
+							FieldImp.CompanyCode.Value = GGlobal.GGIMPI.Cashier.CompanyCode.Value
+							FieldImp.RefInfo_Code = ERefInfoCode.ERISeparator
+							' Separator arrives already passed through TabToSQL in cmdOK_Click; the
+							' separator column stores it through SQLToTab.
+							FieldImp.DefaultValue.value = GGlobal.SQLToTab(Separator)
+							LineImp.ColImpList.Add(FieldImp)
+							Line.Value = Pos
+						End If
+					
+					End If
 				
-			End While 
+				End While 
 			
+			End If
+		
+		Finally
 			FileImp.CloseFic()
-			
-		End If
+		End Try
 		
 	End Function
 	

@@ -198,7 +198,7 @@ cmdDeleteClick_Error:
 
                 ' Tasks are saved after the import row and inside the same transaction, so they
                 ' commit or roll back together with it.
-                bOk = Import.SaveAllTask(False)
+                If bOk Then bOk = Import.SaveAllTask(False)
 
                 ' End the transaction
                 GGlobal.MDB.EndTransaction(bOk)

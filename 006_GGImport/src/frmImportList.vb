@@ -187,8 +187,10 @@ Friend Class frmImportList
 	
     Private Sub TDBGrid1_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles TDBGrid1.RowColChange
         ' The current row is added to the selection, so Delete acts on it even without an explicit
-        ' pick. The guard stops adding once every row is selected.
-        If MyList.SelBookmarks.Count < MyList.RowCount Then
+        ' pick. A single selected row follows the current row; a selection of two or more rows
+        ' is kept as it is.
+        If MyList.SelBookmarks.Count <= 1 Then
+            MyList.SelBookmarks.Clear()
             MyList.SelBookmarks.Add(TL.Bookmark, Nothing, Nothing, Nothing)
         End If
         CurRow = CStr(TDBGrid1.Bookmark)

@@ -296,8 +296,11 @@ Friend Class frmLineList
 
     Private Sub TDBGrid1_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles TDBGrid1.RowColChange
 
-        ' The current row is added to the selection until every row is already selected.
-        If MyList.SelBookmarks.Count < MyList.RowCount Then MyList.SelBookmarks.Add(TL.Bookmark)
+        ' A single selected row follows the current row; a selection of two or more rows is kept.
+        If MyList.SelBookmarks.Count < 2 Then
+            MyList.SelBookmarks.Clear()
+            MyList.SelBookmarks.Add(TL.Bookmark)
+        End If
 
         CurRow = TDBGrid1.Bookmark
         UpdateContext()

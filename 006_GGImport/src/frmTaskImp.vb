@@ -117,6 +117,11 @@ Friend Class frmTaskImp
 		Modify = True
 	End Sub
 	
+	Private Sub txtTaskValue_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTaskValue.TextChanged
+		' Only user edits count; the value loaded into the box in Load does not.
+		If txtTaskValue.Modified Then Modify = True
+	End Sub
+	
 	Private Sub UpdateContext()
 		Dim ProgramCase As Boolean
 		

@@ -424,6 +424,7 @@ L0:
         Select Case SSTab1.SelectedIndex
             Case TABPARAM
                 GUIGUIGlobal_definst.GU.SetFocus(cmdEdit)
+                Microsoft.VisualBasic.Compatibility.VB6.SetDefault(cmdEdit, True)
 
             Case TABCOMMENT
                 GUIGUIGlobal_definst.GU.SetFocus(txtComment)
@@ -495,6 +496,7 @@ L0:
                         RSRefInfo.MoveNext()
                     End While
                 End If
+                If Not RSRefInfo Is Nothing Then RSRefInfo.Close()
             End If
 
             '-- Load Ref Table

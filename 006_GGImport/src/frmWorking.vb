@@ -117,11 +117,13 @@ ErrorHandler:
 			DisplayStatus("") 'Reset Status
             PrbBar_Hide()
             Me.Cursor = System.Windows.Forms.Cursors.Default
+            IsRunning = False
 		End If
         ' Reached on every activation, including Automatic mode where nothing runs here, so OK
-        ' always ends up enabled.
-        IsRunning = False
-        cmdOK.Enabled = True
+        ' ends up enabled once no batch is running.
+        If Not IsRunning Then
+            cmdOK.Enabled = True
+        End If
 
 	End Sub
     Sub DisplayStatus(ByVal s As String)

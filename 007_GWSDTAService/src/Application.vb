@@ -48,59 +48,59 @@ Public Class Application
 
         If isOkay Then
 
-            Dim db As New Database(settings.UseSqlTransaction, logger)
-            isOkay = db.Connect()
+            Using db As New Database(settings.UseSqlTransaction, logger)
+                isOkay = db.Connect()
 
-            If Not isOkay Then
-                logger.Trace(LogLevel.Error, "Application_Start: Init mdb failed")
-                ' Returning here skips _isInitialized, so Initialized stays False and later Start
-                ' calls log a restart.
-                Return
-            End If
+                If Not isOkay Then
+                    logger.Trace(LogLevel.Error, "Application_Start: Init mdb failed")
+                    ' Returning here skips _isInitialized, so Initialized stays False and later Start
+                    ' calls log a restart.
+                    Return
+                End If
 
-            Dim proxy = New ApplicationProxy()
-            proxy.Load(db)
-            _proxy = proxy
+                Dim proxy = New ApplicationProxy()
+                proxy.Load(db)
+                _proxy = proxy
 
-            Dim configs = proxy.GetConfigs().ToArray()
-            If configs.Length = 0 Then
-                logger.Trace(LogLevel.Warning, "Application_Start: No DTA config found")
-            End If
+                Dim configs = proxy.GetConfigs().ToArray()
+                If configs.Length = 0 Then
+                    logger.Trace(LogLevel.Warning, "Application_Start: No DTA config found")
+                End If
 
-            For Each config In configs
+                For Each config In configs
 
-                For Each partner In db.RetrievePartners(config.CompanyCode)
+                    For Each partner In db.RetrievePartners(config.CompanyCode)
 
-                    ' Only partners without an anonymous contact get one; a failure is logged and
-                    ' the loop goes on to the next partner.
-                    If String.IsNullOrEmpty(partner.Anonymous_ContactID.Value) Then
+                        ' Only partners without an anonymous contact get one; a failure is logged and
+                        ' the loop goes on to the next partner.
+                        If String.IsNullOrEmpty(partner.Anonymous_ContactID.Value) Then
 
-                        Dim isDone = CreateAnonymousContact(partner, db, logger)
-                        If Not isDone Then
-                            Dim message = $"Anonymous contact creation failed (partner={partner.CompanyCode}-{partner.Code})"
-                            logger.Trace(LogLevel.Error, $"Application_Start: {message}")
+                            Dim isDone = CreateAnonymousContact(partner, db, logger)
+                            If Not isDone Then
+                                Dim message = $"Anonymous contact creation failed (partner={partner.CompanyCode}-{partner.Code})"
+                                logger.Trace(LogLevel.Error, $"Application_Start: {message}")
+                            End If
+
                         End If
 
-                    End If
+                    Next
 
                 Next
 
-            Next
+                Dim auditLogger = New ApplicationAuditLogger(db, logger)
 
-            Dim auditLogger = New ApplicationAuditLogger(db, logger)
+                For Each component In components
+                    ' Components must not keep db past Start, because it is disposed once every
+                    ' component has started.
+                    component.Start(proxy.GetConfigs(), db, auditLogger)
+                Next
 
-            For Each component In components
-                ' Components must not keep db past Start, because it is disposed once every
-                ' component has started.
-                component.Start(proxy.GetConfigs(), db, auditLogger)
-            Next
+                Dim cleanDirCount = _flowWriter.CleanDirectories()
+                If cleanDirCount > 0 Then
+                    logger.Trace(LogLevel.Info, New MessageBuilder("Application_Start: Clean flow directories").AppendItemCount(cleanDirCount))
+                End If
 
-            Dim cleanDirCount = _flowWriter.CleanDirectories()
-            If cleanDirCount > 0 Then
-                logger.Trace(LogLevel.Info, New MessageBuilder("Application_Start: Clean flow directories").AppendItemCount(cleanDirCount))
-            End If
-
-            db.Dispose()
+            End Using
 
             _isInitialized = True
 

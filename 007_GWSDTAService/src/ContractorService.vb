@@ -93,11 +93,15 @@ Public MustInherit Class ContractorService
 			Return GetRejectedCancelation(itemIdentifier, GetErrorInfo(ErrorCodeEnum.NoItemFoundWithReservationId, itemIdentifier.ReservationNumber))
 		End If
 
+		Dim bookedQuantity As Integer = orderItem.Quantity
 		If Not CancelOrderItem(orderItem, itemIdentifier.Quantity, err) Then
 			Return err
 		End If
 
+		' Sub quantities are totals over the booked main quantity, so the ratio is taken from it.
+		orderItem.Quantity = bookedQuantity
 		CancelSubItems(orderItem, itemIdentifier.Quantity)
+		orderItem.Quantity = itemIdentifier.Quantity
 
 		PersistCancelation(order, orderItem)
 
@@ -375,8 +379,8 @@ Public MustInherit Class ContractorService
 
 		Dim rejectedCancelations As New List(Of CancelationError)
 		For Each subItem As AbstractOrderItem In mainItem.OrderItems
-			' Runs after CancelOrderItem has already overwritten the main item's Quantity with
-			' the cancelled count, so the ratio is sub quantity over that count. CInt rounds
+			' The main item's Quantity is its booked quantity here, so the ratio is sub
+			' quantity over that count. CInt rounds
 			' the Double to the nearest even integer: a ratio of 2.5 becomes 2, and 3.5
 			' becomes 4.
 			Dim canceledSubItemQuantity As Integer = canceledQuantity * CInt(subItem.Quantity / mainItem.Quantity)
@@ -407,7 +411,8 @@ Public MustInherit Class ContractorService
 				Next ticketItem
 
 				' The clone is reduced to the picked tickets and handed to
-				' CancelTicketOrderItem. The sub item's own list is left as it is.
+				' CancelTicketOrderItem. The sub item's own list is then reduced to the picked
+				' tickets that were not rejected.
 				ticketOrderItemCopy.TicketItems.Clear()
 				ticketOrderItemCopy.TicketItems.AddRange(ticketItemCopies)
 
@@ -415,7 +420,17 @@ Public MustInherit Class ContractorService
 					Session.Logger.Trace(LogLevel.Warning, New MessageBuilder("Not enough cancelable additionnal ticket items can be found", String.Format("value={0}", ticketItemCopies.Count), String.Format("expected={0}", canceledSubItemQuantity)))
 				End If
 
-				rejectedCancelations.AddRange(CancelTicketOrderItem(ticketOrderItemCopy))
+				Dim subRejections() As CancelationError = CancelTicketOrderItem(ticketOrderItemCopy)
+				rejectedCancelations.AddRange(subRejections)
+
+				With DirectCast(subItem, GDTAPersist.TicketOrderItem).TicketItems
+					.Clear()
+					For Each ticketItem As GDTAPersist.TicketItem In ticketItemCopies
+						If Not subRejections.Any(Function(x) x.ItemId = ticketItem.Id) Then
+							.Add(ticketItem)
+						End If
+					Next ticketItem
+				End With
 			End If
 		Next subItem
 
@@ -1071,7 +1086,7 @@ Public MustInherit Class ContractorService
 			End If
 		End With
 
-		If String.IsNullOrEmpty(sellerId) Then
+		If String.IsNullOrEmpty(sellerId) AndAlso Not IsNothing(orderInfo.Seller) Then
 			sellerId = orderInfo.Seller.TicketSellerID
 		End If
 		Return sellerId

@@ -39,11 +39,11 @@ Public Class LogFlowWriter
             Try
                 Dim folder As String = Path.Combine(_flowFolderPath, service, directoryName)
                 If (Not Directory.Exists(folder)) Then Directory.CreateDirectory(folder)
-                Dim streamWriter As StreamWriter = File.AppendText(Path.Combine(folder, fileName))
-                streamWriter.WriteLine(msg)
-                streamWriter.Flush()
-                streamWriter.Close()
-                streamWriter.Dispose()
+                Using streamWriter As StreamWriter = File.AppendText(Path.Combine(folder, fileName))
+                    streamWriter.WriteLine(msg)
+                    streamWriter.Flush()
+                    streamWriter.Close()
+                End Using
             Catch ex As Exception
             End Try
         End If

@@ -13,6 +13,7 @@ Friend Class Synchronizer
     Private Shared ReadOnly _lastPersonIDList As New GCollectionLong
     Private Shared ReadOnly _lockList As New GCollectionString
     Private Shared ReadOnly _sessionIdRefDate As New DateTime(Today.Year, 1, 1)
+    Private Shared ReadOnly _reservationNumberLock As New Object()
 
     Public Shared Function GetNewContactId(companyCode As GBString, cashDeskCode As GBString, db As Database, logger As ILogger) As String
         ' The last number is cached per company and cash desk. A cached 0 counts as absent, so the
@@ -37,7 +38,7 @@ Friend Class Synchronizer
     End Function
 
     Public Shared Function GetNewReservationNumber() As String
-        SyncLock New Object()
+        SyncLock _reservationNumberLock
             Return GB.InternalRef()
         End SyncLock
     End Function

@@ -317,6 +317,7 @@ Friend Class GColImp
 
         fColImp.Init(Me, TypeImp)
         fColImp.ShowDialog()
+        fColImp.Dispose()
 
     End Sub
 
@@ -348,6 +349,7 @@ Friend Class GColImp
             If Result = True Then
                 fAskValue.Init(Me, Done)
                 fAskValue.ShowDialog()
+                fAskValue.Dispose()
                 ' When the dialog leaves Done set, the call counts as a user cancel and returns
                 ' False.
                 If Done.Value Then

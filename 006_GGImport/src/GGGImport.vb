@@ -119,12 +119,14 @@ Public Class GGGImport
         Dim f As New frmTranslationList
 
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Public Sub ShowBatchList()
         Dim f As New frmBatchList
 
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Public Sub ShowLineList()
@@ -133,18 +135,21 @@ Public Class GGGImport
         ' Only the line list is opened with creation allowed.
         f.GAllowCreate = True
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Public Sub ShowImportList()
         Dim f As New frmImportList
 
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Public Sub ShowBuilderList()
         Dim f As New frmBuilderList
 
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     ''' <summary>

@@ -253,6 +253,7 @@ Friend Class GImport
 
         frm.Init(Me)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Public Sub Show(ByVal frmMain As Form)

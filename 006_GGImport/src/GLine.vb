@@ -96,6 +96,7 @@ Friend Class GLine
 
         frm.Init(Me)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Public Sub Show(ByVal frmMain As Form)

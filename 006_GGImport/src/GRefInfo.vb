@@ -53,6 +53,7 @@ Friend Class GRefInfo
         
         Form.Init(Me, List)
         Form.ShowDialog()
+        Form.Dispose()
     End Sub
     
     

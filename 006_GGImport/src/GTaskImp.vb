@@ -94,6 +94,7 @@ Friend Class GTaskImp
         
         Form.Init(Me)
         Form.ShowDialog()
+        Form.Dispose()
     End Sub
     
     'You need to init all dynamic variable you want to use (import name, file path) that are required

@@ -112,6 +112,7 @@ Friend Class GTranslation
         
         Form.Init(Me)
         Form.ShowDialog()
+        Form.Dispose()
     End Sub
     Public Sub Show(ByVal frmMain As System.Windows.Forms.Form)
         

@@ -65,5 +65,6 @@ Friend Class GTranslationItem
         Dim Form As New frmTranslationItem
         Form.Init(Me, RefInfo, LoopItem)
         Form.ShowDialog()
+        Form.Dispose()
     End Sub
 End Class

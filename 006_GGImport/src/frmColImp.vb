@@ -277,6 +277,7 @@ Friend Class frmColImp
 		' The list dialog writes its choice into CodeSelected. If it is still empty, no choice was
 		' made and the current code is kept.
 		Call WnList.ShowDialog()
+		Call WnList.Dispose()
 		' Chargement de la liste des translations
 		Call loadGSelTranslation()
 		' La traduction a ?t? s?lectionn?
@@ -321,6 +322,7 @@ Friend Class frmColImp
         WnList.CodeSelected = CodeSelected
         WnList.GSelect = True
         Call WnList.ShowDialog()
+        Call WnList.Dispose()
         ' Chargement de la liste des Builders
         Call loadGSelBuilder()
         If CodeSelected.Value <> "" Then

@@ -275,6 +275,7 @@ Friend Class frmCopyLine
 		FrmListLine.GSelect = True
 		FrmListLine.GAllowCreate = False
 		FrmListLine.ShowDialog()
+		FrmListLine.Dispose()
 		' An empty code after the list closes means nothing was picked, so the current selection
 		' is kept.
 		If LineCode.Value <> "" Then GSelLine.Code = Trim(LineCode.Value)

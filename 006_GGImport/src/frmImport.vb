@@ -524,6 +524,7 @@ cmdDeleteClick_Error:
         LineList.GSelect = True
         LineList.GAllowCreate = True
         LineList.ShowDialog()
+        LineList.Dispose()
 
         ' The selector is reloaded because the list allows creating new lines.
         loadGSelLine()
@@ -855,6 +856,7 @@ cmdDeleteClick_Error:
         PBuilderList.GSelect = True
         ' Chose the code Builder
         PBuilderList.ShowDialog()
+        PBuilderList.Dispose()
 
         ' The selector is reloaded so it reflects the builder list as it is after the dialog.
         loadGSelPathBuilder()

@@ -92,6 +92,7 @@ Partial Friend Class frmLine
 		LineImp.TypeImp = CShort(GcmbTypeImp.BoundText)
 		LfrmCopyLine.Init(LineImp, LModify)
 		LfrmCopyLine.ShowDialog()
+		LfrmCopyLine.Dispose()
 		If LModify.Value Then
 			' Resetting nbList makes the first AddRow redimension the grid, dropping the old rows.
 			' Each column is then numbered 1..n as it is re-added.

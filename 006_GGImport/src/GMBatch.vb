@@ -184,6 +184,7 @@ Friend Class GMBatch
         Else
             GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, EGGIMPDomain.EGGIMPDGMBatch, EGMBatch.EBatchNotFound, GBasic.GDeclaration.EErrorLevel.NoError, "GMBatch", "Find", Code.Value)
         End If
+        If Not result Is Nothing Then result.Close()
 
         Find = b
 

@@ -193,6 +193,7 @@ Friend Class GMLine
 		Else
 			Call GGlobal.GGIMPI.Error.Init(GGlobal.MMessage, EGGIMPDomain.EGGIMPDGMLine, EGMLine.ELineNotFound, GBasic.GDeclaration.EErrorLevel.EEError, "GMLine", "Find", Code.Value, "", 0, "")
 		End If
+		If Not Result Is Nothing Then Result.Close()
 		
 		Find = FindLine
 		

@@ -125,6 +125,7 @@ Friend Class GMTaskImp
 				Import.TaskImpList.Add(TaskImp)
 				result.MoveNext()
 			Loop
+			result.Close()
 		End If
 		
 		GetAllTaskImpFromImport = Ok

@@ -95,6 +95,7 @@ Friend Class GMTranslationItem
                 End If
                 result.MoveNext()
             Loop
+            result.Close()
         End If
         
         GetAllItemFromTranslation = FindOK

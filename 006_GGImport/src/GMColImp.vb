@@ -281,9 +281,9 @@ Friend Class GMColImp
         ColImp.Translation_Code.SQLToVB(result.rdoColumns("Translation_Code").Value)
         ColImp.Builder_Code.SQLToVB(result.rdoColumns("Builder_Code").Value)
         ColImp.DefaultValue.SQLToVB(result.rdoColumns("DefaultValue").Value)
-        ColImp.Visible.SQLToVB(result.rdoColumns("Visible"), MDB.BaseType)
-        ColImp.Asked.SQLToVB(result.rdoColumns("Asked"), MDB.BaseType)
-        ColImp.Reported.SQLToVB(result.rdoColumns("Reported"), MDB.BaseType)
+        ColImp.Visible.SQLToVB(result.rdoColumns("Visible").Value, MDB.BaseType)
+        ColImp.Asked.SQLToVB(result.rdoColumns("Asked").Value, MDB.BaseType)
+        ColImp.Reported.SQLToVB(result.rdoColumns("Reported").Value, MDB.BaseType)
 
         ColImp.Length = result.rdoColumns("Length").Value
         ColImp.Comment.SQLToVB(result.rdoColumns("Comment").Value)

@@ -8,7 +8,6 @@ Public Class GBBoolean
 
    ''' <summary>Reads a bit, boolean, number or text column; NULL is False.</summary>
    Public Sub SQLToVB(ByVal Column As Object, Optional ByVal BaseType As EBaseType = EBaseType.SQLServer)
-      If TypeOf Column Is GMDBColumn Then Column = CType(Column, GMDBColumn).Value
       If Column Is Nothing OrElse IsDBNull(Column) Then
          Value = False
       ElseIf TypeOf Column Is String Then

@@ -32,7 +32,6 @@ Public Class GBString
 
    ''' <summary>Reads a text column (trailing blanks of fixed-width columns removed); NULL is "".</summary>
    Public Sub SQLToVB(ByVal Column As Object, Optional ByVal BaseType As EBaseType = EBaseType.SQLServer)
-      If TypeOf Column Is GMDBColumn Then Column = CType(Column, GMDBColumn).Value
       Value = If(Column Is Nothing OrElse IsDBNull(Column), "", RTrim(CStr(Column)))
    End Sub
 

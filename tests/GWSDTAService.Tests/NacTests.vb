@@ -42,6 +42,10 @@ Public Class NacTests
         Dim rows = ServiceFixture.Query("SELECT ReservationNumber, ContactId FROM TicketItem WHERE Order_Id=? ORDER BY Id", id)
         Assert.Equal(tickets.Select(Function(t) t.ReservationNumber), rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
         Assert.Equal("Muster", ServiceFixture.Scalar("SELECT LastName FROM Contact WHERE CompanyCode='C1' AND ContactID=?", confirmation.TransactionContactID))
+        ' An order without a seller is booked as well.
+        Dim withoutSeller = ServiceFixture.TicketOrder(ServiceFixture.NewId(), "BC-" & id & "-2")
+        withoutSeller.Seller = Nothing
+        Assert.True(DirectCast(Client.BookOrders({withoutSeller}).Single().OrderItemConfirmations.Single(), TicketOrderItemConfirmation).TicketItemConfirmations.Single().OrderError.SuccessfulFlag)
     End Sub
 
     <Fact>
@@ -52,6 +56,14 @@ Public Class NacTests
         Assert.True(errors Is Nothing OrElse errors.Length = 0)
         Assert.Equal(2, CInt(ServiceFixture.Scalar("SELECT CanceledQuantity FROM OrderItem WHERE Order_Id=? AND OperationType=0", id)))
         Assert.Equal(1, CInt(ServiceFixture.Scalar("SELECT count(*) FROM DTAOrder WHERE CanceledId=?", id)))
+        ' A sub item of 6 a unit is stored as 18 for 3 units, so cancelling 1 of the 3 takes 6 of them.
+        Dim mainId = ServiceFixture.NewId()
+        Dim withSubItem = ServiceFixture.ItemOrder(mainId, 3)
+        withSubItem.Order.OrderItems(0).OrderItems = {New OrderItem With {.Id = mainId & "-S", .ProductId = "PARK", .ConsumerCategoryId = "ADULT", .PriceCategoryId = "STD",
+                                                                         .Quantity = 6, .UnitPrice = New Price With {.Amount = 1D, .CurrencyCode = CurrencyCode.CHF}}}
+        Dim mainItem = DirectCast(Client.BookOrders({withSubItem}).Single().OrderItemConfirmations.First(), OrderItemConfirmation)
+        Client.CancelItems({New ItemIdentifier With {.OrderItemID = mainItem.OrderItemID, .ReservationNumber = mainItem.ReservationNumber, .Quantity = 1}})
+        Assert.Equal(6, CInt(ServiceFixture.Scalar("SELECT CanceledQuantity FROM OrderItem WHERE Order_Id=? AND OperationType=0 AND Main_Id IS NOT NULL", mainId)))
     End Sub
 
     <Fact>

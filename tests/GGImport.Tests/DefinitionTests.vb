@@ -84,6 +84,7 @@ Public Class DefinitionTests
       Assert.True(Found.GetAllTaskImp())
       Assert.Equal(1, Found.TaskImpList.Count)
       Assert.Equal(ETaskStartType.ETSTAfterRun, Found.TaskImpList.Item(1).StartType)
+      Assert.False(New GImport().Find(Company, New GBString("TI9")))
    End Sub
 
    ''' <summary>frmBatch links the grid's imports 1, 2, 3...; the run reads them back in that order.</summary>

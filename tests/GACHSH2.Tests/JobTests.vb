@@ -84,6 +84,10 @@ Public Class JobTests
       Assert.Equal("2027-04-30", Values("HS2-EndDate-Deposit-Value"))
       Assert.Equal("*", Values("HS2-B2B_Customer"))
       Assert.Equal("01-PH", Values("HS2-Additional_Attribute-01-PH"))
+      ' Without a price group the other properties are published all the same.
+      Product.PriceGroup = Nothing
+      Assert.True(AC.GetDTAProductProperties(Product, Properties))
+      Assert.False(Properties.Any(Function(p) p.Key = "HS2-Price_Group"))
    End Sub
 
    <Fact>

@@ -229,12 +229,13 @@ Partial Friend Class frmBuilderList
 
     Private Sub TDBGrid1_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles TDBGrid1.RowColChange
 
-        ' Adds the current row only while fewer rows than the total are selected, so the selection
-        ' count never exceeds RowCount.
-        ' Without Ctrl or Shift held, the earlier selection is cleared first, so only the current row stays selected.
+        ' Without Ctrl or Shift held, the earlier selection is cleared first, so only the current row
+        ' stays selected.
         If (System.Windows.Forms.Control.ModifierKeys And (System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift)) = System.Windows.Forms.Keys.None Then
             MyList.SelBookmarks.Clear()
         End If
+        ' Adds the current row only while fewer rows than the total are selected, so the selection
+        ' count never exceeds RowCount.
         If MyList.SelBookmarks.Count < MyList.RowCount Then
             MyList.SelBookmarks.Add(CObj(TL.Bookmark), Nothing, Nothing, Nothing)
         End If

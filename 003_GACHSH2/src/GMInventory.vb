@@ -108,9 +108,8 @@ Friend Class GMInventory
     ProductProperty = New GSDControl.GDTAProperty("HS2-ActiveSeasonCode", GGlobal.GB.ActiveSeasonCode)
     ProductProperties.Add(ProductProperty, ProductProperty.Key)
 
-    ' Without a price group no price group property is added. An exact
-    ' price group entry is tried first, then the "*" wildcard. Either match writes the filter's
-    ' own code, never "*".
+    ' Without a price group no price group property is added. An exact price group entry is tried
+    ' first, then the "*" wildcard. Either match writes the filter's own code, never "*".
     If Not Filter.PriceGroup Is Nothing Then
       Found = G7.Find(DGKey, "Price_Group", Filter.PriceGroup.Code.Value)
       If Not Found Then

@@ -379,10 +379,9 @@ Public MustInherit Class ContractorService
 
 		Dim rejectedCancelations As New List(Of CancelationError)
 		For Each subItem As AbstractOrderItem In mainItem.OrderItems
-			' The main item's Quantity is its booked quantity here, so the ratio is sub
-			' quantity over that count. CInt rounds
-			' the Double to the nearest even integer: a ratio of 2.5 becomes 2, and 3.5
-			' becomes 4.
+			' The main item's Quantity is its booked quantity here, so the ratio is sub quantity
+			' over that count. CInt rounds the Double to the nearest even integer: a ratio of 2.5
+			' becomes 2, and 3.5 becomes 4.
 			Dim canceledSubItemQuantity As Integer = canceledQuantity * CInt(subItem.Quantity / mainItem.Quantity)
 
 			If TypeOf subItem Is GDTAPersist.OrderItem Then

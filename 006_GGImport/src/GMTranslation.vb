@@ -99,7 +99,6 @@ Friend Class GMTranslation
     Public Function Find(ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString, ByRef Translation As GTranslation) As Boolean
         Dim result As GBasic.GMDBResultSet
         Dim Nb_Rec As Integer
-        Dim ExecOK As Boolean
         Dim QueryString As String
         Dim FindOK As Boolean
         
@@ -110,16 +109,13 @@ Friend Class GMTranslation
         QueryString = QueryString & " AND CompanyCode" & CompanyCode.VBtoSQLEgal
         ' Succeeds only when exactly one row matches. Zero rows and several rows both count as not
         ' found.
-        ExecOK = GGlobal.MDB.ExecuteQueryWithResult(QueryString, result, Nb_Rec)
-        FindOK = (ExecOK And (Nb_Rec = 1))
+        FindOK = ((GGlobal.MDB.ExecuteQueryWithResult(QueryString, result, Nb_Rec)) And (Nb_Rec = 1))
         
         If FindOK Then
             Call InitWithResult(result, Translation)
         End If
         
-        If ExecOK Then
-            result.Close()
-        End If
+        If Not result Is Nothing Then result.Close()
         
         Find = FindOK
     End Function

@@ -308,9 +308,6 @@ namespace Torvozo.CRMApplication
 					Cursor = myCurrentCursor;
 				}
 
-				// Validation values without a matching case, such as a nonconformity mail template
-				// problem, fall to the default branch and report the configuration as valid even
-				// though the properties were already restored.
 				switch (validation.Value)
 				{
 					case LetterConfigurationValidationValueEnum.LetterPrinterIsNotValid:
@@ -330,6 +327,9 @@ namespace Torvozo.CRMApplication
 
 					case LetterConfigurationValidationValueEnum.ReservationMailTemplateIsNotValid:
 						return LetterConfigurationValidityEnum.ReservationMailTemplateIsNotValid;
+
+					case LetterConfigurationValidationValueEnum.NonconformityMailTemplateIsNotValid:
+						return LetterConfigurationValidityEnum.NonconformityMailTemplateIsNotValid;
 
 					case LetterConfigurationValidationValueEnum.FilePathDataExportIsNotValid:
 						return LetterConfigurationValidityEnum.FilePathDataExportIsNotValid;

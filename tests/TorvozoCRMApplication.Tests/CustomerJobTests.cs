@@ -398,6 +398,10 @@ namespace Torvozo.CRMApplication.Tests
 
                 window.LetterPrinter = "LetterPrinter";
                 window.ProduceNonconformityMail = true;
+                Assert.Equal(LetterConfigurationValidityEnum.NonconformityMailTemplateIsNotValid, window.IsLetterConfigurationValid());
+                Assert.False(configuration.ProduceNonConformityMail);
+
+                window.NonconformityMailTemplate = window.GetNonconformityMailDefaultTemplate();
                 Assert.Equal(LetterConfigurationValidityEnum.LetterConfigurationIsValid, window.IsLetterConfigurationValid());
                 Assert.Equal("LetterPrinter", configuration.LetterPrinter);
                 Assert.True(configuration.ProduceNonConformityMail);

@@ -22,7 +22,7 @@ namespace Torvozo.CRMServices
     }
     public enum B2CCustomerKindEnum { None, Male, Female }
     public enum B2CCustomerLinksFunctionEnum { AddLink, OpenLinked, RemoveLink }
-    public enum LetterConfigurationValidationValueEnum { OK, LetterPrinterIsNotValid, ReservationLetterTemplateIsNotValid, NonconformityLetterTemplateIsNotValid, LabelPrinterIsNotValid, LabelTemplateIsNotValid, ReservationMailTemplateIsNotValid, FilePathDataExportIsNotValid }
+    public enum LetterConfigurationValidationValueEnum { OK, LetterPrinterIsNotValid, ReservationLetterTemplateIsNotValid, NonconformityLetterTemplateIsNotValid, LabelPrinterIsNotValid, LabelTemplateIsNotValid, ReservationMailTemplateIsNotValid, NonconformityMailTemplateIsNotValid, FilePathDataExportIsNotValid }
     public enum AutomaticLetterLabelProductionModeEnum { AfterEachReservation, AtTheEndOfTheBatch, AtConformityChecking }
     public enum AutomaticDataExportProductionModeEnum { OneFilePerDay, OneFilePerDayAndBatch }
     [System.Flags] public enum AvailableProperties4OrderWindow { None = 0, B2BCustomer = 1, Comment = 2, ConformityStatus = 4, DeliveryAddress = 8, DeliveryDate = 16, DeliveryMode = 32, ExpiryDate = 64, ExternalRef = 128, LocationId = 256, OrderDate = 512, RejectionReasonId = 1024, Source = 2048 }

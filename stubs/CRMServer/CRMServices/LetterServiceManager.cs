@@ -97,6 +97,10 @@ namespace Torvozo.CRMServices
             {
                 return new LetterConfigurationValidationView(LetterConfigurationValidationValueEnum.ReservationMailTemplateIsNotValid, "No reservation mail template: " + configuration.ReservationMailTemplate);
             }
+            if (configuration.ProduceNonConformityMail && !File.Exists(configuration.NonConformityMailTemplate ?? ""))
+            {
+                return new LetterConfigurationValidationView(LetterConfigurationValidationValueEnum.NonconformityMailTemplateIsNotValid, "No non-conformity mail template: " + configuration.NonConformityMailTemplate);
+            }
             if (configuration.ProduceDataExport && !Directory.Exists(configuration.FilePathDataExport ?? ""))
             {
                 return new LetterConfigurationValidationView(LetterConfigurationValidationValueEnum.FilePathDataExportIsNotValid, "No export folder: " + configuration.FilePathDataExport);
